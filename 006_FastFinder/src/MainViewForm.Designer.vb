@@ -1,0 +1,50 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class MainViewForm
+    Inherits WeifenLuo.WinFormsUI.Docking.DockContent
+
+    'Form overrides dispose to clean up the component list.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Required by the Windows Form Designer
+    Private components As System.ComponentModel.IContainer
+
+    'NOTE: The following procedure is required by the Windows Form Designer
+    'It can be modified using the Windows Form Designer.  
+    'Do not modify it using the code editor.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+    Me.SuspendLayout()
+    '
+    'MainView
+    '
+    Me.MainView = New FastFinder.MainViewControl
+    Me.MainView.Dock = System.Windows.Forms.DockStyle.Fill
+    Me.MainView.Location = New System.Drawing.Point(0, 0)
+    Me.MainView.Name = "MainView"
+    Me.MainView.Size = New System.Drawing.Size(284, 262)
+    Me.MainView.TabIndex = 0
+    '
+    'MainViewForm
+    '
+    Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+    Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+    Me.ClientSize = New System.Drawing.Size(284, 262)
+    Me.Controls.Add(Me.MainView)
+    Me.Font = New System.Drawing.Font("Microsoft Sans Serif", 8.25!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+    Me.Name = "MainViewForm"
+    Me.Text = "MainForm"
+    Me.ResumeLayout(False)
+
+  End Sub
+
+    Public WithEvents MainView As MainViewControl
+End Class

@@ -1,0 +1,99 @@
+<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()> _
+Partial Class Struktur
+    Inherits System.Windows.Forms.Form
+
+    'Das Formular überschreibt den Löschvorgang, um die Komponentenliste zu bereinigen.
+    <System.Diagnostics.DebuggerNonUserCode()> _
+    Protected Overrides Sub Dispose(ByVal disposing As Boolean)
+        Try
+            If disposing AndAlso components IsNot Nothing Then
+                components.Dispose()
+            End If
+        Finally
+            MyBase.Dispose(disposing)
+        End Try
+    End Sub
+
+    'Wird vom Windows Form-Designer benötigt.
+    Private components As System.ComponentModel.IContainer
+
+    'Hinweis: Die folgende Prozedur ist für den Windows Form-Designer erforderlich.
+    'Das Bearbeiten ist mit dem Windows Form-Designer möglich.  
+    'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
+    <System.Diagnostics.DebuggerStepThrough()> _
+    Private Sub InitializeComponent()
+        Me.pnlListBoxMover = New System.Windows.Forms.Panel
+        Me.btnCancel = New System.Windows.Forms.Button
+        Me.btnOK = New System.Windows.Forms.Button
+        Me.TreeView1 = New TreeGridView.TreeGridView
+        Me.pnlListBoxMover.SuspendLayout()
+        CType(Me.TreeView1, System.ComponentModel.ISupportInitialize).BeginInit()
+        Me.SuspendLayout()
+        '
+        'pnlListBoxMover
+        '
+        Me.pnlListBoxMover.Anchor = CType(((System.Windows.Forms.AnchorStyles.Top Or System.Windows.Forms.AnchorStyles.Bottom) _
+                    Or System.Windows.Forms.AnchorStyles.Left) _
+                    Or System.Windows.Forms.AnchorStyles.Right, System.Windows.Forms.AnchorStyles)
+        Me.pnlListBoxMover.Controls.Add(Me.TreeView1)
+        Me.pnlListBoxMover.Location = New System.Drawing.Point(12, 12)
+        Me.pnlListBoxMover.Name = "pnlListBoxMover"
+        Me.pnlListBoxMover.Size = New System.Drawing.Size(1262, 553)
+        Me.pnlListBoxMover.TabIndex = 7
+        '
+        'btnCancel
+        '
+        Me.btnCancel.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnCancel.DialogResult = System.Windows.Forms.DialogResult.Cancel
+        Me.btnCancel.Location = New System.Drawing.Point(1028, 571)
+        Me.btnCancel.Name = "btnCancel"
+        Me.btnCancel.Size = New System.Drawing.Size(120, 23)
+        Me.btnCancel.TabIndex = 9
+        Me.btnCancel.Text = "Cancel"
+        Me.btnCancel.UseVisualStyleBackColor = True
+        '
+        'btnOK
+        '
+        Me.btnOK.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Right), System.Windows.Forms.AnchorStyles)
+        Me.btnOK.DialogResult = System.Windows.Forms.DialogResult.OK
+        Me.btnOK.Location = New System.Drawing.Point(1154, 571)
+        Me.btnOK.Name = "btnOK"
+        Me.btnOK.Size = New System.Drawing.Size(120, 23)
+        Me.btnOK.TabIndex = 8
+        Me.btnOK.Text = "OK"
+        Me.btnOK.UseVisualStyleBackColor = True
+        '
+        'TreeView1
+        '
+        Me.TreeView1.AllowUserToAddRows = False
+        Me.TreeView1.AllowUserToDeleteRows = False
+        Me.TreeView1.Dock = System.Windows.Forms.DockStyle.Fill
+        Me.TreeView1.EditMode = System.Windows.Forms.DataGridViewEditMode.EditProgrammatically
+        Me.TreeView1.ImageList = Nothing
+        Me.TreeView1.Location = New System.Drawing.Point(0, 0)
+        Me.TreeView1.Name = "TreeView1"
+        Me.TreeView1.Size = New System.Drawing.Size(1262, 553)
+        Me.TreeView1.TabIndex = 2
+        '
+        'Struktur
+        '
+        Me.AutoScaleDimensions = New System.Drawing.SizeF(6.0!, 13.0!)
+        Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.Font
+        Me.ClientSize = New System.Drawing.Size(1286, 606)
+        Me.Controls.Add(Me.pnlListBoxMover)
+        Me.Controls.Add(Me.btnCancel)
+        Me.Controls.Add(Me.btnOK)
+        Me.Name = "Struktur"
+        Me.ShowIcon = False
+        Me.ShowInTaskbar = False
+        Me.Text = "Form1"
+        Me.pnlListBoxMover.ResumeLayout(False)
+        CType(Me.TreeView1, System.ComponentModel.ISupportInitialize).EndInit()
+        Me.ResumeLayout(False)
+
+    End Sub
+    Private WithEvents pnlListBoxMover As System.Windows.Forms.Panel
+    Private WithEvents btnCancel As System.Windows.Forms.Button
+    Private WithEvents btnOK As System.Windows.Forms.Button
+    Private WithEvents TreeView1 As TreeGridView.TreeGridView
+End Class
