@@ -451,7 +451,7 @@ Public Class Addin
             Dbg("Info", "Do ReleaseComObject(seApp)")
             If seApp IsNot Nothing Then
                 ' Clearing seApp lets a later OnConnection run the full initialisation again.
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(seApp)
+                If System.Runtime.InteropServices.Marshal.IsComObject(seApp) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(seApp)
                 seApp = Nothing
             End If
         Catch ex As Exception

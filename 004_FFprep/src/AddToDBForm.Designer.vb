@@ -35,7 +35,7 @@ Partial Class AddToDBForm
         Me.LabelNotAddedFiles = New System.Windows.Forms.Label()
         Me.Label10 = New System.Windows.Forms.Label()
         Me.LabelAddedFiles = New System.Windows.Forms.Label()
-        Me.LabelFileName = New ExtendedLabel()
+        Me.LabelFileName = New FastFinderCommons.ExtendedLabel()
         Me.LabelTimeRemaining = New System.Windows.Forms.Label()
         Me.Label9 = New System.Windows.Forms.Label()
         Me.ProgressBar1 = New System.Windows.Forms.ProgressBar()
@@ -449,7 +449,7 @@ Partial Class AddToDBForm
     Private WithEvents LabelSuccessFiles As System.Windows.Forms.Label
     Private WithEvents Label1 As System.Windows.Forms.Label
     Private WithEvents LabelWatchFolder As System.Windows.Forms.Label
-    Private WithEvents LabelFileName As ExtendedLabel
+    Private WithEvents LabelFileName As FastFinderCommons.ExtendedLabel
     Private WithEvents PageSelectFiles As System.Windows.Forms.TabPage
     Private WithEvents PageProgress As System.Windows.Forms.TabPage
     Private WithEvents PageSuccess As System.Windows.Forms.TabPage

@@ -113,7 +113,7 @@ Public Class AddToDBForm
             ' set only after it returns.
             StartAddFiles()
             PreviewsCreatedCount = -1
-            Me.[Next] = PageSuccess
+            CurrentPage = PageSuccess
         End If
     End Sub
 
@@ -1207,7 +1207,7 @@ Public Class AddToDBForm
                 .Add(Eintrag.Filename)
             Next
         End With
-        Me.[Next] = PageSelectFiles
+        CurrentPage = PageSelectFiles
 
     End Sub
 

@@ -38,7 +38,7 @@ Partial Public Class ConfigForm
             ' a cleared list. Items.Add returns the new index (0, 1, 2, ...), so this holds only
             ' while the enum values start at 0 and have no gaps. The assertion checks this in
             ' debug builds only.
-            For Each btmp As Object In System.Enum.GetValues(GetType(UserGroup))
+            For Each btmp As Object In System.Enum.GetValues(GetType(UserGroup)).Cast(Of Object).Distinct
                 Dim b As UserGroup = btmp
                 Dim ret As UserGroup = .Items.Add(TempConfig.UserGroupDescription(b))
                 Debug.Assert(ret = b)

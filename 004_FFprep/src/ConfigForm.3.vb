@@ -239,7 +239,7 @@ Partial Public Class ConfigForm
             ' dropped from the other roles, so it holds at most one of these roles. A group with
             ' no role name here controls sysadmin server membership instead: it is added when it
             ' equals Group and dropped otherwise.
-            For Each g As UserGroup In [Enum].GetValues(GetType(UserGroup))
+            For Each g As UserGroup In [Enum].GetValues(GetType(UserGroup)).Cast(Of UserGroup).Distinct
                 Dim RoleName As String = Nothing
                 Select Case g
                     Case UserGroup.Autor

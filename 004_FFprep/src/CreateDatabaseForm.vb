@@ -185,7 +185,7 @@ Public Class CreateDatabaseForm
             End Try
             ' Reached even when a step above failed, because the exception is only shown in the
             ' box and not rethrown.
-            Me(True) = PageSuccess
+            CurrentPage(True) = PageSuccess
             CanGoPrevious = False
         End If
     End Sub

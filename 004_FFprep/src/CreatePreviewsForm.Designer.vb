@@ -23,7 +23,7 @@ Partial Class CreatePreviewsForm
     Private WithEvents PictureBox1 As System.Windows.Forms.PictureBox
     Private WithEvents LabelTimeRemaining As System.Windows.Forms.Label
     Private WithEvents LabelFilesRemaining As System.Windows.Forms.Label
-    Private WithEvents LabelFilename As FFprep.ExtendedLabel
+    Private WithEvents LabelFilename As FastFinderCommons.ExtendedLabel
 
     'Hinweis: Die folgende Prozedur ist für den Windows Form-Designer erforderlich.
     'Das Bearbeiten ist mit dem Windows Form-Designer möglich.  
@@ -38,7 +38,7 @@ Partial Class CreatePreviewsForm
         Me.Button3 = New System.Windows.Forms.Button
         Me.PictureBox1 = New System.Windows.Forms.PictureBox
         Me.LabelTimeRemaining = New System.Windows.Forms.Label
-        Me.LabelFilename = New FFprep.ExtendedLabel
+        Me.LabelFilename = New FastFinderCommons.ExtendedLabel
         Me.LabelFilesRemaining = New System.Windows.Forms.Label
         Me.SuspendLayout()
         '

@@ -35,7 +35,7 @@ Public Class ExcelViewer
             Try
                 connExcel.Open()
             Catch ex As Exception
-                MsgBox(String.Format("Fehler beim Öffnen der Excel-Tabelle. Die Datei {0} ist möglicherweise beschädigt oder kann von Excel nicht gelesen werden. Die Blattformate können nicht eingelesen werden. {1}Meldung: {2}", .FileName, CrLf, ex.Message), MsgBoxStyle.Critical, "Fehler")
+                MsgBox(String.Format("Fehler beim Öffnen der Excel-Tabelle. Die Datei {0} ist möglicherweise beschädigt oder kann von Excel nicht gelesen werden. Die Blattformate können nicht eingelesen werden. {1}Meldung: {2}", .FileName, vbCrLf, ex.Message), MsgBoxStyle.Critical, "Fehler")
                 Exit Sub
             End Try
             ' Tabellennamen ermitteln, um in ComboBoxTables zu schreiben.

@@ -97,6 +97,7 @@ Public Class ExtendedLabel
     ''' GenericDefault's Near and Near.
     ''' </summary>
     Protected Overrides Sub OnTextAlignChanged(ByVal e As System.EventArgs)
+        If StringFormat Is Nothing Then MyBase.OnTextAlignChanged(e) : Return ' raised by the base constructor under Mono, before this class's fields exist
         Select Case TextAlign
             Case Drawing.ContentAlignment.BottomLeft, Drawing.ContentAlignment.BottomCenter, Drawing.ContentAlignment.BottomRight
                 ' Rows of TextAlign map to LineAlignment and columns (below) to Alignment. For

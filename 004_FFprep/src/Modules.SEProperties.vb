@@ -32,7 +32,7 @@ Public Class SEProperties
     ''' </summary>
     Public Sub open(ByVal value As String, Optional ByVal ro As Boolean = False)
         If AllProperties IsNot Nothing Then
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(AllProperties)
+            If System.Runtime.InteropServices.Marshal.IsComObject(AllProperties) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(AllProperties)
             AllProperties = Nothing
         End If
         'Solid Edge SDK
@@ -57,7 +57,7 @@ Public Class SEProperties
             If AllProperties IsNot Nothing Then
                 AllProperties.Save()
                 AllProperties.Close()
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(AllProperties)
+                If System.Runtime.InteropServices.Marshal.IsComObject(AllProperties) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(AllProperties)
                 AllProperties = Nothing
             End If
         Catch ex As Exception

@@ -303,9 +303,9 @@ Public Class RemoveFromDBForm
             'Wirklich starten?
             If MsgBox(String.Format(trans.Late(675, "Die ausgewählten {0} Dokumente wirklich aus der Datenbank entfernen?"), SelectedFiles.Count), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, trans.Late(676, "Wirklich löschen?")) = MsgBoxResult.Yes Then
                 DoRemoveFiles()
-                Me(True) = PageSuccess
+                CurrentPage(True) = PageSuccess
             Else
-                Me(False) = PageSelectFiles
+                CurrentPage(False) = PageSelectFiles
             End If
         End If
     End Sub
@@ -335,7 +335,7 @@ Public Class RemoveFromDBForm
     ''' Landing on the progress page starts a removal, so going back from the success page skips it.
     ''' </summary>
     Protected Overrides Function GetPreviousPage() As System.Windows.Forms.Control
-        If Me(True) Is PageSuccess Then
+        If CurrentPage Is PageSuccess Then
             'Skip progress page when going back
             Return PageSelectFiles
         Else
@@ -426,7 +426,7 @@ Public Class RemoveFromDBForm
         End With
         ' Going to the progress page asks for confirmation again and reruns the removal on the
         ' failed files only.
-        Me(True) = PageProgress
+        CurrentPage(True) = PageProgress
 
     End Sub
 

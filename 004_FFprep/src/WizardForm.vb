@@ -1,4 +1,4 @@
-Partial Class WizardForm
+Partial Public Class WizardForm
 
 #Region " Control designing "
 

@@ -8,7 +8,7 @@ Public Class SEProperties
         ' Releases until the reference count reaches zero, so the previous file's property sets
         ' are fully dropped before another file is opened.
         If AllProperties IsNot Nothing Then
-            While Runtime.InteropServices.Marshal.ReleaseComObject(AllProperties) > 0
+            While Runtime.InteropServices.Marshal.IsComObject(AllProperties) AndAlso Runtime.InteropServices.Marshal.ReleaseComObject(AllProperties) > 0
             End While
             AllProperties = Nothing
         End If
@@ -47,7 +47,7 @@ Public Class SEProperties
             If AllProperties IsNot Nothing Then
                 AllProperties.Save()
                 AllProperties.Close()
-                While Runtime.InteropServices.Marshal.ReleaseComObject(AllProperties) > 0
+                While Runtime.InteropServices.Marshal.IsComObject(AllProperties) AndAlso Runtime.InteropServices.Marshal.ReleaseComObject(AllProperties) > 0
                 End While
                 AllProperties = Nothing
             End If

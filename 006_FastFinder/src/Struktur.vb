@@ -94,7 +94,7 @@ Public Class Struktur
         Dim t As TreeGridView.TreeGridNode = parent.Add(dr(DLM.DFN(DLM.FieldIDs.FFFilename)).ToString)
         t.ImageIndex = TreeView1.ImageList.Images.IndexOfKey(dr(DLM.DFN(DLM.FieldIDs.FFExtension)).ToString)
         t.Tag = dr
-        For Each config In CType(Main.Config.AsObject(Configuration.ConfigItem.COLUMNS, Nothing), Configuration.ColumnConfig())
+        For Each config As Configuration.ColumnConfig In CType(Main.Config.AsObject(Configuration.ConfigItem.COLUMNS, Nothing), Configuration.ColumnConfig())
             If config.Visible Then
                 Dim v = dr.Item(DLM.DFN(config.DBFieldID))
                 ' Columns are found by field name, so this uses the same Visible filter as the

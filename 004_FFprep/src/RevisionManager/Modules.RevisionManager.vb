@@ -2,14 +2,12 @@ Imports FFprep
 Namespace Global.RevisionManager
     ''' <summary>
     ''' Dispatch interface: every call is routed by its DispId, so DispIds and the GUID must match
-    ''' the COM type exactly. TypeIdentifier lets this local declaration count as the same type as
-    ''' the interop one. Members marked PreserveSig return the HRESULT as an Integer instead of
+    ''' the COM type exactly. Members marked PreserveSig return the HRESULT as an Integer instead of
     ''' throwing, so the caller has to check for a negative result.
     ''' </summary>
     <System.Runtime.InteropServices.ComImport(), _
     System.Runtime.InteropServices.Guid("5CAC1972-0CD0-11D1-BC6F-0800360E1E02"), _
-    System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch), _
-    System.Runtime.InteropServices.TypeIdentifier()> _
+    System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)> _
     Public Interface IDocAuto
 
         '''<summary>
@@ -71,7 +69,6 @@ Namespace Global.RevisionManager
     '''<summary>
     ''' Enumeration describing the FOP status of the document.
     '''</summary>
-    <System.Runtime.InteropServices.TypeIdentifier("df778d1a-0aa4-11d1-bc6e-0800360e1e02", "RevisionManager.DocFOPStatus")> _
     Public Enum DocFOPStatus
         ''' <summary>
         ''' The values are bit flags: FOPMasterAndChild (6) is FOPMasterDocument (2) Or
@@ -80,6 +77,7 @@ Namespace Global.RevisionManager
         ''' </summary>
         FopStatusUnknown = 0
         NotInvolvedInFOP = 1
+        igDocNotFOP = NotInvolvedInFOP
         FOPMasterDocument = 2
         FOPMemberDocument = 4
         FOPMasterAndChild = 6
@@ -92,8 +90,7 @@ Namespace Global.RevisionManager
     ''' </summary>
     <System.Runtime.InteropServices.ComImport(), _
     System.Runtime.InteropServices.Guid("DF778D1B-0AA4-11D1-BC6E-0800360E1E02"), _
-    System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch), _
-    System.Runtime.InteropServices.TypeIdentifier()> _
+    System.Runtime.InteropServices.InterfaceType(System.Runtime.InteropServices.ComInterfaceType.InterfaceIsIDispatch)> _
     Public Interface IRMgrApp
 
         '''<summary>

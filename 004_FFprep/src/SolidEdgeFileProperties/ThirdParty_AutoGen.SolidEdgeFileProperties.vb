@@ -9,7 +9,7 @@ Namespace Global.SolidEdgeFileProperties
     ''' <summary>
     ''' SEProperties casts PropertySets to this interface to call Open with the read-only flag.
     ''' </summary>
-    <ComImport(), Guid("AED8FE5F-3129-11D1-BC83-0800360E1E02"), TypeIdentifier()> _
+    <ComImport(), Guid("AED8FE5F-3129-11D1-BC83-0800360E1E02")> _
     Public Interface IJPropertySets
         Inherits IEnumerable
         <DispId(1)> _

@@ -8,7 +8,6 @@ Namespace Global.SolidEdgeFramework
     ''' behave as expected when they were sent to the main window.
     ''' </summary>
     ''' <remarks></remarks>
-    <Runtime.InteropServices.TypeIdentifierAttribute("8a7efa3a-f000-11d1-bdfc-080036b4d502", "SolidEdgeFramework.SolidEdgeCommandConstants")> _
     Public Enum SolidEdgeCommandConstants
         seAssemblyPlacePartCommand = 32791
         ''' <summary>
@@ -23,5 +22,6 @@ Namespace Global.SolidEdgeFramework
         seConvertCommand = 10452
         seRefreshViewCommand = 32876
         seSurfaceVisualCommand = 11129
+        seDimensionNewDrawingView = 10065
     End Enum
 End Namespace

@@ -8,7 +8,7 @@ Namespace Global.SolidEdgePart
     ''' Calls go through IDispatch by DispId, so the GUID and each DispId must match the
     ''' application's type library.
     ''' </summary>
-    <ComImport(), Guid("49852F8C-A403-11CE-818E-0800363A1E02"), DefaultMember("Item"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch), TypeIdentifier()> _
+    <ComImport(), Guid("49852F8C-A403-11CE-818E-0800363A1E02"), DefaultMember("Item"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)> _
     Public Interface Models
         Inherits IEnumerable
         ''' <summary>
