@@ -285,6 +285,16 @@ Partial Public Class DLM
         SEDocZeichner = UserDef8
         SEDocBearbeiter = UserDef9
         SEDocFreigabe = UserDef10
+        ERPid1 = UserDef1
+        ERPid2 = UserDef2
+        ERPid3 = UserDef3
+        ERPid4 = UserDef4
+        ERPid5 = UserDef5
+        ERPid6 = UserDef6
+        ERPid7 = UserDef7
+        ERPid8 = UserDef8
+        ERPid9 = UserDef9
+        ERPid10 = UserDef10
 
         ' From 100 on: no column of the database.
         nullnull = 100
@@ -333,16 +343,6 @@ Partial Public Class DLM
         sechmaVariante
         sechmaVersion
         sechmaZeichnungsnummer
-        ERPid1
-        ERPid2
-        ERPid3
-        ERPid4
-        ERPid5
-        ERPid6
-        ERPid7
-        ERPid8
-        ERPid9
-        ERPid10
         AlternateName
         BaselinedBy
         DateBaselined

@@ -355,11 +355,12 @@ Partial Public Class DLM
     ''' <summary>
     ''' Key of a file in the database: MD5 of the lower-cased path, and for a family member
     ''' "!member" after it, so Checksum(file) &amp; "%" matches the file and all its members.
+    ''' "/" counts as "\", as the file system takes both (the parts join paths with "\").
     ''' </summary>
     Public Shared Function Checksum(ByVal PathAndName As String) As String
         Dim Base As String = RemoveMemberName(PathAndName)
         Using md5 As MD5 = MD5.Create()
-            Dim Hash As Byte() = md5.ComputeHash(Encoding.UTF8.GetBytes(Base.ToLowerInvariant))
+            Dim Hash As Byte() = md5.ComputeHash(Encoding.UTF8.GetBytes(Base.Replace("/"c, "\"c).ToLowerInvariant))
             Return BitConverter.ToString(Hash).Replace("-", "") & PathAndName.Substring(Base.Length).ToLowerInvariant
         End Using
     End Function

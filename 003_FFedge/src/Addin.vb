@@ -341,33 +341,33 @@ Public Class Addin
                     ' library, so each offset must match the resource order there.
                     For Each cmd As Integer In entHandled
                         Select Case cmd
-                            Case Commands.FFDokumentenVorlage
+                            Case Commands.Metadaten
                                 AddCommand(cmd, 0, trans.Late(684, "Metadaten bearbeiten"), trans.Late(686, "Metadaten bearbeiten."), trans.Late(685, "Metadaten bearbeiten!"), trans.Late(217, "Eigenschaften")).Style = SolidEdgeFramework.SeButtonStyle.seButtonIconOnly
-                            Case Commands.ListenAustausch
+                            Case Commands.ImportExport
                                 AddCommand(cmd, 1, trans.Late(687, "Excel Import / Export"), trans.Late(689, "Import / Export."), trans.Late(688, "Excel Import / Export!"), trans.Late(217, "Eigenschaften")).Style = SolidEdgeFramework.SeButtonStyle.seButtonIconText
                             Case Commands.Kategorisierung
                                 AddCommand(cmd, 2, trans.Late(690, "Kategorisierung"), trans.Late(692, "Kategorisierung des Solid Edge-Dokuments."), trans.Late(691, "Kategorisierung des Solid Edge-Dokuments!"), trans.Late(217, "Eigenschaften")).Style = SolidEdgeFramework.SeButtonStyle.seButtonIconText
                             Case Commands.Schriftkopf
                                 AddCommand(cmd, 3, trans.Late(693, "Schriftkopf ausfüllen"), trans.Late(695, "Schriftkopf ausfüllen."), trans.Late(694, "Schriftkopf ausfüllen!"), trans.Late(696, "Schriftfeld")).Style = SolidEdgeFramework.SeButtonStyle.seButtonIconOnly
-                            Case Commands.Hintergrund
+                            Case Commands.Vorlage
                                 AddCommand(cmd, 4, trans.Late(1131, "Hintergrund ersetzen"), trans.Late(1133, "Der Hintergrund wird ersetzt."), trans.Late(1132, "Ersetzt den Hintergrund aus einer Vorlagendatei."), trans.Late(696, "Schriftfeld")).Style = SolidEdgeFramework.SeButtonStyle.seButtonIconText
                             Case Commands.Massstab
                                 AddCommand(cmd, 5, trans.Late(712, "Maßstab"), trans.Late(714, "Maßstab setzen."), trans.Late(713, "Maßstab setzen!"), trans.Late(696, "Schriftfeld")).Style = SolidEdgeFramework.SeButtonStyle.seButtonIconText
-                            Case Commands.SaveAsFf
+                            Case Commands.SaveAs
                                 AddCommand(cmd, 6, trans.Late(761, "Speichern unter..."), trans.Late(706, "Speichert die Datei unter einem neuen Namen und hilft beim Finden eines eindeutigen Dateinamens."), trans.Late(705, "Speichern unter mit Dateinamen-Assistent!"), trans.Late(704, "Speichern")).Style = SolidEdgeFramework.SeButtonStyle.seButtonIconOnly
-                            Case Commands.ListenUpdate
+                            Case Commands.AutoUpdate
                                 AddCommand(cmd, 7, "<Link austauschen ... Zur Laufzeit>", trans.Late(717, "Verwendete Teile oder Modelle durch neue Revisionen ersetzen."), trans.Late(718, "Verwendete Teile oder Modelle austauschen..."), trans.Late(704, "Speichern")).Style = SolidEdgeFramework.SeButtonStyle.seButtonIconOnly
-                            Case Commands.SaveAsCopyFf
+                            Case Commands.SaveCopyAs
                                 AddCommand(cmd, 9, trans.Late(760, "Kopie speichern unter..."), trans.Late(706, "Speichert die Datei unter einem neuen Namen und hilft beim Finden eines eindeutigen Dateinamens."), trans.Late(760, "Kopie speichern unter..."), trans.Late(704, "Speichern")).Style = SolidEdgeFramework.SeButtonStyle.seButtonText
                             Case Commands.ReserveFileName
                                 AddCommand(cmd, 10, trans.Late(1019, "Dateinamen reservieren"), trans.Late(1020, "Dateinamen reservieren mit Dateinamen-Assistent.") & ".", trans.Late(1020, "Dateinamen reservieren mit Dateinamen-Assistent!") & "!", trans.Late(704, "Speichern")).Style = SolidEdgeFramework.SeButtonStyle.seButtonText
-                            Case Commands.erstelleRevision
+                            Case Commands.Revision
                                 AddCommand(cmd, 13, "\" & trans.Late(701, "Revisionierung"), trans.Late(703, "Revision erstellen."), trans.Late(702, "Revisionierung!"), trans.Late(1040, "Lebenszyklus")).Style = SolidEdgeFramework.SeButtonStyle.seButtonIconOnly
-                            Case Commands.FreigabeDokumentJetzt
+                            Case Commands.Freigabe
                                 AddCommand(cmd, 12, "\" & trans.Late(697, "FastFinder-Freigabe"), trans.Late(699, "Reversible Freigabe des Solid Edge-Dokuments mit FastFinder."), trans.Late(698, "Reversible Freigabe des Solid Edge-Dokuments mit FastFinder!"), trans.Late(1040, "Lebenszyklus")).Style = SolidEdgeFramework.SeButtonStyle.seButtonIconOnly
-                            Case Commands.LifeCycleCheckInOut
+                            Case Commands.Pruefung
                                 AddCommand(cmd, 11, "\<Prüfung ... zur Laufzeit>", trans.Late(716, "Gibt ein Dokument zur Prüfung oder gibt es zurück an den Bearbeiter."), trans.Late(715, "Zur Prüfung geben oder Prüfung beenden!"), trans.Late(1040, "Lebenszyklus")).Style = SolidEdgeFramework.SeButtonStyle.seButtonIconOnly
-                            Case Commands.SchreibeMetaDatenInDB
+                            Case Commands.inDB
                                 AddCommand(cmd, 14, trans.Late(708, "in DB eintragen"), trans.Late(710, "in DB eintragen."), trans.Late(709, "in DB eintragen!"), trans.Late(711, "Sonstiges")).Style = SolidEdgeFramework.SeButtonStyle.seButtonIconText
                             Case Commands.FFViewer
                                 AddCommand(cmd, 15, trans.Late(65, "FFViewer"), trans.Late(1210, "Der FFViewer wird gestartet, falls dies notwendig ist.") & ".", trans.Late(1209, "Wechsel in den FFViewer") & "!", trans.Late(65, "FFViewer")).Style = SolidEdgeFramework.SeButtonStyle.seButtonIconOnly
@@ -382,9 +382,9 @@ Public Class Addin
                             Case Commands.FitView
                                 AddCommand(cmd, 19, trans.Late(1110, "Ansicht einpassen"), trans.Late(1110, "Ansicht einpassen") & ".", trans.Late(1110, "Ansicht einpassen") & "!", trans.Late(711, "Sonstiges")).Style = SolidEdgeFramework.SeButtonStyle.seButtonIconText
 
-                            Case Commands.ShowInFFviewerFiltered
+                            Case Commands.FFViewerFilter
                                 AddCommand(cmd, 20, trans.Late(65, "FFViewer"), trans.Late(1205, "Wechsel zum FFViewer und filtere nach aktuellem Dokument") & ".", trans.Late(1207, "Filtere Dokument im FFViewer") & "!", trans.Late(65, "FFViewer")).Style = SolidEdgeFramework.SeButtonStyle.seButtonText
-                            Case Commands.ShowInFFviewer
+                            Case Commands.FFViewerSearch
                                 AddCommand(cmd, 21, trans.Late(65, "FFViewer"), trans.Late(1206, "Wechsel zum FFViewer und suche das aktuelle Dokument") & ".", trans.Late(1208, "Suche Dokument im FFViewer") & "!", trans.Late(65, "FFViewer")).Style = SolidEdgeFramework.SeButtonStyle.seButtonText
 
                         End Select
@@ -494,7 +494,7 @@ Public Class Addin
 
             ' The casts above are reference conversions of this same object, so none of them may
             ' be used after this release.
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
+            If System.Runtime.InteropServices.Marshal.IsComObject(theDocument) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
         End If
     End Sub
 
@@ -529,7 +529,7 @@ Public Class Addin
 
             Dbg("Info", "[done applicationEvents_AfterDocumentOpen:]" & seDoc.FullName)
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
+            If System.Runtime.InteropServices.Marshal.IsComObject(theDocument) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
 
         End If
     End Sub
@@ -606,7 +606,7 @@ Public Class Addin
             End Try
             Dbg("Info", "[done applicationEvents_BeforeDocumentClose:]" & seDoc.FullName)
 
-            System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
+            If System.Runtime.InteropServices.Marshal.IsComObject(theDocument) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
         End If
     End Sub
 
@@ -782,7 +782,7 @@ Public Class Addin
 
                 Dbg("Info", "[done applicationEvents_BeforeDocumentSave:]" & seDoc.FullName)
 
-                System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
+                If System.Runtime.InteropServices.Marshal.IsComObject(theDocument) Then System.Runtime.InteropServices.Marshal.ReleaseComObject(theDocument)
             End If ' No Save Action
         End If
 
@@ -882,7 +882,7 @@ Public Class Addin
     ''' dialog is reported by throwing an exception with E_NOTIMPL. When the database is
     ''' unavailable, the method returns with Filename set to Nothing and throws nothing.
     ''' </summary>
-    Private Sub OnCreateInPlacePartUI(ByRef Filename As String, ByRef AppendToTitle As String, ByRef Template As String)
+    Private Sub OnCreateInPlacePartUI(ByRef Filename As String, ByRef AppendToTitle As String, ByRef Template As String) Handles FileUIEvents.OnCreateInPlacePartUI
 
         Filename = Nothing
         AppendToTitle = Nothing
@@ -986,6 +986,7 @@ Public Class Addin
             End If
 
         Catch ex As Exception
+            Err("DEBUGEDGE " & ex.ToString)
             System.Runtime.InteropServices.Marshal.ThrowExceptionForHR(HRESULT.E_NOTIMPL)
         End Try
 

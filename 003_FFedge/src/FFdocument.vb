@@ -569,7 +569,7 @@ Partial Friend Class FFDocument
         End Function
     End Class
 
-    Default Public Property SEProp(ByVal fid As FastFinderCommons.DLM.FieldIDs) As SEPropType
+    Default Public Property Item(ByVal fid As FastFinderCommons.DLM.FieldIDs) As SEPropType
         Get
             Dim setNameId As FastFinderCommons.DLM.SEPropertySetNameIds
             Dim cc As FastFinderCommons.Configuration.ColumnConfig = DB.Config.DokColumnByFieldID(fid)

@@ -30,7 +30,7 @@ Class RevisionComparer
             i = sX.RevBez.CompareTo(sY.RevBez)
         End If
         If i = 0 Then
-            i = System.IO.Path.GetFileNameWithoutExtension(sX.Filename).ToLower.CompareTo(sX.DokuBez.ToLower)
+            i = System.IO.Path.GetFileNameWithoutExtension(sX.Filename).ToLower.CompareTo(System.IO.Path.GetFileNameWithoutExtension(sY.Filename).ToLower)
             If i = 0 Then Return 0 Else Return 1
         Else
             Return i

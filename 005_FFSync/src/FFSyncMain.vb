@@ -13,7 +13,7 @@ Module FFSyncMain
     Dim theDLM As FastFinderCommons.DLM
     Dim config As FastFinderCommons.Configuration.ConfigClass
     Dim trans As FastFinderCommons.Configuration.TranslationClass
-    Dim errorList As List(Of FileError)
+    Dim errorList As New List(Of FileError)
     ''' <summary>
     ''' Per-file errors are gathered for the whole run and written out only when the run changed
     ''' nothing.
@@ -943,7 +943,7 @@ Module FFSyncMain
         Catch ex As Exception
             Return ex.Message
         End Try
-        Return Nothing
+        Return ""
     End Function
 
     Private Function isWatched(ByVal PathToCheck As String, ByVal configWatchFolder As String) As Boolean

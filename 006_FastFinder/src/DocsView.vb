@@ -344,7 +344,7 @@ Partial Public Class DocsView
         RaiseEvent NeedLocalData(Me, LocalData)
 
         If LocalData IsNot Nothing Then
-            Dim DataTable As DataTable = LocalData.Item(Doc)
+            Dim DataTable As DataTable = LocalData(Doc)
 
             SearchDataView = New DataView(DataTable)
             ' A separate view over the same table leaves the grid's own view, its filter and its

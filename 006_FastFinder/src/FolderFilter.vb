@@ -131,12 +131,12 @@ Partial Friend Class FolderFilter
                             If CBAll.Checked Then
                                 subdirNode.Tag = currentsubdirFilter
                             Else
-                                subdirNode.Tag = New FilterCombinator(currentsubdirFilter, New FilterStringField(FieldIDs.Ebene1, "", FilterStringField.CompareType.Equal), CombinatorType.[And])
+                                subdirNode.Tag = New FilterCombinator(currentsubdirFilter, New FilterStringField(FieldIDs.Ebene2, "", FilterStringField.CompareType.Equal), CombinatorType.[And])
                             End If
                             DirsInNodes(FolderOnly) = subdirNode
                         End If
 
-                        ' Walks Ebene1 to Ebene4 and stops at the first empty level. Each level
+                        ' Walks Ebene2 to Ebene5 and stops at the first empty level. Each level
                         ' adds an equality on its field to the inherited filter.
                         Dim allTogether As String = FolderOnly
                         For i As Ebene = Ebene.L1 To Ebene.L4
@@ -144,10 +144,10 @@ Partial Friend Class FolderFilter
                             If NextSubDir.Length = 0 Then Exit For
                             Dim fieldID As FieldIDs
                             Select Case i
-                                Case Ebene.L1 : fieldID = FieldIDs.Ebene1
-                                Case Ebene.L2 : fieldID = FieldIDs.Ebene2
-                                Case Ebene.L3 : fieldID = FieldIDs.Ebene3
-                                Case Ebene.L4 : fieldID = FieldIDs.Ebene4
+                                Case Ebene.L1 : fieldID = FieldIDs.Ebene2
+                                Case Ebene.L2 : fieldID = FieldIDs.Ebene3
+                                Case Ebene.L3 : fieldID = FieldIDs.Ebene4
+                                Case Ebene.L4 : fieldID = FieldIDs.Ebene5
                             End Select
                             Dim currentDirfilter As New FilterStringField(fieldID, NextSubDir, FilterStringField.CompareType.Equal)
                             currentsubdirFilter = New FilterCombinator(currentsubdirFilter, currentDirfilter, CombinatorType.[And])

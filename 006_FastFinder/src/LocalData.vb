@@ -92,7 +92,7 @@ Public Class LocalData
     ''' </summary>
     ''' <param name="which">Gibt den DokType der Tabelle an (PartDoc, AssembDoc, etc.)</param>
     ''' <returns>Tabelle oder NULL falls keine DLM-verbindung besteht.</returns>
-    Public ReadOnly Property DocTable(ByVal which As DocType) As DataTable
+    Default Public ReadOnly Property DocTable(ByVal which As DocType) As DataTable
         Get
             Return GetOrLoadDocTable(which)
         End Get
@@ -607,7 +607,7 @@ Public Class LocalData
                 'Do it
                 Dim filename As String = Row("filename").ToString
                 File.SetAttributes(filename, File.GetAttributes(filename) And Not FileAttributes.ReadOnly)
-                SolidEdge.Open(DLM, Row)
+                SolidEdge.Open(Row)
             Else
                 MsgBox("Hierfür haben Sie haben keine Berechtigung !", MsgBoxStyle.Information, "Freigabe aufheben")
                 Exit Sub

@@ -869,7 +869,7 @@ Public Class Project
         Dim result As DataRow() = Nothing
         Dim DG As FFViewer.DokGruppenTypes
         For Each DG In [Enum].GetValues(GetType(FFViewer.DokGruppenTypes))
-            result = _ADO_DB.Item(DG).Select(DLM.DFN(Field) & " = '" & Replace(FieldValue, "'", "''") & "'")
+            result = _ADO_DB(DG).Select(DLM.DFN(Field) & " = '" & Replace(FieldValue, "'", "''") & "'")
             If result IsNot Nothing AndAlso result.Length > 0 Then Return result(0)
         Next
         Return Nothing

@@ -127,7 +127,7 @@ Public Class SEProperties
         End If
     End Sub
 
-    Public Function read(SetName As String, IDIndex, DefaultValue) As Object
+    Public Function read(SetName As String, IDIndex As Object, DefaultValue As Object) As Object
         If SetName.Equals(SEPropertySetNames(0)) Then
             Return GetProp(SetName, IDIndex, DefaultValue, True)
         Else
@@ -135,7 +135,7 @@ Public Class SEProperties
         End If
     End Function
 
-    Public Sub write(SetName As String, IDIndex, value)
+    Public Sub write(SetName As String, IDIndex As Object, value As Object)
         If SetName.Equals(SEPropertySetNames(0)) Then
             SetProp(SetName, IDIndex, value, True)
         Else
@@ -143,11 +143,11 @@ Public Class SEProperties
         End If
     End Sub
 
-    Public Sub delete(SetName As String, IDIndex)
+    Public Sub delete(SetName As String, IDIndex As Object)
         DelProp(SetName, IDIndex)
     End Sub
 
-    Private Function GetProp(SetName As String, IDIndex, DefaultValue, ByName As Boolean) As Object
+    Private Function GetProp(SetName As String, IDIndex As Object, DefaultValue As Object, ByName As Boolean) As Object
         Dim sproperty As SolidEdgeFileProperties.Property
         Dim value
         Dim SE As Properties
@@ -173,7 +173,7 @@ Public Class SEProperties
         Return value
     End Function
 
-    Private Sub SetProp(SetName As String, IDIndex, Value, ByName As Boolean)
+    Private Sub SetProp(SetName As String, IDIndex As Object, Value As Object, ByName As Boolean)
         Dim sproperty As SolidEdgeFileProperties.Property
         Dim SE As Properties
         Try
@@ -203,7 +203,7 @@ Public Class SEProperties
         End Try
     End Sub
 
-    Private Sub DelProp(SetName As String, IDIndex)
+    Private Sub DelProp(SetName As String, IDIndex As Object)
         Try
             Dim sproperty As SolidEdgeFileProperties.Property
             Dim SE As Properties = CType(AllProperties(SetName), Properties)

@@ -171,7 +171,7 @@ Public Class SQL_Save
             Utils.ExceptionBox("SaveDocToDB for ", ex)
             Return False
         End Try
-        Return False
+        Return True
     End Function
 
 

@@ -107,13 +107,13 @@ Public Class SearchDate
 		End If
 	End Sub
 
-	Public Overrides Function CompileFilter() As FastFinderCommons.FilterTypes.Filter
+	Friend Overrides Function CompileFilter() As FastFinderCommons.FilterTypes.Filter
 		' "Unknown" adds no criterion at all.
 		If rbUnknown.Checked Then Return Nothing
 		Return Filter.Copy()
 	End Function
 
-	Public Overrides Sub Clear()
+	Friend Overrides Sub Clear()
 		rbUnknown.Checked = True
 	End Sub
 

@@ -94,11 +94,11 @@ Public Class SearchStatus
         CType(Filter, FilterNumberField).Value = CType(CType(sender, ComboBox).SelectedItem, Decimal)
     End Sub
 
-    Public Overrides Function CompileFilter() As FilterTypes.Filter
+    Friend Overrides Function CompileFilter() As FilterTypes.Filter
         Return Filter.Copy
     End Function
 
-    Public Overrides Sub Clear()
+    Friend Overrides Sub Clear()
         StatusValue.SelectedIndex = -1
     End Sub
 

@@ -1,5 +1,5 @@
 Imports System.Data
-Imports FastFinder.FastFinderCommons
+Imports FastFinderCommons
 Imports System.IO
 
 Module SolidEdge

@@ -276,6 +276,12 @@ Namespace SolidEdgeDraft
             _doc.Data.Links.Remove(_link)
             _doc.Dirty = True
         End Sub
+        ''' <summary>Links another model file in place of this one.</summary>
+        Public Sub ChangeSource(NewSourceFileName As String)
+            If Not IO.File.Exists(LinkLists.BaseName(NewSourceFileName)) Then Throw New IO.FileNotFoundException("File not found", NewSourceFileName)
+            _link.FileName = FileData.FullPath(NewSourceFileName)
+            _doc.Dirty = True
+        End Sub
     End Class
 
     Public Class Sheet
@@ -356,7 +362,7 @@ Namespace SolidEdgeAssembly
         Inherits ItemList(Of Occurrence)
         Private ReadOnly _doc As AssemblyDocument
         Friend Sub New(d As AssemblyDocument)
-            MyBase.New(LinkLists.Files(d, "Occurrence").SelectMany(Function(l) Enumerable.Repeat(New Occurrence(l.FileName), l.Count)))
+            MyBase.New(LinkLists.Files(d, "Occurrence").SelectMany(Function(l) Enumerable.Repeat(New Occurrence(l.FileName, d, l), l.Count)))
             _doc = d
         End Sub
         ''' <summary>Places a part or subassembly file into the assembly.</summary>
@@ -368,10 +374,23 @@ Namespace SolidEdgeAssembly
     End Class
 
     Public Class Occurrence
-        Friend Sub New(f As String)
-            OccurrenceFileName = f
+        Private ReadOnly _doc As AssemblyDocument
+        Private ReadOnly _link As LinkItem
+        Friend Sub New(f As String, Optional d As AssemblyDocument = Nothing, Optional l As LinkItem = Nothing)
+            OccurrenceFileName = f : _doc = d : _link = l
         End Sub
         Public ReadOnly Property OccurrenceFileName As String
+        ''' <summary>Places another file in place of this occurrence; with ReplaceAll in place of every occurrence of its file.</summary>
+        Public Sub Replace(NewOccurrenceFileName As String, ReplaceAll As Boolean)
+            If Not IO.File.Exists(LinkLists.BaseName(NewOccurrenceFileName)) Then Throw New IO.FileNotFoundException("File not found", NewOccurrenceFileName)
+            If ReplaceAll OrElse _link.Count = 1 Then
+                _link.FileName = FileData.FullPath(NewOccurrenceFileName)
+                _doc.Dirty = True
+            Else
+                _link.Count -= 1
+                LinkLists.AddLink(_doc, "Occurrence", NewOccurrenceFileName)
+            End If
+        End Sub
     End Class
 
     Public Class AssemblyFamilyMember

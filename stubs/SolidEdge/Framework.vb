@@ -384,7 +384,7 @@ Namespace SolidEdgeFramework
             End Get
         End Property
 
-        ''' <summary>Folder of the stand-in's templates (setting SolidEdgeStandIn:Templates, else under the user's application data).</summary>
+        ''' <summary>Folder of the stand-in's templates: environment variable SOLIDEDGE_STANDIN_TEMPLATES, else SolidEdgeStandIn\Template in the user's application data.</summary>
         Public ReadOnly Property TemplatePath As String
             Get
                 Dim p = Environment.GetEnvironmentVariable("SOLIDEDGE_STANDIN_TEMPLATES")

@@ -1,6 +1,6 @@
 ' Stand-in for the Solid Edge program (not the CAD system): the host window. It loads one add-in (assembly path and
-' ProgId), calls OnConnection and OnConnectToEnvironment for each environment, shows the command-bar buttons the add-in
-' adds for the active document's environment and sends their commands to the add-in (AddIn.AddInEvents.OnCommand).
+' ProgId), calls OnConnection, and OnConnectToEnvironment for each environment when it first becomes active (the
+' application environment at once), shows the command-bar buttons the add-in adds for the active document's environment and sends their commands to the add-in (AddIn.AddInEvents.OnCommand).
 ' Its menus create, open, save and close the stand-in's documents, so that the application events fire; closing the
 ' window fires BeforeQuit and calls OnDisconnection. It draws no geometry: documents are listed by name.
 ' Start: SolidEdgeHost.exe [AddInAssembly.dll ProgId] [document ...]
@@ -49,6 +49,7 @@ Public Class HostForm
     Public ReadOnly DocList As New ListBox With {.Dock = DockStyle.Fill, .IntegralHeight = False}
     Public ReadOnly Log As New TextBox With {.Dock = DockStyle.Bottom, .Multiline = True, .ReadOnly = True, .ScrollBars = ScrollBars.Vertical, .Height = 140}
     Private _refreshing As Boolean
+    Private ReadOnly _connected As New HashSet(Of String)
 
     Public Sub New()
         Text = "Solid Edge (stand-in)"
@@ -97,6 +98,7 @@ Public Class HostForm
 
     ''' <summary>Loads the add-in class of that ProgId (or full name) from the assembly and connects it.</summary>
     Public Sub LoadAddIn(assemblyPath As String, progId As String)
+        Dim obj As ISolidEdgeAddIn = Nothing
         Run("Load add-in " & progId, Sub()
                                          Dim asm = Assembly.LoadFrom(Path.GetFullPath(assemblyPath))
                                          Dim types As Type()
@@ -106,15 +108,24 @@ Public Class HostForm
                                              types = ex.Types.Where(Function(t) t IsNot Nothing).ToArray
                                          End Try
                                          Dim type = types.First(Function(t) String.Equals(If(t.GetCustomAttribute(Of ProgIdAttribute)()?.Value, t.FullName), progId, StringComparison.OrdinalIgnoreCase))
-                                         AddInObject = CType(Activator.CreateInstance(type), ISolidEdgeAddIn)
+                                         obj = CType(Activator.CreateInstance(type), ISolidEdgeAddIn)
                                          AddIn = New AddIn(progId)
                                      End Sub)
-        If AddInObject Is Nothing Then Return
-        Run("OnConnection", Sub() AddInObject.OnConnection(App, SeConnectMode.seConnectAtStartup, AddIn))
-        For Each env In Environments.Keys
-            Run("OnConnectToEnvironment " & env, Sub() AddInObject.OnConnectToEnvironment(env, App, True))
-        Next
+        If obj Is Nothing Then Return
+        Run("OnConnection", Sub() obj.OnConnection(App, SeConnectMode.seConnectAtStartup, AddIn))
+        AddInObject = obj
         RefreshView()
+    End Sub
+
+    ''' <summary>Connects the add-in to an environment the first time it becomes active, as Solid Edge does.</summary>
+    Private Sub EnsureEnvironment(env As String)
+        If AddInObject Is Nothing OrElse Not _connected.Add(env) Then Return
+        Try
+            AddInObject.OnConnectToEnvironment(env, App, True)
+        Catch ex As Exception
+            WriteLog("OnConnectToEnvironment " & env & " failed: " & ex.Message)
+            Trace.WriteLine("[SolidEdgeHost] OnConnectToEnvironment: " & ex.ToString)
+        End Try
     End Sub
 
     ''' <summary>Runs a host action; a failure is logged (and shown), as Solid Edge reports a failing call.</summary>
@@ -197,8 +208,9 @@ Public Class HostForm
                 If d Is active Then DocList.SelectedIndex = i
             Next
             Bar.Items.Clear()
-            If AddIn Is Nothing OrElse Not AddIn.Visible Then Return
             Dim env = ActiveEnvironment()
+            If env IsNot Nothing Then EnsureEnvironment(env)
+            If AddIn Is Nothing OrElse Not AddIn.Visible Then Return
             Dim group As String = Nothing
             For Each b In AddIn.Buttons.Where(Function(x) x.EnvironmentCatID = env AndAlso x.Visible)
                 If b.CommandBarName <> group Then

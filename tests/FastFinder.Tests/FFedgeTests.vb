@@ -1,0 +1,175 @@
+Imports System.IO
+Imports FastFinderCommons
+Imports FastFinderCommons.Configuration
+Imports Microsoft.Win32
+Imports SolidEdgeFramework
+Imports Xunit
+
+''' <summary>
+''' The add-in FFedge as the CAD program runs it: through ISolidEdgeAddIn, the commands of its
+''' AddIn object and the application events of the Solid Edge stand-in, on the SQL Server stand-in.
+''' Without a licence the add-in hides, so the commands are sent to the connected add-in directly.
+''' </summary>
+<Collection("SqlServer")>
+Public Class FFedgeTests
+
+    ''' <summary>The watched folder; the add-in loads the settings once per process.</summary>
+    Private Shared ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "ff-edge-tests")
+    Private Shared ReadOnly Template As String = Path.Combine(Root, "vorlage.par")
+    Private Const PartEnv As String = "{26618396-09D6-11D1-BA07-080036230602}"
+
+    Private ReadOnly App As New SolidEdgeFramework.Application
+    Private ReadOnly AddIn As New SolidEdgeFramework.AddIn("FFedge.Addin")
+    Private ReadOnly Edge As ISolidEdgeAddIn = New FFedge.Addin
+    Private ReadOnly Db As New DLM(SQLServerNameOfRegistry)
+
+    Public Sub New(f As SqlServerFixture)
+        Directory.CreateDirectory(Root)
+        If Db.SQLExecute("SELECT * FROM MASTER.DBO.SYSDATABASES WHERE NAME='DLM_SE'", 2, "master") Is Nothing Then Db.SQLExecute("CREATE DATABASE DLM_SE", 1, "master")
+        For Each t As DLM.TableSpec In DLM.Tables.Values
+            Try
+                Db.SQLExecute("CREATE TABLE " & t.Name & " (" & String.Join(", ", t.Fields.Where(Function(x) Not TypeOf x Is DLM.AdditionalField).Select(Function(x) "[" & x.Name & "] " & x.TypeSpec)) &
+                              If(t.MoreArgs Is Nothing, "", ", " & t.MoreArgs) & ")", 1)
+            Catch ex As SqlClient.SqlException When ex.Number = 2714
+            End Try
+        Next
+        Dim cfg As New ConfigClass
+        cfg.Load("")
+        cfg.AsString(ConfigItem.WatchFolder, "") = Root
+        cfg.AsInteger(ConfigItem.CurrentDBVersion, "") = 4
+        cfg.AsString(ConfigItem.NonWeldmentTemplate, "") = Template
+        cfg.Save(Db)
+        If Not File.Exists(Template) Then
+            Dim d As SolidEdgeDocument = App.Documents.Add("SolidEdge.PartDocument")
+            d.SaveAs(Template)
+            d.Close()
+        End If
+    End Sub
+
+    ''' <summary>Runs action while a timer closes every dialog it shows with OK, after answer; returns their titles.</summary>
+    Private Shared Function Answering(action As Action, Optional answer As Action(Of Form) = Nothing) As List(Of String)
+        Dim seen As New List(Of String)
+        Using t As New Timer With {.Interval = 100}
+            AddHandler t.Tick, Sub()
+                                   For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso x.DialogResult = DialogResult.None).ToList
+                                       seen.Add(f.Text)
+                                       If answer IsNot Nothing Then answer(f)
+                                       f.DialogResult = DialogResult.OK
+                                   Next
+                               End Sub
+            t.Start()
+            action()
+        End Using
+        Return seen
+    End Function
+
+    Private Function Scalar(sql As String, table As DLM.TableSpec, field As String, value As Object) As Object
+        Db.clearSQLParams()
+        Db.SQLParam(table, field, value)
+        Return Db.SQLExecute(sql, 2)
+    End Function
+
+    Private Function DocRow(file As String) As Object
+        Return Scalar("SELECT DokID FROM DLM_Dokumente WHERE PfadName = @PfadName", DLM.Tables(0), "PfadName", New MyFileClass(file, Root, False).FullName)
+    End Function
+
+    Private Function NewFile(progId As String, name As String) As SolidEdgeDocument
+        Dim d As SolidEdgeDocument = App.Documents.Add(progId)
+        d.SaveAs(Path.Combine(Root, Guid.NewGuid().ToString("N").Substring(0, 8) & name))
+        Return d
+    End Function
+
+    ''' <summary>RegisterFunction writes the add-in's class key with its environments, UnregisterFunction removes it.</summary>
+    <Fact>
+    Public Sub RegistrationWritesAndRemovesTheAddInKeys()
+        Dim key As String = "CLSID\{" & GetType(FFedge.Addin).GUID.ToString & "}"
+        FFedge.Addin.RegisterFunction(GetType(FFedge.Addin))
+        Using k As RegistryKey = Registry.ClassesRoot.OpenSubKey(key)
+            Assert.Equal(1, k.GetValue("AutoConnect"))
+            Assert.NotNull(k.OpenSubKey("Environment Categories\{08244193-B78D-11D2-9216-00C04F79BE98}"))
+        End Using
+        FFedge.Addin.UnregisterFunction(GetType(FFedge.Addin))
+        Assert.Null(Registry.ClassesRoot.OpenSubKey(key))
+    End Sub
+
+    ''' <summary>
+    ''' OnConnection loads database and settings; without a licence OnConnectToEnvironment says so,
+    ''' spoils the stored licence and hides the add-in without buttons; OnDisconnection saves the settings.
+    ''' </summary>
+    <Fact>
+    Public Sub ConnectionHidesTheAddInWithoutLicenceAndSavesTheSettings()
+        Edge.OnConnection(App, SeConnectMode.seConnectAtStartup, AddIn)
+        Assert.Equal((110 - 100) * 100 + 7, AddIn.GuiVersion)
+        Dim shown = Answering(Sub() Edge.OnConnectToEnvironment(PartEnv, App, True))
+        Assert.Equal({"Keine Lizenz"}, shown)
+        Assert.False(AddIn.Visible)
+        Assert.Empty(AddIn.Buttons)
+        Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
+        Dim cfg As New ConfigClass
+        cfg.Load("")
+        Assert.Equal(New String("-"c, 256), cfg.AsString(ConfigItem.LicenceString, ""))
+    End Sub
+
+    ''' <summary>
+    ''' Commands of the buttons: the metadata dialog writes what is typed into the document, the
+    ''' scale command writes the drawing's scales, and "in DB eintragen" writes the document's row.
+    ''' </summary>
+    <Fact>
+    Public Sub CommandsEditMetadataSetTheScaleAndWriteTheRow()
+        Edge.OnConnection(App, SeConnectMode.seConnectAtStartup, AddIn)
+        Try
+            Dim file As String = Path.Combine(Root, "zeichnung.dft")
+            IO.File.WriteAllText(file, "<SolidEdgeStandIn Type=""2""><View Scale=""0.5""/><View Scale=""2""/></SolidEdgeStandIn>")
+            Dim d As SolidEdgeDocument = App.Documents.Open(file)
+            Answering(Sub() AddIn.DoCommand(0), Sub(f) f.Controls.Find("DokuBez", True)(0).Text = "Welle") ' Metadaten
+            AddIn.DoCommand(5) ' Massstab
+            AddIn.DoCommand(19) ' inDB
+            Assert.Equal("Welle", d.Properties.Item("ProjectInformation").PropertyByID(2).Value)
+            Assert.Equal("1:2; 2:1", d.Properties.Item("Custom").Item("DLM_Massstab").Value)
+            Assert.NotNull(DocRow(file))
+        Finally
+            Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' Saving writes author and weight into the file, opening writes the open-documents row of this
+    ''' machine, closing a saved document writes its row, quitting clears the open rows.
+    ''' </summary>
+    <Fact>
+    Public Sub DocumentEventsWritePropertiesAndRows()
+        Edge.OnConnection(App, SeConnectMode.seConnectAtStartup, AddIn)
+        Try
+            Dim d As SolidEdgeDocument = NewFile("SolidEdge.PartDocument", "welle.par")
+            Dim file As String = d.FullName
+            Assert.Equal(Db.UserName, d.Properties.Item("SummaryInformation").PropertyByID(4).Value)
+            Assert.Equal(0.0, d.Properties.Item("Custom").Item("DLM_Gewicht").Value)
+            d.Close()
+            Assert.NotNull(DocRow(file))
+            App.Documents.Open(file)
+            Dim OpenRows As String = "SELECT COUNT(*) FROM DLM_OpenDoks WHERE Rechner = @Rechner"
+            Assert.Equal(1, Scalar(OpenRows, DLM.Tables(6), "Rechner", Environment.MachineName))
+            App.Quit()
+            Assert.Equal(0, Scalar(OpenRows, DLM.Tables(6), "Rechner", Environment.MachineName))
+        Finally
+            Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
+        End Try
+    End Sub
+
+    ''' <summary>A part created in place gets its name from CreateInPlacePartForm and its row when it opens.</summary>
+    <Fact>
+    Public Sub PartCreatedInPlaceIsNamedAndWritten()
+        Edge.OnConnection(App, SeConnectMode.seConnectAtStartup, AddIn)
+        Try
+            Dim asm As SolidEdgeDocument = NewFile("SolidEdge.AssemblyDocument", "baugruppe.asm")
+            Dim part As SolidEdgeDocument = Nothing
+            Dim shown = Answering(Sub() part = App.CreatePartInPlace())
+            Assert.Single(shown)
+            Assert.Equal(Path.ChangeExtension(asm.FullName, ".par"), part.FullName)
+            Assert.NotNull(DocRow(part.FullName))
+        Finally
+            Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
+        End Try
+    End Sub
+
+End Class
