@@ -16,7 +16,7 @@ Partial Public Module Configuration
     Public Class ConfigClass
         Public Const GlobalUser As String = ""
         ''' <summary>Prefix of the data table columns made from custom property names.</summary>
-        Public Const UserDefinedColumnPrefix As String = "UDP_"
+        Public Const UserDefinedColumnPrefix As String = "UserDef "
 
         ''' <summary>The configuration loaded first in this program.</summary>
         Friend Shared Current As ConfigClass
@@ -282,6 +282,7 @@ Partial Public Module Configuration
                 Case ConfigItem.TimeoutLong : Return 5
                 Case ConfigItem.CompletionTime : Return 3
                 Case ConfigItem.CheckUpdateDBInterval : Return 60
+                Case ConfigItem.P4SE_NR_OF_COPIES : Return 1
             End Select
             ' status names, as FFedge shows them
             Dim i As Integer = Array.IndexOf({ConfigItem.Status_0, ConfigItem.Status_1, ConfigItem.Status_2, ConfigItem.Status_3, ConfigItem.Status_4, ConfigItem.Status_5}, which)
@@ -289,13 +290,13 @@ Partial Public Module Configuration
             Return Nothing
         End Function
 
-        ''' <summary>One column per field of the documents table, named in the current language.</summary>
+        ''' <summary>One column per field of the documents table, named in the current language; ids (Guid) are not shown.</summary>
         Private Function DefaultColumns() As ColumnConfig()
             If _defaultColumns Is Nothing Then
                 Dim l As New List(Of ColumnConfig)
                 For Each f As DLM.FieldSpec In DLM.Tables(0).Fields
                     Dim c As ColumnConfig = NewColumn(f.FieldID, f)
-                    c.Visible = Not TypeOf f Is DLM.AdditionalField
+                    c.Visible = Not TypeOf f Is DLM.AdditionalField AndAlso f.SqlDBType <> SqlDbType.UniqueIdentifier
                     l.Add(c)
                 Next
                 _defaultColumns = l.ToArray

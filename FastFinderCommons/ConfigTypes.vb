@@ -145,13 +145,13 @@ Partial Public Module Configuration
         End Property
     End Class
 
-    ''' <summary>A named, saved search filter of a user; Global ones are offered to all users.</summary>
-    <Serializable> Public Class FilterFavorite
-        Public Name As String = ""
+    ''' <summary>A named, saved search filter of a user (a value: the lists hold copies); Global ones are offered to all users.</summary>
+    <Serializable> Public Structure FilterFavorite
+        Public Name As String
         Public [Global] As Boolean
-        Public Owner As String = ""
+        Public Owner As String
         Public Filter As FilterTypes.Filter
-    End Class
+    End Structure
 
     ''' <summary>Rights of a user of the group Anwender; MayDeleteStatus is indexed by document status 0..5.</summary>
     <Serializable> Public Class AnwenderPermissions

@@ -4,7 +4,8 @@ Partial Public Class DLM
     ''' Ids of the document fields. The numbers up to 89 are columns of Tables(0) (see Tables); the
     ''' program generations name one column differently, and such names share its number, so that
     ''' DFN gives every name of one column the same column name. Numbers from 100 on are fields that
-    ''' are no column of the database (settings columns, revision and export data); DFN gives their
+    ''' are no column of the database (settings columns, revision and export data; but FilesizeInBytes, the
+    ''' file size, is one); DFN gives their
     ''' member name. Ebene1..Ebene5 and kat1..volltext are consecutive: callers step with id + 1.
     ''' </summary>
     Public Enum FieldIDs
@@ -325,15 +326,7 @@ Partial Public Class DLM
         PDFIBROWSER2
         PDFIBROWSER3
         PDFIBROWSER4
-        RR_Name
-        RR_REV
-        RR_PSTA
-        RR_Description
-        RR_ReleasedBy
-        RR_ReleasedDateTime
-        RR_ApprovedBy
-        RR_ApprovedDateTime
-        sechmaErsteller
+        sechmaErsteller = 136
         sechmaID
         sechmaKategorie
         sechmaMappe
@@ -357,6 +350,16 @@ Partial Public Class DLM
         Prioritaet
         StandardMitarbeiter
         Zustaendigkeit
+        ' the revision list (RevisionItemControl) shows document rows: name, revision, status,
+        ' revision text, made (date, by) and released (date, by)
+        RR_Name = Dateiname
+        RR_REV = Revision
+        RR_PSTA = Status
+        RR_Description = RevisionText
+        RR_ReleasedBy = Autor
+        RR_ReleasedDateTime = CreationTime
+        RR_ApprovedBy = FreigabeVon
+        RR_ApprovedDateTime = FreigabeAm
     End Enum
 
     ''' <summary>Field ids of the synchronisation program; the numbers are those of FieldIDs.</summary>

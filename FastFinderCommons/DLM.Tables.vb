@@ -142,6 +142,7 @@ Partial Public Class DLM
             DocField(FieldIDs.SavedVersion, "ErstelltMit", SqlDbType.Int),
             DocField(FieldIDs.IntVersion, "GespeichertMit", SqlDbType.Int),
             DocField(FieldIDs.FOPStatus, "FOP", SqlDbType.Int),
+            DocField(FieldIDs.FilesizeInBytes, "Dateigroesse", SqlDbType.Int),
             New AdditionalField(4, "StatusNr", SqlDbType.Int),
             New AdditionalField(5, "DMSStatus", SqlDbType.Int),
             PropField(FieldIDs.DokBez, "DokBez", SqlDbType.NVarChar, PI, 2),

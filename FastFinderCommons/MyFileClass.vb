@@ -135,16 +135,16 @@ Partial Public Module Configuration
             End Get
         End Property
 
-        ''' <summary>Turns the name into its drive form and returns it.</summary>
+        ''' <summary>Turns the name into its drive form and returns its Path (the folder, CopyBom's target folder).</summary>
         Public Function NormalizeToLocal() As String
             _fullName = unc.toLocal(_fullName)
-            Return _fullName
+            Return Path
         End Function
 
-        ''' <summary>Turns the name into its UNC form and returns it.</summary>
+        ''' <summary>Turns the name into its UNC form and returns its Path.</summary>
         Public Function NormalizeToUNC() As String
             _fullName = unc.toUNC(_fullName)
-            Return _fullName
+            Return Path
         End Function
 
         Public Sub CreatePath()

@@ -986,7 +986,6 @@ Public Class Addin
             End If
 
         Catch ex As Exception
-            Err("DEBUGEDGE " & ex.ToString)
             System.Runtime.InteropServices.Marshal.ThrowExceptionForHR(HRESULT.E_NOTIMPL)
         End Try
 

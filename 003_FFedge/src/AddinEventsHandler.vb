@@ -52,8 +52,7 @@ Friend Class AddinEventsHandler
             Case Commands.AutoUpdate
                 CommandFlags = CmdChangeText
                 MenuItemText = trans.Late(980, "Verwendungen austauschen")
-                If doc IsNot Nothing AndAlso (doc.SEDocument.Type = SolidEdgeFramework.DocumentTypeConstants.igDraftDocument OrElse
-                                              GetKatTypeFromDocumentTypeConstants(doc.SEDocument.Type) = KatType.Assembly) Then CommandFlags = CmdEnabled Or CmdChangeText
+                If doc IsNot Nothing AndAlso (TypeOf doc.SEDocument Is SolidEdgeDraft.DraftDocument OrElse TypeOf doc.SEDocument Is SolidEdgeAssembly.AssemblyDocument) Then CommandFlags = CmdEnabled Or CmdChangeText
             Case Commands.Pruefung
                 CommandFlags = CmdChangeText
                 If doc IsNot Nothing AndAlso doc.SEDocument.Status = SolidEdgeFramework.DocumentStatus.igStatusInReview Then
@@ -214,6 +213,8 @@ Friend Class AddinEventsHandler
         Loop While form.DialogResult = DialogResult.Retry
         If form.ShowDialog() <> DialogResult.OK Then Exit Sub
         Dim newName As String = form.MyPathAndName
+        ' A copy under the document's own name is the document itself.
+        If New MyFileClass(newName, Config.AsString(ConfigItem.DirectoryOfOriginals), False).FullName = doc.FileName.FullName Then Exit Sub
         noSaveAction = True
         Try
             doc.SEDocument.SaveCopyAs(newName)

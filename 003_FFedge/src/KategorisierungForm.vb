@@ -119,7 +119,7 @@ Friend Class KategorisierungForm
         If Teile Is Nothing Then Teile = New Integer() {}
 
         Dim sVarion As String = "-1"
-        Dim Prefix As String = "Hauptmerkmal "
+        Dim Prefix As String = "Kategorie_"
         Dim Where As String = ""
         Dim e As String = DLM.KategorieLetter(DLM.Kategorie.a)
         Dim Start As Integer = Asc(e)

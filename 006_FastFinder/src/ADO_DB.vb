@@ -298,9 +298,9 @@ Public Class ADO_DB
         End Select
 
         ' Relations 3 to 5 run the other way: the related table's DFN(10) is parent and the
-        ' document table's DFN(10) is child. Parts get none of them.
+        ' document table's DFN(10) is child.
         Select Case DokGruppe
-            Case FFViewer.DokGruppenTypes.Assemblies, _
+            Case FFViewer.DokGruppenTypes.Assemblies, FFViewer.DokGruppenTypes.Parts, _
                 FFViewer.DokGruppenTypes.Drafts, _
                 FFViewer.DokGruppenTypes.Special1, _
                 FFViewer.DokGruppenTypes.Special2, _

@@ -99,6 +99,11 @@ Namespace Global
             Main.Config.Save(Main.GlobalDLM)
         End Sub
 
+        ''' <summary>A closed window takes no further events of the data layer (its watch timer runs on).</summary>
+        Private Sub FFViewer_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
+            ADO = Nothing
+        End Sub
+
 #Region "Panes"
         Private Sub CreatePanes()
             MainViewForm = New MainViewForm With {.Text = Main.trans.late(8, "Dokumente"), .CloseButtonVisible = False}
@@ -110,7 +115,7 @@ Namespace Global
             FolderFilter = FolderForm.FolderFilter1
             KategorienForm = New KategorienFilterForm With {.Text = Main.trans.late(5, "Kategorien"), .HideOnClose = True}
             KategorieFilter = KategorienForm.KategorieFilter
-            Usage = New Usage With {.Text = Main.trans.late(53, "Verwendung"), .HideOnClose = True}
+            Usage = New Usage With {.Text = Main.trans.late(58, "Stückliste / Verwendung"), .HideOnClose = True}
             DetailsForm = Pane(Main.trans.late(9, "Details"), DetailsTree)
             FileInfos = New DetailsBodyFileInfos With {.Text = Main.trans.late(51, "Dateiinformationen"), .HideOnClose = True}
             Kategories = New DetailsBodyKategories With {.Text = Main.trans.late(5, "Kategorien"), .HideOnClose = True}
@@ -120,16 +125,18 @@ Namespace Global
             Revisions = RevisionsForm.RevisionsView1
 
             MainViewForm.Show(DockPanel, DockState.Document)
-            SearchForm.Show(DockPanel, DockState.DockLeft)
-            FolderForm.Show(DockPanel, DockState.DockLeft)
             KategorienForm.Show(DockPanel, DockState.DockLeft)
-            SearchForm.Activate()
+            FolderForm.Show(KategorienForm.Pane, Nothing)
+            SearchForm.Show(KategorienForm.Pane, Nothing)
             DetailsForm.Show(DockPanel, DockState.DockRight)
-            FileInfos.Show(DetailsForm.Pane, DockAlignment.Bottom, 0.75)
-            For Each p As DockContent In {Kategories, UsingForm, RevisionsForm, Usage}
-                p.Show(FileInfos.Pane, Nothing)
+            Usage.Show(DetailsForm.Pane, DockAlignment.Bottom, 0.75)
+            For Each p As DockContent In {RevisionsForm, UsingForm, Kategories, FileInfos}
+                p.Show(Usage.Pane, Nothing)
             Next
-            FileInfos.Activate()
+            MainViewForm.Activate()
+            ' Mono selects the first node of a tree when it makes the tree's window, which sets that
+            ' node's filter; the list starts unfiltered.
+            MainView.filterStop(Me)
         End Sub
 
         ''' <summary>A pane holding Content.</summary>
@@ -447,19 +454,21 @@ Namespace Global
             MultiFieldsForm.Show(DockPanel, DockState.DockLeft)
         End Sub
 
-        ''' <summary>Chooses the custom properties offered for searching (search panel, "Benutzerdefiniert").</summary>
+        ''' <summary>
+        ''' Chooses the custom properties that are search criteria of the search panel (its saved
+        ''' selection); their columns are then loaded with the documents.
+        ''' </summary>
         Private Sub ChooseUserFields()
-            Dim Names As New List(Of String)
-            For i As Integer = ConfigItem.UserFld01 To ConfigItem.UserFld10
-                If Main.Config.AsString(CType(i, ConfigItem)).Length > 0 Then Names.Add(Main.Config.AsString(CType(i, ConfigItem)))
-            Next
+            Dim Criteria As List(Of Filter) = CType(Main.Config.AsObject(ConfigItem.SearchFilter), List(Of Filter))
+            Dim Names As List(Of String) = Criteria.OfType(Of FilterUserDefinedStringField).Select(Function(f) f.PropertyName).ToList
             Dim Chosen As List(Of String) = New UserFields(Main.Config, Main.GlobalDLM).execute(Names)
             If Chosen Is Nothing Then Return
-            For i As Integer = 0 To 9
-                Main.Config.AsString(CType(ConfigItem.UserFld01 + i, ConfigItem)) = If(i < Chosen.Count, Chosen(i), "")
+            Criteria = Criteria.Where(Function(f) Not TypeOf f Is FilterUserDefinedStringField OrElse Chosen.Contains(CType(f, FilterUserDefinedStringField).PropertyName)).ToList
+            For Each n As String In Chosen.Except(Names)
+                Criteria.Add(New FilterUserDefinedStringField(n, "", FilterStringField.CompareType.BeginsWith))
             Next
-            Main.Config.AsBoolean(ConfigItem.UseCustomSearchColumns) = Chosen.Count > 0
-            Main.Config.AsBoolean(ConfigItem.SearchUserFields) = Chosen.Count > 0
+            If Chosen.Count > 0 Then Main.Config.AsBoolean(ConfigItem.UseCustomSearchColumns) = True
+            Main.Config.AsObject(ConfigItem.SearchFilter) = Criteria
         End Sub
 
         Private Sub SetupColumns()

@@ -16,7 +16,6 @@ Public Class FFedgeTests
     ''' <summary>The watched folder; the add-in loads the settings once per process.</summary>
     Private Shared ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "ff-edge-tests")
     Private Shared ReadOnly Template As String = Path.Combine(Root, "vorlage.par")
-    Private Const PartEnv As String = "{26618396-09D6-11D1-BA07-080036230602}"
 
     Private ReadOnly App As New SolidEdgeFramework.Application
     Private ReadOnly AddIn As New SolidEdgeFramework.AddIn("FFedge.Addin")
@@ -48,12 +47,14 @@ Public Class FFedgeTests
 
     ''' <summary>Runs action while a timer closes every dialog it shows with OK, after answer; returns their titles.</summary>
     Private Shared Function Answering(action As Action, Optional answer As Action(Of Form) = Nothing) As List(Of String)
-        Dim seen As New List(Of String)
+        Dim seen As New List(Of String), done As New HashSet(Of Form)
         Using t As New Timer With {.Interval = 100}
             AddHandler t.Tick, Sub()
-                                   For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso x.DialogResult = DialogResult.None).ToList
+                                   For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible).ToList
+                                       If Not done.Add(f) Then Continue For
                                        seen.Add(f.Text)
                                        If answer IsNot Nothing Then answer(f)
+                                       f.DialogResult = DialogResult.None
                                        f.DialogResult = DialogResult.OK
                                    Next
                                End Sub
@@ -62,6 +63,12 @@ Public Class FFedgeTests
         End Using
         Return seen
     End Function
+
+    ''' <summary>Starts the add-in as the host does: OnConnection, then the application environment, whose licence check hides it.</summary>
+    Private Sub Connect()
+        Edge.OnConnection(App, SeConnectMode.seConnectAtStartup, AddIn)
+        Answering(Sub() Edge.OnConnectToEnvironment("{26618394-09D6-11d1-BA07-080036230602}", App, True))
+    End Sub
 
     Private Function Scalar(sql As String, table As DLM.TableSpec, field As String, value As Object) As Object
         Db.clearSQLParams()
@@ -99,12 +106,14 @@ Public Class FFedgeTests
     <Fact>
     Public Sub ConnectionHidesTheAddInWithoutLicenceAndSavesTheSettings()
         Edge.OnConnection(App, SeConnectMode.seConnectAtStartup, AddIn)
+        Dim shown = Answering(Sub()
+                                  Edge.OnConnectToEnvironment("{26618396-09D6-11D1-BA07-080036230602}", App, True)
+                                  Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
+                              End Sub)
         Assert.Equal((110 - 100) * 100 + 7, AddIn.GuiVersion)
-        Dim shown = Answering(Sub() Edge.OnConnectToEnvironment(PartEnv, App, True))
         Assert.Equal({"Keine Lizenz"}, shown)
         Assert.False(AddIn.Visible)
         Assert.Empty(AddIn.Buttons)
-        Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
         Dim cfg As New ConfigClass
         cfg.Load("")
         Assert.Equal(New String("-"c, 256), cfg.AsString(ConfigItem.LicenceString, ""))
@@ -116,60 +125,63 @@ Public Class FFedgeTests
     ''' </summary>
     <Fact>
     Public Sub CommandsEditMetadataSetTheScaleAndWriteTheRow()
-        Edge.OnConnection(App, SeConnectMode.seConnectAtStartup, AddIn)
-        Try
-            Dim file As String = Path.Combine(Root, "zeichnung.dft")
-            IO.File.WriteAllText(file, "<SolidEdgeStandIn Type=""2""><View Scale=""0.5""/><View Scale=""2""/></SolidEdgeStandIn>")
-            Dim d As SolidEdgeDocument = App.Documents.Open(file)
-            Answering(Sub() AddIn.DoCommand(0), Sub(f) f.Controls.Find("DokuBez", True)(0).Text = "Welle") ' Metadaten
-            AddIn.DoCommand(5) ' Massstab
-            AddIn.DoCommand(19) ' inDB
-            Assert.Equal("Welle", d.Properties.Item("ProjectInformation").PropertyByID(2).Value)
-            Assert.Equal("1:2; 2:1", d.Properties.Item("Custom").Item("DLM_Massstab").Value)
-            Assert.NotNull(DocRow(file))
-        Finally
-            Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
-        End Try
+        Connect()
+        Dim file As String = Path.Combine(Root, "zeichnung.dft")
+        IO.File.WriteAllText(file, "<SolidEdgeStandIn Type=""2""><View Scale=""0.5""/><View Scale=""2""/></SolidEdgeStandIn>")
+        Dim d As SolidEdgeDocument = Nothing
+        Dim shown = Answering(Sub()
+                                  d = App.Documents.Open(file)
+                                  AddIn.DoCommand(0) ' Metadaten
+                                  AddIn.DoCommand(5) ' Massstab
+                                  AddIn.DoCommand(19) ' inDB
+                                  Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
+                              End Sub, Sub(f) f.Controls.Find("DokuBez", True)(0).Text = "Welle")
+        Assert.Equal({"Metadaten bearbeiten"}, shown)
+        Assert.Equal("Welle", d.Properties.Item("ProjectInformation").PropertyByID(2).Value)
+        Assert.Equal("1:2; 2:1", d.Properties.Item("Custom").Item("DLM_Massstab").Value)
+        Assert.NotNull(DocRow(file))
     End Sub
 
     ''' <summary>
-    ''' Saving writes author and weight into the file, opening writes the open-documents row of this
-    ''' machine, closing a saved document writes its row, quitting clears the open rows.
+    ''' Saving writes author and weight into the file, closing a saved document writes its row,
+    ''' opening writes the open-documents row of this machine, quitting clears it.
     ''' </summary>
     <Fact>
     Public Sub DocumentEventsWritePropertiesAndRows()
-        Edge.OnConnection(App, SeConnectMode.seConnectAtStartup, AddIn)
-        Try
-            Dim d As SolidEdgeDocument = NewFile("SolidEdge.PartDocument", "welle.par")
-            Dim file As String = d.FullName
-            Assert.Equal(Db.UserName, d.Properties.Item("SummaryInformation").PropertyByID(4).Value)
-            Assert.Equal(0.0, d.Properties.Item("Custom").Item("DLM_Gewicht").Value)
-            d.Close()
-            Assert.NotNull(DocRow(file))
-            App.Documents.Open(file)
-            Dim OpenRows As String = "SELECT COUNT(*) FROM DLM_OpenDoks WHERE Rechner = @Rechner"
-            Assert.Equal(1, Scalar(OpenRows, DLM.Tables(6), "Rechner", Environment.MachineName))
-            App.Quit()
-            Assert.Equal(0, Scalar(OpenRows, DLM.Tables(6), "Rechner", Environment.MachineName))
-        Finally
-            Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
-        End Try
+        Connect()
+        Dim d As SolidEdgeDocument = Nothing
+        Dim OpenRow As String = "SELECT COUNT(*) FROM DLM_OpenDoks WHERE filename = @filename"
+        Dim rows As New List(Of Object)
+        Dim shown = Answering(Sub()
+                                  d = NewFile("SolidEdge.PartDocument", "welle.par")
+                                  d.Close()
+                                  rows.Add(DocRow(d.FullName))
+                                  App.Documents.Open(d.FullName)
+                                  rows.Add(Scalar(OpenRow, DLM.Tables(6), "filename", New MyFileClass(d.FullName, Root, False).RealName))
+                                  App.Quit()
+                                  rows.Add(Scalar(OpenRow, DLM.Tables(6), "filename", New MyFileClass(d.FullName, Root, False).RealName))
+                                  Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
+                              End Sub)
+        Assert.Empty(shown)
+        Assert.Equal(Db.UserName, d.Properties.Item("SummaryInformation").PropertyByID(4).Value)
+        Assert.Equal(0.0, d.Properties.Item("Custom").Item("DLM_Gewicht").Value)
+        Assert.NotNull(rows(0))
+        Assert.Equal({1, 0}, {rows(1), rows(2)})
     End Sub
 
     ''' <summary>A part created in place gets its name from CreateInPlacePartForm and its row when it opens.</summary>
     <Fact>
     Public Sub PartCreatedInPlaceIsNamedAndWritten()
-        Edge.OnConnection(App, SeConnectMode.seConnectAtStartup, AddIn)
-        Try
-            Dim asm As SolidEdgeDocument = NewFile("SolidEdge.AssemblyDocument", "baugruppe.asm")
-            Dim part As SolidEdgeDocument = Nothing
-            Dim shown = Answering(Sub() part = App.CreatePartInPlace())
-            Assert.Single(shown)
-            Assert.Equal(Path.ChangeExtension(asm.FullName, ".par"), part.FullName)
-            Assert.NotNull(DocRow(part.FullName))
-        Finally
-            Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
-        End Try
+        Connect()
+        Dim asm As SolidEdgeDocument = Nothing, part As SolidEdgeDocument = Nothing
+        Dim shown = Answering(Sub()
+                                  asm = NewFile("SolidEdge.AssemblyDocument", "baugruppe.asm")
+                                  part = App.CreatePartInPlace()
+                                  Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
+                              End Sub)
+        Assert.Equal({"Fastfinder : Vor Ort erstellen"}, shown)
+        Assert.Equal(Path.ChangeExtension(asm.FullName, ".par"), part.FullName)
+        Assert.NotNull(DocRow(part.FullName))
     End Sub
 
 End Class

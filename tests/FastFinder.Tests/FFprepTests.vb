@@ -27,8 +27,10 @@ Public Class FFprepTests
             Language = CStr(k.GetValue("Sprache", ""))
             k.SetValue("Sprache", "de")
         End Using
-        ' The installation's folder of language files, which the settings window lists.
+        ' The installation's folder of language files, which the settings window lists, and the
+        ' desktop folder, where Mono's file dialogs may start.
         Directory.CreateDirectory(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), "BraleVo", "FastFinder"))
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
@@ -48,8 +50,11 @@ Public Class FFprepTests
     ''' </summary>
     Public Shared Function CreateDatabase(server As String) As Boolean
         Dim d As New DLM(server)
-        If d.SQLExecute("SELECT * FROM MASTER.DBO.SYSDATABASES WHERE NAME='DLM_SE'", 2, "master") IsNot Nothing Then d.SQLExecute("DROP DATABASE DLM_SE", 1, "master")
         SqlClient.SqlConnection.ClearAllPools()
+        If d.SQLExecute("SELECT * FROM MASTER.DBO.SYSDATABASES WHERE NAME='DLM_SE'", 2, "master") IsNot Nothing Then
+            d.SQLExecute("ALTER DATABASE DLM_SE set single_user with rollback immediate", 1, "master")
+            d.SQLExecute("DROP DATABASE DLM_SE", 1, "master")
+        End If
         Dim wizard As New FFprep.CreateDatabaseForm, created As Boolean
         Answering(Sub() created = CBool([Call](wizard, "Execute", server)),
                   Sub(w)
@@ -62,17 +67,22 @@ Public Class FFprepTests
 
     ''' <summary>
     ''' Runs action while a timer answers the modal windows it opens, in turn, with answers (a
-    ''' window left over is cancelled); returns "title: message" of each window.
+    ''' window left over is closed with Cancel); returns "title: message" of each window.
     ''' </summary>
     Public Shared Function Answering(action As Action, ParamArray answers() As Action(Of Form)) As List(Of String)
-        Dim seen As New List(Of String), handled As New HashSet(Of Form)
+        Dim seen As New List(Of String), handled As New Dictionary(Of Form, Date)
         Using t As New Timer With {.Interval = 50}
             AddHandler t.Tick, Sub()
-                                   For Each w As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible AndAlso Not handled.Contains(x)).ToList
-                                       handled.Add(w)
+                                   For Each w As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible).ToList
+                                       If handled.ContainsKey(w) Then
+                                           ' a window its answer left open a minute: closed, so that no test hangs
+                                           If Now > handled(w).AddSeconds(60) Then handled(w) = Now : w.DialogResult = DialogResult.Cancel : w.Close()
+                                           Continue For
+                                       End If
+                                       handled(w) = Now
                                        Dim msg As FieldInfo = w.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                                        seen.Add(w.Text & ": " & If(msg IsNot Nothing, CStr(msg.GetValue(w)), String.Join(" ", w.Controls.OfType(Of Label).Select(Function(l) l.Text))))
-                                       Dim answer As Action(Of Form) = If(seen.Count <= answers.Length, answers(seen.Count - 1), Press("Cancel"))
+                                       Dim answer As Action(Of Form) = If(seen.Count <= answers.Length, answers(seen.Count - 1), Sub(x) x.DialogResult = DialogResult.Cancel)
                                        w.BeginInvoke(Sub() answer(w))
                                    Next
                                End Sub
@@ -85,7 +95,12 @@ Public Class FFprepTests
     ''' <summary>An answer: types input into the window's first text or combo box (if given), then clicks the button captioned caption.</summary>
     Public Shared Function Press(caption As String, Optional input As String = Nothing) As Action(Of Form)
         Return Sub(w)
-                   If input IsNot Nothing Then Controls(w).First(Function(c) TypeOf c Is TextBox OrElse TypeOf c Is ComboBox).Text = input
+                   If input IsNot Nothing Then
+                       Dim boxes = Controls(w).Where(Function(c) c.Visible AndAlso (TypeOf c Is TextBox OrElse TypeOf c Is ComboBox)).ToList
+                       ' an editable box: a text box or a combo box one can type into, else the first list
+                       Dim box As Control = If(boxes.FirstOrDefault(Function(c) TypeOf c Is TextBox OrElse CType(c, ComboBox).DropDownStyle = ComboBoxStyle.DropDown), boxes.First)
+                       box.Text = input
+                   End If
                    CType(Controls(w).First(Function(c) TypeOf c Is Button AndAlso c.Text.Replace("&", "") = caption), Button).PerformClick()
                End Sub
     End Function
@@ -125,6 +140,8 @@ Public Class FFprepTests
     ''' <summary>The main window as Sub Main shows it: the default instance (My.Forms.FFPrepMain), loaded.</summary>
     Private Shared Function StartMain(ParamArray answers() As Action(Of Form)) As FFprep.FFPrepMain
         Dim forms As Object = Member(GetType(FFprep.FFPrepMain).Assembly.GetType("FFprep.My.MyProject"), "Forms")
+        ' a new one: another window may have made the default instance already (AddUserForm reads its texts)
+        forms.GetType.GetProperty("FFPrepMain").SetValue(forms, Nothing)
         Dim main As FFprep.FFPrepMain = CType(Member(forms, "FFPrepMain"), FFprep.FFPrepMain)
         Answering(Sub() main.Show(), answers)
         Return main
@@ -150,6 +167,297 @@ Public Class FFprepTests
         Assert.Equal(1, CInt(d.SQLExecute("SELECT count(*) FROM " & DLM.Tables(13).Name, 2)))
         Dim ex = Assert.Throws(Of SqlClient.SqlException)(Sub() d.SQLExecute("CREATE ROLE DLM_SldEdgePruefer", 1))
         Assert.Equal(15023, ex.Number)
+    End Sub
+
+    ''' <summary>
+    ''' Job 1: the start opens the log file, shows the server of the setting, asks for a language
+    ''' among the language files beside the program (none chosen yet) and enables the buttons by
+    ''' their rules: sysadmin with a database may remove, configure and do the special tasks; the
+    ''' tasks on documents wait for a watched folder.
+    ''' </summary>
+    <Fact>
+    Public Sub StartAsksLanguageAndEnablesButtonsByTheirRules()
+        CreateDatabase(Fx.ServerName)
+        Dim texts As String = Path.Combine(Path.GetDirectoryName(GetType(FFprep.FFPrepMain).Assembly.Location), "XX.txt")
+        File.WriteAllText(texts, "205=Database")
+        Using k As RegistryKey = Registry.CurrentUser.CreateSubKey("Software\BraleVo\FastFinder")
+            k.SetValue("Sprache", "")
+        End Using
+        Try
+            Dim main = StartMain(Press("OK", "xx"))
+            Assert.True(File.Exists(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "BraleVo", "FastFinder", "FFPrepLog.txt")))
+            Assert.Equal(Fx.ServerName, Member(main, "TextBoxServer").Text)
+            Assert.Equal("Database", Member(main, "gbDatenbank").Text)
+            Assert.Equal("Entfernen", Member(main, "btnCreateDelete").Text)
+            Assert.True(Member(main, "btnConfigure").Enabled AndAlso Member(main, "gbExtras").Enabled)
+            Assert.False(Member(main, "gbTasks").Enabled)
+            main.Close()
+        Finally
+            File.Delete(texts)
+        End Try
+    End Sub
+
+    ''' <summary>Job 2: "Wechseln" asks for the server name; the window then works with that server.</summary>
+    <Fact>
+    Public Sub ChangeServerAsksForTheNameAndUsesIt()
+        CreateDatabase(Fx.ServerName)
+        Dim other As String = Fx.ServerName.Replace("localhost", "127.0.0.1")
+        Dim main = StartMain()
+        Dim shown = Answering(Sub() Member(main, "btnDBWechseln").PerformClick(), Press("OK", other))
+        Assert.Equal({"Wechseln: Servername:"}, shown)
+        Assert.Equal(other, CType(Member(main, "theDLM"), DLM).ServerName)
+        Assert.Equal("Entfernen", Member(main, "btnCreateDelete").Text)
+        main.Close()
+    End Sub
+
+    ''' <summary>Job 11: closing writes the server shown back to the setting the next start reads.</summary>
+    <Fact>
+    Public Sub CloseWritesTheServerBackToTheSetting()
+        Dim main = StartMain()
+        Member(main, "TextBoxServer").Text = Fx.ServerName.Replace("localhost", "127.0.0.1")
+        Member(main, "btnSchliessen").PerformClick()
+        Assert.True(main.IsDisposed)
+        Assert.Equal(Fx.ServerName.Replace("localhost", "127.0.0.1"), SQLServerNameOfRegistry)
+    End Sub
+
+    ''' <summary>Job 4: "Entfernen" asks, drops the database and ends the program.</summary>
+    <Fact>
+    Public Sub RemoveDatabaseAsksDropsItAndEnds()
+        CreateDatabase(Fx.ServerName)
+        Dim main = StartMain()
+        Dim shown = Answering(Sub() Member(main, "btnCreateDelete").PerformClick(), Press("Yes"), Press("OK"))
+        SqlClient.SqlConnection.ClearAllPools()
+        Assert.StartsWith("Wirklich entfernen?", shown(0))
+        Assert.StartsWith("Ende: Das Programm wird beendet", shown(1))
+        Assert.True(main.IsDisposed)
+        Assert.Null(Db.SQLExecute("SELECT * FROM MASTER.DBO.SYSDATABASES WHERE NAME='DLM_SE'", 2, "master"))
+    End Sub
+
+    ''' <summary>Saves the database version FFprep's create button writes and the settings a test needs.</summary>
+    Private Sub Configure(ParamArray settings() As KeyValuePair(Of ConfigItem, Object))
+        Dim cfg As New ConfigClass
+        cfg.Load("")
+        cfg.AsInteger(ConfigItem.dbVersion, "") = 4
+        For Each kv In settings
+            cfg.AsObject(kv.Key, "") = kv.Value
+        Next
+        cfg.Save(Db)
+    End Sub
+
+    Private Shared Function Setting(which As ConfigItem, value As Object) As KeyValuePair(Of ConfigItem, Object)
+        Return New KeyValuePair(Of ConfigItem, Object)(which, value)
+    End Function
+
+    ''' <summary>
+    ''' Job 5: the settings window binds its controls to the settings and writes changes back;
+    ''' then the licence check asks for a licence file and, with none, refuses the window.
+    ''' </summary>
+    <Fact>
+    Public Sub ConfigureBindsTheSettingsThenRefusesWithoutLicence()
+        CreateDatabase(Fx.ServerName)
+        Configure(Setting(ConfigItem.WatchFolder, "/a;/b"), Setting(ConfigItem.Keywords, New String() {"Welle", "Nabe"}), Setting(ConfigItem.Manager, "M"))
+        Dim f As New FFprep.ConfigForm
+        Dim shown = Answering(Sub() f.Execute(Db), Press("Cancel"), Press("OK"))
+        Assert.StartsWith("Bitte die Lizenzdatei auswählen", shown(0))
+        Assert.Equal("Lizenzprüfung: Keine Lizenz", shown(1))
+        Assert.False(f.Visible)
+        Assert.Equal({"/a", "/b"}, Member(f, "gbWatchFolder").Items)
+        Assert.Equal({"Welle", "Nabe"}, Member(f, "gbSchluesselwoerterList").Items)
+        Assert.Equal("M", Member(f, "TextBoxManager").Text)
+        Member(f, "TextBoxManager").Text = "N"
+        Member(f, "gbWatchFolder").Items = New String() {" /c ", "", "/d"}
+        [Call](f, "StringList_Changed", Member(f, "gbWatchFolder"))
+        Dim temp As ConfigClass = CType(Member(f, "TempConfig"), ConfigClass)
+        Assert.Equal("N", temp.AsString(ConfigItem.Manager, ""))
+        Assert.Equal("/c;/d", temp.AsString(ConfigItem.WatchFolder, ""))
+    End Sub
+
+    ''' <summary>
+    ''' Job 5, users (behind the licence check): adding a user creates his login (AddUserForm),
+    ''' giving him a group creates his database user in that role, removing him drops both.
+    ''' </summary>
+    <Fact>
+    Public Sub UserGetsLoginAndDatabaseUserAndIsRemoved()
+        CreateDatabase(Fx.ServerName)
+        Configure()
+        Dim f As New FFprep.ConfigForm
+        Answering(Sub() f.Execute(Db), Press("Cancel"), Press("OK"))
+        Dim add As New FFprep.AddUserForm With {.UserName = "anna"}
+        Answering(Sub() add.Execute(Db, Nothing), Press("OK"))
+        Assert.Empty(Answering(Sub() [Call](f, "UpdateDBUser", "anna", UserGroup.Prüfer)))
+        Using c As New SqlClient.SqlConnection("Data Source=" & Fx.ServerName & ";Initial Catalog=DLM_SE;User ID=anna;Password=anna")
+            c.Open()
+        End Using
+        Const member As String = "SELECT count(*) FROM sysmembers m JOIN sysusers u ON u.uid = m.memberuid JOIN sysusers r ON r.uid = m.groupuid WHERE u.name = 'anna' AND r.name = 'DLM_SldEdgePruefer'"
+        Assert.Equal(1, CInt(Db.SQLExecute(member, 2)))
+        SqlClient.SqlConnection.ClearAllPools()
+        Assert.Empty(Answering(Sub() [Call](f, "RemoveDBUser", "anna")))
+        Assert.Equal(0, CInt(Db.SQLExecute("SELECT count(*) FROM sysusers WHERE name = 'anna'", 2)))
+        Assert.Equal(0, CInt(Db.SQLExecute("SELECT count(*) FROM master.dbo.syslogins WHERE name = 'anna'", 2, "master")))
+    End Sub
+
+    ''' <summary>Writes a CAD file through the Solid Edge stand-in, with an occurrence or a custom property if given.</summary>
+    Private Shared Sub CadFile(app As SolidEdgeFramework.Application, progId As String, file As String, Optional occurrence As String = Nothing, Optional custom As String = Nothing)
+        Directory.CreateDirectory(Path.GetDirectoryName(file))
+        Dim d As Object = app.Documents.Add(progId)
+        If occurrence IsNot Nothing Then d.Occurrences.AddByFilename(occurrence)
+        d.SaveAs(file)
+        d.Close()
+        If custom IsNot Nothing Then
+            Dim ps As New SolidEdgeFileProperties.PropertySets
+            ps.Open(file, False)
+            CType(ps.Item("Custom"), SolidEdgeFileProperties.Properties).Add(custom, "rot")
+            ps.Save()
+            ps.Close()
+        End If
+    End Sub
+
+    Private Function Rows(sql As String) As List(Of String)
+        Dim l As New List(Of String)
+        Using r As SqlClient.SqlDataReader = CType(Db.SQLExecute(sql, 3), SqlClient.SqlDataReader)
+            While r.Read
+                l.Add(CStr(r(0)))
+            End While
+        End Using
+        Return l
+    End Function
+
+    ''' <summary>
+    ''' Job 6: a folder with its subfolders under the watched folder and a file from outside, copied
+    ''' in: each CAD file's row, its user properties and its links come through the stand-ins; a
+    ''' file of a type the settings allow is added too.
+    ''' </summary>
+    <Fact>
+    Public Sub AddDocumentsWritesRowsUserPropertiesAndLinks()
+        CreateDatabase(Fx.ServerName)
+        Configure(Setting(ConfigItem.WatchFolder, Root), Setting(ConfigItem.DocCFG, True), Setting(ConfigItem.DocCFGItems, "txt"))
+        Dim app As New SolidEdgeFramework.Application
+        CadFile(app, "SolidEdge.PartDocument", Path.Combine(Root, "sub", "teil.par"), custom:="Farbe")
+        CadFile(app, "SolidEdge.AssemblyDocument", Path.Combine(Root, "bg.asm"), Path.Combine(Root, "sub", "teil.par"))
+        Dim outside As String = Path.Combine(Path.GetTempPath(), "ff-out-" & Guid.NewGuid.ToString("N"), "fremd.par")
+        CadFile(app, "SolidEdge.PartDocument", outside)
+        File.WriteAllText(Path.Combine(Root, "notiz.txt"), "x")
+        Member(GetType(FFprep.FFPrepMain), "OpenSolidEdgeFiles").FileName = outside
+        Dim main = StartMain()
+        Try
+            Answering(Sub() Member(main, "btnAddToDB").PerformClick(),
+                      Sub(w)
+                          Member(w, "MI_DoFolderAndSubFolders").PerformClick()
+                          Member(w, "MI_DoOnlyFiles").PerformClick()
+                          Member(w, "ButtonNext").PerformClick()
+                          Member(w, "ButtonCancel").PerformClick()
+                      End Sub, Press("OK"), Press("Open"), Press("Yes"), Press("OK"))
+        Finally
+            main.Close()
+            Directory.Delete(Path.GetDirectoryName(outside), True)
+        End Try
+        Assert.True(File.Exists(Path.Combine(Root, "fremd.par")))
+        Assert.Equal({"bg.asm", "fremd.par", "notiz.txt", "teil.par"}, Rows("SELECT Dateiname FROM DLM_Dokumente ORDER BY Dateiname"))
+        Assert.Equal({"Farbe"}, Rows("SELECT Name FROM DLM_Benutzereigenschaften"))
+        Assert.Equal({"teil.par"}, Rows("SELECT LinkDateiname FROM DLM_Links_Baugruppe"))
+    End Sub
+
+    ''' <summary>
+    ''' Job 7: removing documents: the rows whose file is gone (clean-up), then the files of a
+    ''' folder, then all the rest.
+    ''' </summary>
+    <Fact>
+    Public Sub RemoveDocumentsCleansUpSelectsAFolderAndRemovesAll()
+        CreateDatabase(Fx.ServerName)
+        Configure(Setting(ConfigItem.WatchFolder, Root))
+        Directory.CreateDirectory(Path.Combine(Root, "sub"))
+        For Each p As String In {Path.Combine(Root, "a.par"), Path.Combine(Root, "sub", "c.par"), Path.Combine(Root, "weg.par")}
+            If Not p.EndsWith("weg.par") Then File.WriteAllText(p, "")
+            Dim d As DLM = Db()
+            d.SQLParam(DLM.Tables(DLM.ATab.SolidEdgeDocuments), DLM.DFN(DLM.FieldIDs.DokID), Guid.NewGuid)
+            d.SQLParam(DLM.Tables(DLM.ATab.SolidEdgeDocuments), DLM.DFN(DLM.ACol.PathAndFilename), p)
+            d.SQLParam(DLM.Tables(DLM.ATab.SolidEdgeDocuments), DLM.DFN(DLM.ACol.Checksum), DLM.Checksum(p))
+            d.SQLExecute(d.CreateInsertCommandText(DLM.Tables(DLM.ATab.SolidEdgeDocuments)), 1)
+        Next
+        Dim left As New List(Of Integer)
+        Dim count As Action = Sub() left.Add(CInt(Db.SQLExecute("SELECT count(*) FROM " & DLM.Tables(DLM.ATab.SolidEdgeDocuments).Name, 2)))
+        Dim main = StartMain()
+        Dim shown = Answering(Sub() Member(main, "btnRemoveFromDB").PerformClick(),
+                              Sub(w)
+                                  Member(w, "rbPurifyDB").PerformClick()
+                                  Member(w, "ButtonNext").PerformClick()
+                                  count()
+                                  Member(w, "ButtonPrevious").PerformClick()
+                                  Member(w, "MI_SelectFolder").PerformClick()
+                                  Member(w, "ButtonNext").PerformClick()
+                                  count()
+                                  Member(w, "ButtonPrevious").PerformClick()
+                                  Member(w, "rbCleanDB").PerformClick()
+                                  count()
+                                  Member(w, "ButtonCancel").PerformClick()
+                              End Sub, Press("Yes"), Press("OK"), Press("Yes"), Press("Yes"), Press("OK"))
+        main.Close()
+        Assert.Equal({2, 1, 0}, left)
+        Assert.Equal("Alle Dokumente aus der Datenbank entfernen: 1 Dateien erfolgreich entfernt", shown.Last)
+    End Sub
+
+    ''' <summary>
+    ''' Job 8: sheet formats are read from an Excel file and title-block properties written to one
+    ''' through OleDb; without the Windows provider each ends in the program's own error message
+    ''' (the import has emptied the sheet formats before, as it does).
+    ''' </summary>
+    <Fact>
+    Public Sub ExcelImportAndExportEndInTheirErrorMessages()
+        CreateDatabase(Fx.ServerName)
+        Dim d As DLM = Db()
+        d.SQLParam(DLM.Tables(11), "Template", "A4.dft")
+        d.SQLExecute(d.CreateInsertCommandText(DLM.Tables(11)), 1)
+        File.WriteAllText(Path.Combine(Root, "Blattformat.xls"), "")
+        Dim main = StartMain()
+        Dim import = Answering(Sub() Member(main, "btnBlattformate").PerformClick(), Press("Open", Path.Combine(Root, "Blattformat.xls")), Press("OK"))
+        Dim export = Answering(Sub() Member(main, "btnEigenschaftenExport").PerformClick(), Press("Save", Path.Combine(Root, "Properties.xls")), Press("OK"))
+        main.Close()
+        Assert.Equal("Fehler: Die Blattformate können nicht eingelesen werden.", import(1))
+        Assert.Equal(0, CInt(Db.SQLExecute("SELECT count(*) FROM " & DLM.Tables(11).Name, 2)))
+        Assert.Equal("Fehler: Unerwarteter Ausnahemfehler beim Schreiben der Eigenschaften.", export(1))
+    End Sub
+
+    ''' <summary>
+    ''' Job 9: "Lizenzdatei einlesen" reads the chosen file; it does not verify (no key exists
+    ''' here), so nothing is stored, and "Lizenzprüfung" reports no valid licence.
+    ''' </summary>
+    <Fact>
+    Public Sub LicenceFileIsReadButRefused()
+        CreateDatabase(Fx.ServerName)
+        Configure()
+        Dim licence As String = Path.Combine(Root, "FFlic.xml")
+        File.WriteAllText(licence, "<Lizenz><Kunde>Test</Kunde><Signatur>AAAA</Signatur></Lizenz>")
+        Dim main = StartMain()
+        Answering(Sub() Member(main, "btnLizenzEinlesen").PerformClick(), Press("Open", licence))
+        Dim check = Answering(Sub() Member(main, "btnLizenzPruefen").PerformClick(), Press("OK"))
+        main.Close()
+        Dim cfg As New ConfigClass
+        cfg.Load("")
+        Assert.Equal("", cfg.AsString(ConfigItem.Lizenzkennung, ""))
+        Assert.Equal("", cfg.AsString(ConfigItem.LizenzPfad, ""))
+        Assert.Equal({"Lizenz prüfen: Keine gültige Lizenz"}, check)
+    End Sub
+
+    ''' <summary>
+    ''' Job 10: the mandatory fields window offers the documents' fields; a field chosen for some
+    ''' document types is stored as one row per type.
+    ''' </summary>
+    <Fact>
+    Public Sub MandatoryFieldIsStoredPerDocumentType()
+        CreateDatabase(Fx.ServerName)
+        Configure()
+        Dim main = StartMain()
+        Answering(Sub() Member(main, "btnPflichtfelderDefinieren").PerformClick(),
+                  Sub(w)
+                      Dim mover As Object = Member(w, "lbm")
+                      Dim offered As ListBox = CType(Member(mover, "lstHidden"), ListBox)
+                      offered.SelectedIndex = offered.Items.Cast(Of Object).ToList.FindIndex(Function(x) x.ToString = "ArtikelNr")
+                      Member(mover, "btnShow").PerformClick()
+                      Member(w, "cbDft").Checked = False
+                      Member(w, "btnOK").PerformClick()
+                  End Sub)
+        main.Close()
+        Assert.Equal({"Pflichtfeld.asm", "Pflichtfeld.par", "Pflichtfeld.psm", "Pflichtfeld.pwd"}, Rows("SELECT Name FROM " & DLM.Tables(DLM.TableIdx.Mandatory).Name & " WHERE Bezeichnung = 'ArtikelNr' ORDER BY Name"))
     End Sub
 
 End Class

@@ -15,9 +15,12 @@ Imports Xunit
 Public Class FastFinderTests
     Implements IDisposable
 
-    ''' <summary>The watched folder: two parts, an assembly of both and its drawing.</summary>
+    ''' <summary>
+    ''' The watched folder: two parts, an assembly of both and its drawing, and a second revision
+    ''' (B) of the first part, all available (status 0).
+    ''' </summary>
     Public Shared ReadOnly Root As String = Path.Combine(Path.GetTempPath(), "ff-viewer-tests")
-    Public Shared ReadOnly Files As String() = {"welle.par", "lager.par", "getriebe.asm", "getriebe.dft"}.Select(Function(n) Path.Combine(Root, n)).ToArray
+    Public Shared ReadOnly Files As String() = {"welle.par", "lager.par", "getriebe.asm", "getriebe.dft", "welle2.par"}.Select(Function(n) Path.Combine(Root, n)).ToArray
     Private Shared ReadOnly MainModule As Type = GetType(FastFinder.ADO_DB).Assembly.GetType("FastFinder.Main")
     Private Viewer As FFViewer
 
@@ -49,7 +52,9 @@ Public Class FastFinderTests
         Dim app As New SolidEdgeFramework.Application
         For Each f As String In Files
             Dim d As Object = app.Documents.Add(If(f.EndsWith(".par"), "SolidEdge.PartDocument", If(f.EndsWith(".asm"), "SolidEdge.AssemblyDocument", "SolidEdge.DraftDocument")))
-            d.Properties.Item("ProjectInformation").PropertyByID(2).Value = Path.GetFileNameWithoutExtension(f).ToUpper
+            d.Properties.Item("ProjectInformation").PropertyByID(2).Value = Path.GetFileNameWithoutExtension(f).ToUpper.TrimEnd("2"c)
+            d.Properties.Item("ProjectInformation").PropertyByID(3).Value = If(f.EndsWith("2.par"), "B", "A")
+            d.Status = 0
             If f.EndsWith(".asm") Then d.Occurrences.AddByFilename(Files(0)) : d.Occurrences.AddByFilename(Files(1))
             If f.EndsWith(".dft") Then d.ModelLinks.Add(Files(2))
             d.SaveAs(f)
@@ -87,19 +92,243 @@ Public Class FastFinderTests
         Return FFprepTests.[Call](o, name, args)
     End Function
 
+    Private Shared Function M(o As Object, name As String) As Object
+        Return FFprepTests.Member(o, name)
+    End Function
+
+    ''' <summary>Runs the command captioned caption of the main window's menu (the menu band runs the same).</summary>
+    Private Shared Sub Command(v As FFViewer, caption As String)
+        Dim items = v.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).SelectMany(Function(t) t.DropDownItems.OfType(Of ToolStripMenuItem))
+        items.First(Function(i) i.Text = "&" & caption).PerformClick()
+    End Sub
+
+    Private Shared Function Grid(v As FFViewer, group As FFViewer.DokGruppenTypes) As DataGridView
+        Return CType(M(M(v, "MainView"), "Grids"), Dictionary(Of FFViewer.DokGruppenTypes, DataGridView))(group)
+    End Function
+
+    ''' <summary>The loaded row of a document of the watched folder.</summary>
+    Private Shared Function Row(name As String) As DataRow
+        Return CType([Call](MainMember("_ADO_DB"), "FindRowByLinkColumn", DLM.Checksum(Path.Combine(Root, name)), DLM.FieldIDs.Checksum), DataRow)
+    End Function
+
+    ''' <summary>The first value of sql, whose one parameter @field of the documents table is value.</summary>
+    Private Shared Function Db(sql As String, field As String, value As Object) As Object
+        Dim d As New DLM(SQLServerNameOfRegistry)
+        d.SQLParam(DLM.Tables(0), field, value)
+        Return d.SQLExecute(sql, 2)
+    End Function
+
 #End Region
 
     ''' <summary>
-    ''' Job 1: the main window lists the documents of each group in its tab, loaded from the
-    ''' database.
+    ''' Job 1: the main window lists the documents of each group in its tab, sorts by a clicked
+    ''' column and keeps a changed column width in the user's settings.
     ''' </summary>
     <Fact>
-    Public Sub MainWindowListsTheDocumentsOfEachGroup()
+    Public Sub MainWindowListsSortsAndKeepsColumnWidths()
         Viewer = StartViewer()
         Assert.StartsWith("FFViewer", Viewer.Text)
-        Dim ds As DataSet = CType(FFprepTests.Member(MainMember("_ADO_DB"), "ds"), DataSet)
-        Assert.Equal(2, ds.Tables(FFViewer.DokGruppenTypes.Parts.ToString).Rows.Count)
-        Assert.Equal(1, ds.Tables(FFViewer.DokGruppenTypes.Assemblies.ToString).Rows.Count)
+        Dim g As DataGridView = Grid(Viewer, FFViewer.DokGruppenTypes.Parts)
+        Assert.Equal(3, g.Rows.Count)
+        Dim tabs As TabControl = CType(M(M(Viewer, "MainView"), "TabCtrl"), TabControl)
+        Assert.Equal(3, tabs.TabCount)
+        tabs.SelectedIndex = 1
+        Assert.Equal(1, Grid(Viewer, FFViewer.DokGruppenTypes.Assemblies).Rows.Count)
+        tabs.SelectedIndex = 0
+        Dim click As New DataGridViewCellMouseEventArgs(0, -1, 1, 1, New MouseEventArgs(MouseButtons.Left, 1, 1, 1, 0))
+        [Call](M(Viewer, "MainView"), "Grid_CheckSort", g, click)
+        [Call](M(Viewer, "MainView"), "Grid_CheckSort", g, click)
+        Assert.Equal("welle2.par", g.Rows(0).Cells(0).Value)
+        g.Columns(0).Width = 222
+        Dim column As String = g.Columns(0).DataPropertyName
+        Viewer.Close()
+        Dim cfg As New ConfigClass
+        cfg.Load(New DLM(SQLServerNameOfRegistry))
+        Assert.Equal(222, CType(cfg.AsObject(ConfigItem.DocColumns), ColumnConfig()).First(Function(c) c.MappingName = column).Width)
+    End Sub
+
+    ''' <summary>Job 2: the search panel's search selects the document found; search next reports that there is no other.</summary>
+    <Fact>
+    Public Sub SearchSelectsTheDocumentAndSearchNextFindsNoOther()
+        Viewer = StartViewer()
+        Dim search As Object = M(Viewer, "Search")
+        [Call](search, "ChangeSearchControls", "="c, New FilterStringField(DLM.FieldIDs.Dateiname, "lager", FilterStringField.CompareType.Contains))
+        Dim button As Button = CType(M(search, "ButtonSearch"), Button)
+        button.PerformClick()
+        Assert.EndsWith("lager.par", CStr(M(M(Viewer, "MainView"), "CurrentFileName")))
+        Dim shown = FFprepTests.Answering(Sub() button.PerformClick(), FFprepTests.Press("No"))
+        Assert.Single(shown)
+    End Sub
+
+    ''' <summary>
+    ''' Job 3: the search panel's criteria filter the list; saved as a favourite they are offered by
+    ''' the main window's favourites, which filter the list again after the filter was removed.
+    ''' </summary>
+    <Fact>
+    Public Sub FilterSavedAsFavouriteFiltersAgain()
+        Viewer = StartViewer()
+        Dim search As Object = M(Viewer, "Search")
+        [Call](search, "ChangeSearchControls", "="c, New FilterStringField(DLM.FieldIDs.Dateiname, "lager", FilterStringField.CompareType.Contains))
+        CType(M(search, "ButtonFilter"), Button).PerformClick()
+        Dim parts As DataView = CType(Grid(Viewer, FFViewer.DokGruppenTypes.Parts).DataSource, DataView)
+        Assert.Equal(1, parts.Count)
+        FFprepTests.Answering(Sub() [Call](search, "SaveLabel_LinkClicked", Nothing, Nothing), FFprepTests.Press("OK", "Lager"), FFprepTests.Press("OK"))
+        Command(Viewer, "Filter entfernen")
+        Assert.Equal(3, parts.Count)
+        Dim favourites = CType(M(Viewer, "FavoritesButton"), FastFinder.MenuModul.MenueItem).RibbonItem.DropDownItems.OfType(Of RibbonButton)
+        favourites.Single(Function(b) b.Text = "Lager").PerformClick()
+        Assert.Equal(1, parts.Count)
+    End Sub
+
+    ''' <summary>Job 4: a property changed in the list is saved into the file and into the database.</summary>
+    <Fact>
+    Public Sub ChangedPropertyIsSavedToFileAndDatabase()
+        Viewer = StartViewer()
+        Row("welle.par")(DLM.DFN(DLM.FieldIDs.Titel)) = "Antriebswelle"
+        Command(Viewer, "Speichern")
+        Assert.Equal("Antriebswelle", Db("SELECT Titel FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(Files(0))))
+        Dim props As New FastFinder.SEProperties
+        props.open(Files(0), True)
+        Assert.Equal("Antriebswelle", props.read(DLM.FieldIDs.Titel, Nothing))
+        props.close()
+    End Sub
+
+    ''' <summary>Sets a setting of all users in the database, before the main window loads them.</summary>
+    Private Shared Sub Setting(item As ConfigItem, value As Object)
+        Dim cfg As New ConfigClass
+        cfg.Load("")
+        cfg.AsObject(item, "") = value
+        cfg.Save(New DLM(SQLServerNameOfRegistry))
+    End Sub
+
+    ''' <summary>
+    ''' Job 5: an available document opens in the CAD program without a message; a document in work
+    ''' by another user is refused with its message.
+    ''' </summary>
+    <Fact>
+    Public Sub OpenChecksStatusAndUser()
+        Viewer = StartViewer()
+        Assert.Empty(FFprepTests.Answering(Sub() Command(Viewer, "Öffnen"), FFprepTests.Press("OK")))
+        Dim r As DataRow = CType(M(M(Viewer, "MainView"), "DataViewsCurrentRow"), DataRow)
+        r(DLM.DFN(DLM.FieldIDs.Status)) = 1
+        r(DLM.DFN(DLM.FieldIDs.DLMStatus)) = "jemand"
+        Dim shown = FFprepTests.Answering(Sub() Command(Viewer, "Öffnen"), FFprepTests.Press("OK"))
+        Assert.Contains("jemand", Assert.Single(shown))
+    End Sub
+
+    ''' <summary>
+    ''' Job 6: the parts list of the assembly shows its parts, and selecting it filters the list to
+    ''' them; the structure view shows the same parts below the assembly.
+    ''' </summary>
+    <Fact>
+    Public Sub PartsListAndStructureShowTheParts()
+        Viewer = StartViewer()
+        Dim asm As DataRow = Row("getriebe.asm")
+        Dim usage As FastFinder.Usage = CType(M(Viewer, "Usage"), FastFinder.Usage)
+        [Call](M(Viewer, "MainView"), "SelectRow", asm)
+        usage.Show()
+        CType(M(usage, "BtnErstellen"), Button).PerformClick()
+        Dim tree As TreeView = CType(M(usage, "TreeView1"), TreeView)
+        Assert.Equal({"lager.par", "welle.par"}, tree.Nodes(1).Nodes.Cast(Of TreeNode).Select(Function(n) n.Name).OrderBy(Function(n) n))
+        Using s As New FastFinder.Struktur
+            GetType(FastFinder.Struktur).GetProperty("TopDataRow", BindingFlags.NonPublic Or BindingFlags.Instance).SetValue(s, asm)
+            Assert.Equal(2, CType(M(s, "TreeView1"), Object).Nodes(0).Nodes.Count)
+        End Using
+    End Sub
+
+    ''' <summary>
+    ''' Job 7: copying the assembly to another folder copies it and its parts, points the copy's
+    ''' links at the copied parts and writes rows for the copies.
+    ''' </summary>
+    <Fact>
+    Public Sub CopyCopiesRelinksAndWritesRows()
+        Viewer = StartViewer()
+        Dim target As String = Path.Combine(Root, "kopie")
+        Dim gui As Form = CType(Activator.CreateInstance(GetType(FastFinder.CopyBomGui), BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public, Nothing,
+                                                         New Object() {FastFinder.CopyBom.Possibilities.copyProject, Row("getriebe.asm"), Nothing}, Nothing), Form)
+        FFprepTests.Answering(Sub() gui.ShowDialog(), Sub(w)
+                                                          CType(M(w, "dstPath"), TextBox).Text = target
+                                                          CType(M(w, "btnFertig"), Button).PerformClick()
+                                                          CType(M(w, "btnFertig"), Button).PerformClick()
+                                                      End Sub)
+        Dim copy As String = Path.Combine(target, "getriebe.asm")
+        Dim links = CType(New RevisionManager.Application().Open(copy), RevisionManager.Document).LinkedDocuments
+        Assert.Equal(2, links.Count)
+        For i As Integer = 1 To links.Count
+            Assert.StartsWith(target, CType(links(i), RevisionManager.Document).FullName)
+            Assert.Equal(1, Db("SELECT COUNT(*) FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(CType(links(i), RevisionManager.Document).FullName)))
+        Next
+        Assert.Equal(1, Db("SELECT COUNT(*) FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(copy)))
+    End Sub
+
+    ''' <summary>Job 8: the revisions pane lists both revisions of the part; "Wechseln zu" selects the other one.</summary>
+    <Fact>
+    Public Sub RevisionsPaneSwitchesToTheOtherRevision()
+        Setting(ConfigItem.RevisionChange, 1)
+        Viewer = StartViewer()
+        [Call](M(Viewer, "MainView"), "SelectRow", Row("welle.par"))
+        [Call](Viewer, "ShowDetails", Row("welle.par"))
+        CType(M(Viewer, "RevisionsForm"), WeifenLuo.WinFormsUI.Docking.DockContent).Activate()
+        Dim items = CType(M(M(Viewer, "Revisions"), "ScrollPanel"), Panel).Controls.Cast(Of Control).Where(Function(c) c.Visible).ToList
+        Assert.Equal(2, items.Count)
+        Dim other As Button = items.Select(Function(c) CType(M(c, "btnWechselnZu"), Button)).Single(Function(b) b.Visible)
+        other.PerformClick()
+        Assert.EndsWith("welle2.par", CStr(M(M(Viewer, "MainView"), "CurrentFileName")))
+    End Sub
+
+    ''' <summary>
+    ''' Job 9: a released document gets the status in its file and row; deleting a document removes
+    ''' its row and its file and logs the deletion for the other instances.
+    ''' </summary>
+    <Fact>
+    Public Sub ReleaseAndDelete()
+        Setting(ConfigItem.UserGroup, CInt(UserGroup.FullAccess))
+        Viewer = StartViewer()
+        [Call](M(Viewer, "MainView"), "SelectRow", Row("lager.par"))
+        FFprepTests.Answering(Sub() Command(Viewer, "Freigeben"), FFprepTests.Press("OK"))
+        Assert.Equal(3, Db("SELECT Status FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(Files(1))))
+        [Call](M(Viewer, "MainView"), "SelectRow", Row("lager.par"))
+        FFprepTests.Answering(Sub() Command(Viewer, "Löschen"), FFprepTests.Press("Yes"))
+        Assert.False(File.Exists(Files(1)))
+        Assert.Null(Db("SELECT DokID FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(Files(1))))
+        Dim d As New DLM(SQLServerNameOfRegistry)
+        d.SQLParam(DLM.Tables(5), "PNMD5", DLM.Checksum(Files(1)))
+        Assert.NotNull(d.SQLExecute("SELECT Date FROM DLM_Geloescht WHERE PNMD5 = @PNMD5", 2))
+    End Sub
+
+    ''' <summary>Job 10: a document that another program adds to the database appears in the list by the database watch.</summary>
+    <Fact>
+    Public Sub DatabaseWatchLoadsDocumentsAddedByOthers()
+        Setting(ConfigItem.CheckUpdateDBIntervallActivated, True)
+        Setting(ConfigItem.CheckUpdateDBInterval, 1)
+        Viewer = StartViewer()
+        Dim parts As DataView = CType(Grid(Viewer, FFViewer.DokGruppenTypes.Parts).DataSource, DataView)
+        Dim count As Integer = parts.Table.Rows.Count
+        Dim app As New SolidEdgeFramework.Application
+        Dim f As String = Path.Combine(Root, "bolzen.par")
+        Dim doc As Object = app.Documents.Add("SolidEdge.PartDocument")
+        doc.SaveAs(f)
+        doc.Close()
+        Dim rm As New RevisionManager.Application, props As New FastFinder.SEProperties
+        props.open(f)
+        [Call](New FastFinder.SQL_Save(rm), "SaveSEFileInfosToDB", New MyFileClass(f, Root, False), rm.Open(f), props)
+        props.close()
+        Threading.Thread.Sleep(600)
+        Call New DLM(SQLServerNameOfRegistry).SetRevision(Now)
+        Dim until As Date = Now.AddSeconds(10)
+        While parts.Table.Rows.Count = count AndAlso Now < until
+            System.Windows.Forms.Application.DoEvents()
+            Threading.Thread.Sleep(50)
+        End While
+        Assert.Equal(count + 1, parts.Table.Rows.Count)
+    End Sub
+
+    ''' <summary>Job 11: started as the program starts (Sub g), FastFinder without a licence stops with its message.</summary>
+    <Fact>
+    Public Sub StartWithoutLicenceStopsWithItsMessage()
+        Dim g As MethodInfo = MainModule.GetMethod("g", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static)
+        Dim shown = FFprepTests.Answering(Sub() g.Invoke(Nothing, Nothing), FFprepTests.Press("OK"))
+        Assert.Equal("Keine Lizenz: Sie haben keine gültige FastFinder Lizenz für diese Version von Solid Edge.", Assert.Single(shown))
     End Sub
 
 End Class
