@@ -89,9 +89,14 @@ Partial Public Class DLM
         End Get
     End Property
 
+    ''' <summary>True when the login is a sysadmin of the server; False also when no server can be asked (none chosen yet).</summary>
     Public ReadOnly Property IsSysAdmin() As Boolean
         Get
-            Return CInt(SQLExecute("SELECT IS_SRVROLEMEMBER('sysadmin')", 2, "master")) = 1
+            Try
+                Return CInt(SQLExecute("SELECT IS_SRVROLEMEMBER('sysadmin')", 2, "master")) = 1
+            Catch ex As Exception
+                Return False
+            End Try
         End Get
     End Property
 

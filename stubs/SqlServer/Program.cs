@@ -1,4 +1,4 @@
-// SQL Server stand-in, not Microsoft SQL Server: a small TDS 7.4 server on 127.0.0.1 for machines without
+// SQL Server stand-in, not Microsoft SQL Server: a small TDS 7.4 server on this machine for machines without
 // SQL Server (tests, Linux runs). It serves System.Data.SqlClient unchanged: prelogin without encryption,
 // login7 with SQL authentication against its own logins, SQL batches, RPC sp_executesql with typed
 // parameters, transactions. Each database is a SQLite file in the data folder; Engine.cs carries out the
@@ -22,9 +22,9 @@ static class Program
         }
         Encoding.RegisterProvider(CodePagesEncodingProvider.Instance);
         var engine = new Engine(Arg("--data"), Arg("--sa"), Arg("--password") ?? "");
-        var listener = new TcpListener(IPAddress.Loopback, int.Parse(Arg("--port") ?? "1433"));
+        var listener = new TcpListener(IPAddress.Any, int.Parse(Arg("--port") ?? "1433"));
         listener.Start();
-        Console.WriteLine($"SqlServerStub listening on 127.0.0.1:{((IPEndPoint)listener.LocalEndpoint).Port}");
+        Console.WriteLine($"SqlServerStub listening on port {((IPEndPoint)listener.LocalEndpoint).Port}");
         int spid = 50;
         while (true)
         {

@@ -165,6 +165,9 @@ Public Class FFprepTests
             Assert.True(CInt(d.SQLExecute("SELECT count(*) FROM " & t.Name, 2)) >= 0)
         Next
         Assert.Equal(1, CInt(d.SQLExecute("SELECT count(*) FROM " & DLM.Tables(13).Name, 2)))
+        d.SQLParam(DLM.Tables(0), DLM.DFN(DLM.FieldIDs.DokNamePathCheckSum), "X")
+        d.SQLExecute(d.CreateInsertCommandText(DLM.Tables(0)), 1)
+        Assert.Throws(Of SqlClient.SqlException)(Sub() d.SQLExecute(d.CreateInsertCommandText(DLM.Tables(0)), 1))
         Dim ex = Assert.Throws(Of SqlClient.SqlException)(Sub() d.SQLExecute("CREATE ROLE DLM_SldEdgePruefer", 1))
         Assert.Equal(15023, ex.Number)
     End Sub

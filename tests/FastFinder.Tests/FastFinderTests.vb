@@ -30,6 +30,9 @@ Public Class FastFinderTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         If Viewer IsNot Nothing Then Viewer.Dispose()
+        If MainMember("_ADO_DB") IsNot Nothing Then CType(M(MainMember("_ADO_DB"), "WatchTimer"), Timer).Enabled = False
+        ' The next settings loaded in this process become the ones the shared code reads.
+        GetType(ConfigClass).GetField("Current", BindingFlags.NonPublic Or BindingFlags.Static).SetValue(Nothing, Nothing)
     End Sub
 
 #Region "Helpers"
@@ -47,6 +50,9 @@ Public Class FastFinderTests
         cfg.Load("")
         cfg.AsString(ConfigItem.WatchFolder, "") = Root
         cfg.Save(New DLM(server))
+        ' The settings the shared code reads (the first ones loaded in this process) are read anew.
+        Dim current As ConfigClass = CType(FFprepTests.Member(GetType(ConfigClass), "Current"), ConfigClass)
+        If current IsNot Nothing Then current.Load("")
         SetMain("Config", cfg)
         SetMain("GlobalDLM", New DLM(server))
         Dim app As New SolidEdgeFramework.Application
