@@ -130,7 +130,7 @@ Partial Public Class DLM
             DocField(FieldIDs.DokID, "DokID", SqlDbType.UniqueIdentifier),
             DocField(FieldIDs.Dateiname, "Dateiname", SqlDbType.NVarChar),
             DocField(FieldIDs.Erweiterung, "Erweiterung", SqlDbType.NVarChar, 15),
-            DocField(FieldIDs.i9_PfadNameTyp, "PfadName", SqlDbType.NVarChar, 1000),
+            DocField(FieldIDs.i9_PfadNameTyp, "PathAndName", SqlDbType.NVarChar, 1000),
             DocField(FieldIDs.Checksum, "PNMD5", SqlDbType.NVarChar),
             DocField(FieldIDs.Changed, "Geaendert", SqlDbType.DateTime),
             DocField(FieldIDs.Changer, "GeaendertVon", SqlDbType.NVarChar),

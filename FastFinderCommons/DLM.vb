@@ -203,6 +203,8 @@ Partial Public Class DLM
         Dim Conn As New SqlConnection(ConnectionString(If(Server Is Nothing, ServerName, CStr(Server)), Database))
         Dim Cmd As New SqlCommand(CommandText, Conn)
         AddParameters(Cmd)
+        ' The values set are used by this one command; the next command gets its own.
+        Params.Clear()
         Select Case Mode
             Case ExecuteMode.ExecNonQuery, 2
                 Try

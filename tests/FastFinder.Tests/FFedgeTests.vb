@@ -77,7 +77,7 @@ Public Class FFedgeTests
     End Function
 
     Private Function DocRow(file As String) As Object
-        Return Scalar("SELECT DokID FROM DLM_Dokumente WHERE PfadName = @PfadName", DLM.Tables(0), "PfadName", New MyFileClass(file, Root, False).FullName)
+        Return Scalar("SELECT DokID FROM DLM_Dokumente WHERE PathAndName = @PathAndName", DLM.Tables(0), "PathAndName", New MyFileClass(file, Root, False).FullName)
     End Function
 
     Private Function NewFile(progId As String, name As String) As SolidEdgeDocument

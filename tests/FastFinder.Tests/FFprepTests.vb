@@ -167,6 +167,7 @@ Public Class FFprepTests
         Assert.Equal(1, CInt(d.SQLExecute("SELECT count(*) FROM " & DLM.Tables(13).Name, 2)))
         d.SQLParam(DLM.Tables(0), DLM.DFN(DLM.FieldIDs.DokNamePathCheckSum), "X")
         d.SQLExecute(d.CreateInsertCommandText(DLM.Tables(0)), 1)
+        d.SQLParam(DLM.Tables(0), DLM.DFN(DLM.FieldIDs.DokNamePathCheckSum), "X")
         Assert.Throws(Of SqlClient.SqlException)(Sub() d.SQLExecute(d.CreateInsertCommandText(DLM.Tables(0)), 1))
         Dim ex = Assert.Throws(Of SqlClient.SqlException)(Sub() d.SQLExecute("CREATE ROLE DLM_SldEdgePruefer", 1))
         Assert.Equal(15023, ex.Number)
