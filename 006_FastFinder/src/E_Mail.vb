@@ -100,7 +100,10 @@ Public Class E_Mail
             theMail.Body = Mitteilung
 
 
-            Dim client As New System.Net.Mail.SmtpClient(Config.AsString(FastFinderCommons.Configuration.ConfigItem.SMTPServer, Nothing))
+            ' The setting holds the server, optionally followed by ":port".
+            Dim ServerUndPort() As String = Config.AsString(FastFinderCommons.Configuration.ConfigItem.SMTPServer, Nothing).Split(":"c)
+            Dim client As New System.Net.Mail.SmtpClient(ServerUndPort(0))
+            If ServerUndPort.Length > 1 Then client.Port = CInt(ServerUndPort(1))
 
             client.DeliveryMethod = System.Net.Mail.SmtpDeliveryMethod.Network
             client.UseDefaultCredentials = False

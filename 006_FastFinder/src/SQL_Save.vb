@@ -222,8 +222,8 @@ Public Class SQL_Save
             End If
         Next
 
-        ' The leading backslash is dropped so the first split part is a folder name and not "".
-        If InBetweenWatchFolders.StartsWith("\") Then InBetweenWatchFolders = InBetweenWatchFolders.Substring(1)
+        ' The leading separator is dropped so the first split part is a folder name and not "".
+        If InBetweenWatchFolders.StartsWith("\") Or InBetweenWatchFolders.StartsWith("/") Then InBetweenWatchFolders = InBetweenWatchFolders.Substring(1)
 
         InBetweenWatchFolders = Path.GetDirectoryName(InBetweenWatchFolders)
 
@@ -232,7 +232,7 @@ Public Class SQL_Save
             Result(ii) = ""
         Next
 
-        Dim TeilPfade() As String = InBetweenWatchFolders.Split("\"c)
+        Dim TeilPfade() As String = InBetweenWatchFolders.Split("\"c, "/"c)
 
         ' Levels below the fifth are dropped. A file directly in the watch folder leaves all five
         ' levels empty.

@@ -94,26 +94,26 @@ Public Class FastFinderTests
         Return v
     End Function
 
-    Private Shared Function [Call](o As Object, name As String, ParamArray args() As Object) As Object
+    Friend Shared Function [Call](o As Object, name As String, ParamArray args() As Object) As Object
         Return FFprepTests.[Call](o, name, args)
     End Function
 
-    Private Shared Function M(o As Object, name As String) As Object
+    Friend Shared Function M(o As Object, name As String) As Object
         Return FFprepTests.Member(o, name)
     End Function
 
     ''' <summary>Runs the command captioned caption of the main window's menu (the menu band runs the same).</summary>
-    Private Shared Sub Command(v As FFViewer, caption As String)
+    Friend Shared Sub Command(v As FFViewer, caption As String)
         Dim items = v.MainMenuStrip.Items.OfType(Of ToolStripMenuItem).SelectMany(Function(t) t.DropDownItems.OfType(Of ToolStripMenuItem))
         items.First(Function(i) i.Text = "&" & caption).PerformClick()
     End Sub
 
-    Private Shared Function Grid(v As FFViewer, group As FFViewer.DokGruppenTypes) As DataGridView
+    Friend Shared Function Grid(v As FFViewer, group As FFViewer.DokGruppenTypes) As DataGridView
         Return CType(M(M(v, "MainView"), "Grids"), Dictionary(Of FFViewer.DokGruppenTypes, DataGridView))(group)
     End Function
 
     ''' <summary>The loaded row of a document of the watched folder.</summary>
-    Private Shared Function Row(name As String) As DataRow
+    Friend Shared Function Row(name As String) As DataRow
         Return CType([Call](MainMember("_ADO_DB"), "FindRowByLinkColumn", DLM.Checksum(Path.Combine(Root, name)), DLM.FieldIDs.Checksum), DataRow)
     End Function
 
@@ -200,7 +200,7 @@ Public Class FastFinderTests
     End Sub
 
     ''' <summary>Sets a setting of all users in the database, before the main window loads them.</summary>
-    Private Shared Sub Setting(item As ConfigItem, value As Object)
+    Friend Shared Sub Setting(item As ConfigItem, value As Object)
         Dim cfg As New ConfigClass
         cfg.Load("")
         cfg.AsObject(item, "") = value

@@ -1,0 +1,153 @@
+Imports System.IO
+Imports System.Net
+Imports System.Net.Sockets
+Imports FastFinderCommons
+Imports FastFinderCommons.Configuration
+Imports Xunit
+
+''' <summary>
+''' More of job 9 of the main program, started as in FastFinderTests (behind the licence check, on
+''' the SQL Server stand-in with the documents of FastFinderTests.Prepare): the e-mail to the
+''' checker, the export through a template, the folder and category filter trees and the favourites dialog.
+''' </summary>
+<Collection("SqlServer")>
+Public Class FastFinderMoreTests
+    Implements IDisposable
+
+    Private ReadOnly Base As FastFinderTests
+    Private Viewer As FFViewer
+
+    Public Sub New(f As SqlServerFixture)
+        Base = New FastFinderTests(f)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Viewer IsNot Nothing Then Viewer.Dispose()
+        Base.Dispose()
+    End Sub
+
+    ''' <summary>
+    ''' The e-mail to the checker (a user of the group Prüfer) goes by plain SMTP to the server and
+    ''' port of the settings: a local SMTP server (Debian's python3-aiosmtpd) receives it.
+    ''' </summary>
+    <Fact>
+    Public Sub MailToCheckerArrivesAtTheSmtpServer()
+        Dim l As New TcpListener(IPAddress.Loopback, 0)
+        l.Start()
+        Dim port As Integer = CType(l.LocalEndpoint, IPEndPoint).Port
+        l.Stop()
+        Dim checker As String = Environment.UserDomainName & "\pruefer"
+        Dim cfg As New ConfigClass
+        cfg.Load("")
+        cfg.AsString(ConfigItem.SMTPServer, "") = "127.0.0.1:" & port
+        cfg.AsString(ConfigItem.EMailAdresse, "") = "ich@example.org"
+        cfg.AsInteger(ConfigItem.UserGroup, checker) = UserGroup.Pruefer
+        cfg.AsString(ConfigItem.PersMail, checker) = "pruefer@example.org"
+        cfg.Save(New DLM(SQLServerNameOfRegistry))
+        Dim received As New Text.StringBuilder
+        Using smtp As Process = Process.Start(New ProcessStartInfo("/usr/bin/python3", "-u -m aiosmtpd -n -l 127.0.0.1:" & port) With {.UseShellExecute = False, .RedirectStandardOutput = True})
+            AddHandler smtp.OutputDataReceived, Sub(s, e)
+                                                    SyncLock received
+                                                        received.AppendLine(e.Data)
+                                                    End SyncLock
+                                                End Sub
+            smtp.BeginOutputReadLine()
+            Dim until As Date = Now.AddSeconds(20)
+            Do
+                Try
+                    Using c As New TcpClient("127.0.0.1", port)
+                    End Using
+                    Exit Do
+                Catch ex As SocketException When Now < until
+                    Threading.Thread.Sleep(100)
+                End Try
+            Loop
+            Viewer = FastFinderTests.StartViewer()
+            FFprepTests.Answering(Sub() FastFinderTests.Command(Viewer, "E-Mail an Prüfer"), FFprepTests.Press("OK"), FFprepTests.Press("Senden"))
+            until = Now.AddSeconds(10)
+            While Not Text(received).Contains("END MESSAGE") AndAlso Now < until
+                Threading.Thread.Sleep(100)
+            End While
+            smtp.Kill()
+        End Using
+        Assert.Contains("To: pruefer <pruefer@example.org>", Text(received).Replace("""", ""))
+        Assert.Contains("END MESSAGE", Text(received))
+    End Sub
+
+    Private Shared Function Text(b As Text.StringBuilder) As String
+        SyncLock b
+            Return b.ToString
+        End SyncLock
+    End Function
+
+    ''' <summary>The export through a template of the template folder writes head, a body per selected row with its values, and foot.</summary>
+    <Fact>
+    Public Sub ExportWritesTheTemplateWithTheRowsValues()
+        Dim out As String = Path.Combine(FastFinderTests.Root, "export.txt")
+        File.WriteAllText(Path.Combine(FastFinderTests.Root, "liste.tpl"), String.Join(vbCrLf, "out=" & out, "ask=no", "openwith=/bin/true", "<-settings>", "Liste", "<-head>", "<name>;<Dateiname>", "<-body>", "Ende", "<-foot>", ""))
+        FastFinderTests.Setting(ConfigItem.cExportTemplatePath, FastFinderTests.Root & Path.DirectorySeparatorChar)
+        Viewer = FastFinderTests.StartViewer()
+        FastFinderTests.Call(FastFinderTests.M(Viewer, "MainView"), "SelectRow", FastFinderTests.Row("lager.par"))
+        FFprepTests.Answering(Sub() FastFinderTests.Command(Viewer, "Export"), FFprepTests.Press("OK"))
+        Assert.Equal("Liste" & vbCrLf & "lager;lager.par" & vbCrLf & "Ende" & vbCrLf, File.ReadAllText(out))
+    End Sub
+
+    ''' <summary>Selecting a subfolder in the folder tree filters the list to its documents; the watched folder's node (without subfolders) to the others.</summary>
+    <Fact>
+    Public Sub FolderTreeFiltersTheList()
+        Dim f As String = Path.Combine(FastFinderTests.Root, "normteile", "bolzen.par")
+        Directory.CreateDirectory(Path.GetDirectoryName(f))
+        Dim doc As Object = New SolidEdgeFramework.Application().Documents.Add("SolidEdge.PartDocument")
+        doc.SaveAs(f)
+        doc.Close()
+        Dim rm As New RevisionManager.Application, props As New FastFinder.SEProperties
+        props.open(f)
+        FastFinderTests.Call(New FastFinder.SQL_Save(rm), "SaveSEFileInfosToDB", New MyFileClass(f, FastFinderTests.Root, False), rm.Open(f), props)
+        props.close()
+        Viewer = FastFinderTests.StartViewer()
+        Dim folders As Object = FastFinderTests.M(Viewer, "FolderFilter")
+        CType(FastFinderTests.M(Viewer, "FolderForm"), WeifenLuo.WinFormsUI.Docking.DockContent).Activate()
+        Dim tree As TreeView = CType(FastFinderTests.M(folders, "TreeView1"), TreeView)
+        Dim parts As DataView = CType(FastFinderTests.Grid(Viewer, FFViewer.DokGruppenTypes.Parts).DataSource, DataView)
+        Assert.Equal(4, parts.Count)
+        tree.SelectedNode = tree.Nodes(0).Nodes(0).Nodes(0)
+        Assert.Equal("bolzen.par", Assert.Single(parts.Cast(Of DataRowView)).Item(DLM.DFN(DLM.FieldIDs.Dateiname)))
+        tree.SelectedNode = tree.Nodes(0).Nodes(0)
+        Assert.Equal(3, parts.Count)
+    End Sub
+
+    ''' <summary>Selecting a category in the category tree filters the list to its documents; the root (without subcategories) to those without one.</summary>
+    <Fact>
+    Public Sub CategoryTreeFiltersTheList()
+        Dim d As New DLM(SQLServerNameOfRegistry)
+        d.SQLParam(DLM.Tables(0), "PNMD5", DLM.Checksum(FastFinderTests.Files(1)))
+        d.SQLExecute("UPDATE DLM_Dokumente SET " & DLM.DFN(DLM.FieldIDs.kat1) & " = 'Normteil' WHERE PNMD5 = @PNMD5", 1)
+        Viewer = FastFinderTests.StartViewer()
+        CType(FastFinderTests.M(Viewer, "KategorienForm"), WeifenLuo.WinFormsUI.Docking.DockContent).Activate()
+        Dim tree As TreeView = CType(FastFinderTests.M(FastFinderTests.M(Viewer, "KategorieFilter"), "TreeView1"), TreeView)
+        tree.Focus()
+        Dim parts As DataView = CType(FastFinderTests.Grid(Viewer, FFViewer.DokGruppenTypes.Parts).DataSource, DataView)
+        tree.SelectedNode = tree.Nodes(0).Nodes("Normteil")
+        Assert.Equal("lager.par", Assert.Single(parts.Cast(Of DataRowView)).Item(DLM.DFN(DLM.FieldIDs.Dateiname)))
+        tree.SelectedNode = tree.Nodes(0)
+        Assert.Equal(2, parts.Count)
+    End Sub
+
+    ''' <summary>In the favourites dialog a favourite renamed in the list and one deleted (confirmed) change the favourites the main window offers.</summary>
+    <Fact>
+    Public Sub FavouritesDialogRenamesAndDeletes()
+        FastFinderTests.Setting(ConfigItem.SearchFilterFavorites, {"Welle", "Lager"}.Select(Function(n) New FilterFavorite With {.Name = n, .Filter = New FilterTypes.FilterStringField(DLM.FieldIDs.Dateiname, n, FilterTypes.FilterStringField.CompareType.Contains)}).ToList)
+        Viewer = FastFinderTests.StartViewer()
+        FFprepTests.Answering(Sub() FastFinderTests.Command(Viewer, "Filterfavoriten"),
+                              Sub(w)
+                                  Dim list As ListView = CType(FastFinderTests.M(w, "ListView1"), ListView)
+                                  FastFinderTests.Call(w, "ListView1_AfterLabelEdit", list, New LabelEditEventArgs(1, "Wellen"))
+                                  list.Items(0).Selected = True
+                                  CType(FastFinderTests.M(w, "ButtonDel"), Button).PerformClick()
+                                  CType(FastFinderTests.M(w, "ButtonCancel"), Button).PerformClick()
+                              End Sub, FFprepTests.Press("Yes"))
+        Dim favourites = CType(FastFinderTests.M(Viewer, "FavoritesButton"), FastFinder.MenuModul.MenueItem).RibbonItem.DropDownItems.OfType(Of RibbonButton)
+        Assert.Equal({"Wellen"}, favourites.Select(Function(b) b.Text))
+    End Sub
+
+End Class
