@@ -141,6 +141,11 @@ Partial Public Module Configuration
                 args &= " """ & f & """"
             Next
         End If
+        ' Off Windows a file is handed to the desktop's opener, as the shell does on Windows.
+        If Files Is Nothing AndAlso Environment.OSVersion.Platform = PlatformID.Unix AndAlso Not Program.Trim(""""c).EndsWith(".exe", StringComparison.OrdinalIgnoreCase) Then
+            args = """" & Program.Trim(""""c) & """ " & args
+            Program = "xdg-open"
+        End If
         Process.Start(Program.Trim(""""c), args.Trim)
     End Sub
 
