@@ -163,9 +163,9 @@ Public Class CreateP4SETaskFile
         Config.AsString(FastFinderCommons.Configuration.ConfigItem.P4SE_DRUCKER) = DruckerName.Text
         Config.AsBoolean(FastFinderCommons.Configuration.ConfigItem.P4SE_SCHWARZWEISS) = SchwarzWeiss.Checked
 
-        ' The name is user name plus date and time with '.' and ':' removed, e.g. a time of
-        ' 14:05:09 becomes 140509; two jobs by one user in the same second get the same name.
-        Dim neuedatei As String = sk.GetValue("InputPath").ToString & "\" & GlobalDLM.UserName & Now.ToShortDateString.Replace(".", "") & Now.ToLongTimeString.Replace(":", "") & ".tmp"
+        ' The name is user name plus date (ddMMyyyy, no '/' of other cultures) and time with ':'
+        ' removed, e.g. a time of 14:05:09 becomes 140509; two jobs by one user in the same second get the same name.
+        Dim neuedatei As String = sk.GetValue("InputPath").ToString & "\" & GlobalDLM.UserName & Now.ToString("ddMMyyyy") & Now.ToLongTimeString.Replace(":", "") & ".tmp"
 
         Dim objWriter As New System.IO.StreamWriter(neuedatei, False, System.Text.Encoding.UTF8()) 'False fuer append=false -> ueberschreiben
 
