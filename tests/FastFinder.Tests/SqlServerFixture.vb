@@ -17,6 +17,8 @@ Public Class SqlServerFixture
     Public ReadOnly ServerName As String
     Public ReadOnly DataFolder As String = Path.Combine(Path.GetTempPath(), "ff-sql-" & Guid.NewGuid().ToString("N"))
     Private ReadOnly Server As Process
+    ''' <summary>The user's server-name setting, given back when the tests end.</summary>
+    Private ReadOnly UsersServerName As String = FastFinderCommons.Configuration.SQLServerNameOfRegistry
 
     Public Sub New()
         Dim l As New TcpListener(IPAddress.Loopback, 0)
@@ -57,6 +59,7 @@ Public Class SqlServerFixture
         SqlClient.SqlConnection.ClearAllPools()
         If Not Server.HasExited Then Server.Kill()
         Server.WaitForExit()
+        If UsersServerName IsNot Nothing Then FastFinderCommons.Configuration.SQLServerNameOfRegistry = UsersServerName
         Try
             Directory.Delete(DataFolder, True)
         Catch ex As IOException
