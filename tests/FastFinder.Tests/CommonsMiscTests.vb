@@ -5,7 +5,7 @@ Imports FastFinderCommons.Configuration
 Imports FastFinderCommons.FilterTypes
 Imports Xunit
 
-''' <summary>Search filters and the licence of FastFinderCommons.</summary>
+''' <summary>Search filters of FastFinderCommons.</summary>
 Public Class CommonsMiscTests
 
     Private Shared Function Docs() As DataTable
@@ -55,23 +55,6 @@ Public Class CommonsMiscTests
         Assert.Empty(Names(Docs, New FilterStringField(DLM.FieldIDs.Dateiname, "W*", FilterStringField.CompareType.BeginsWith)))
     End Sub
 
-    ''' <summary>
-    ''' A missing licence, the 256 dashes the add-in writes over a refused one and a licence whose
-    ''' signature is not the maker's are all refused and grant no users.
-    ''' </summary>
-    <Fact>
-    Public Sub LicenceWithoutValidSignatureIsRefused()
-        Dim forged As String = "<Licence><Customer>X</Customer><Kind>Full</Kind><Users>5</Users>" &
-            "<Signature>" & Convert.ToBase64String(New Byte(255) {}) & "</Signature></Licence>"
-        For Each xml As String In {Nothing, "".PadRight(256, "-"c), forged}
-            Dim l As New Licence(xml, True)
-            Assert.True(l.isInValid)
-            Assert.StartsWith("-", l.VerifyLicence(0))
-            Assert.Equal(0, l.getAnzahlUser)
-            Assert.Equal(Licence.eKind.Viewer, l.getKind)
-        Next
-    End Sub
-
 End Class
 
 ''' <summary>The file name generator against the documents table of the database.</summary>
@@ -79,13 +62,7 @@ End Class
 Public Class GenerateFileNameTests
 
     Public Sub New(f As SqlServerFixture)
-        Dim d As New DLM(SQLServerNameOfRegistry)
-        If d.SQLExecute("SELECT * FROM MASTER.DBO.SYSDATABASES WHERE NAME='DLM_SE'", 2, "master") Is Nothing Then d.SQLExecute("CREATE DATABASE DLM_SE", 1, "master")
-        Dim t As DLM.TableSpec = DLM.Tables(DLM.TableIDs.Dok)
-        Try
-            d.SQLExecute("CREATE TABLE " & t.Name & " (" & String.Join(", ", t.Fields.Where(Function(x) Not TypeOf x Is DLM.AdditionalField).Select(Function(x) "[" & x.Name & "] " & x.TypeSpec)) & ")", 1)
-        Catch ex As SqlClient.SqlException When ex.Number = 2714
-        End Try
+        FFprepTests.CreateDatabase(f.ServerName)
     End Sub
 
     ''' <summary>

@@ -8,18 +8,7 @@ Imports Xunit
 Public Class ConfigTests
 
     Public Sub New(f As SqlServerFixture)
-        CreateConfigTable()
-    End Sub
-
-    ''' <summary>DLM_SE with the settings table, for tests that need no other table.</summary>
-    Friend Shared Sub CreateConfigTable()
-        Dim d As New DLM(SQLServerNameOfRegistry)
-        If d.SQLExecute("SELECT * FROM MASTER.DBO.SYSDATABASES WHERE NAME='DLM_SE'", 2, "master") Is Nothing Then d.SQLExecute("CREATE DATABASE DLM_SE", 1, "master")
-        Dim t As DLM.TableSpec = DLM.Tables(DLM.TableIDs.Config)
-        Try
-            d.SQLExecute("CREATE TABLE " & t.Name & " (" & String.Join(", ", t.Fields.Select(Function(x) "[" & x.Name & "] " & x.TypeSpec)) & ")", 1)
-        Catch ex As SqlClient.SqlException When ex.Number = 2714
-        End Try
+        FFprepTests.CreateDatabase(f.ServerName)
     End Sub
 
     ''' <summary>

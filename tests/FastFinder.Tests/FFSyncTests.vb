@@ -22,14 +22,7 @@ Public Class FFSyncTests
     ''' </summary>
     Public Sub New(f As SqlServerFixture)
         SQLServerNameOfRegistry = f.ServerName
-        If d.SQLExecute("SELECT * FROM MASTER.DBO.SYSDATABASES WHERE NAME='DLM_SE'", 2, "master") Is Nothing Then d.SQLExecute("CREATE DATABASE DLM_SE", 1, "master")
-        For Each t As DLM.TableSpec In DLM.Tables.Values
-            Try
-                d.SQLExecute("CREATE TABLE " & t.Name & " (" & String.Join(", ", t.Fields.Where(Function(x) Not TypeOf x Is DLM.AdditionalField).Select(Function(x) "[" & x.Name & "] " & x.TypeSpec)) & If(t.MoreArgs Is Nothing, "", " " & t.MoreArgs) & ")", 1)
-            Catch ex As SqlClient.SqlException When ex.Number = 2714
-            End Try
-        Next
-        d.SQLExecute("DELETE FROM " & DLM.Tables(DLM.TableIDs.Dok).Name, 1)
+        FFprepTests.CreateDatabase(f.ServerName)
 
         Dim cfg As New ConfigClass
         cfg.Load("")

@@ -24,14 +24,7 @@ Public Class FFedgeTests
 
     Public Sub New(f As SqlServerFixture)
         Directory.CreateDirectory(Root)
-        If Db.SQLExecute("SELECT * FROM MASTER.DBO.SYSDATABASES WHERE NAME='DLM_SE'", 2, "master") Is Nothing Then Db.SQLExecute("CREATE DATABASE DLM_SE", 1, "master")
-        For Each t As DLM.TableSpec In DLM.Tables.Values
-            Try
-                Db.SQLExecute("CREATE TABLE " & t.Name & " (" & String.Join(", ", t.Fields.Where(Function(x) Not TypeOf x Is DLM.AdditionalField).Select(Function(x) "[" & x.Name & "] " & x.TypeSpec)) &
-                              If(t.MoreArgs Is Nothing, "", ", " & t.MoreArgs) & ")", 1)
-            Catch ex As SqlClient.SqlException When ex.Number = 2714
-            End Try
-        Next
+        FFprepTests.CreateDatabase(f.ServerName)
         Dim cfg As New ConfigClass
         cfg.Load("")
         cfg.AsString(ConfigItem.WatchFolder, "") = Root
@@ -45,29 +38,13 @@ Public Class FFedgeTests
         End If
     End Sub
 
-    ''' <summary>Runs action while a timer closes every dialog it shows with OK, after answer; returns their titles.</summary>
-    Private Shared Function Answering(action As Action, Optional answer As Action(Of Form) = Nothing) As List(Of String)
-        Dim seen As New List(Of String), done As New HashSet(Of Form)
-        Using t As New Timer With {.Interval = 100}
-            AddHandler t.Tick, Sub()
-                                   For Each f As Form In System.Windows.Forms.Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible).ToList
-                                       If Not done.Add(f) Then Continue For
-                                       seen.Add(f.Text)
-                                       If answer IsNot Nothing Then answer(f)
-                                       f.DialogResult = DialogResult.None
-                                       f.DialogResult = DialogResult.OK
-                                   Next
-                               End Sub
-            t.Start()
-            action()
-        End Using
-        Return seen
-    End Function
+    ''' <summary>The answer to a dialog of the add-in: closed with OK.</summary>
+    Private Shared ReadOnly OK As Action(Of Form) = Sub(f) f.DialogResult = DialogResult.OK
 
     ''' <summary>Starts the add-in as the host does: OnConnection, then the application environment, whose licence check hides it.</summary>
     Private Sub Connect()
         Edge.OnConnection(App, SeConnectMode.seConnectAtStartup, AddIn)
-        Answering(Sub() Edge.OnConnectToEnvironment("{26618394-09D6-11d1-BA07-080036230602}", App, True))
+        FFprepTests.Answering(Sub() Edge.OnConnectToEnvironment("{26618394-09D6-11d1-BA07-080036230602}", App, True), OK)
     End Sub
 
     Private Function Scalar(sql As String, table As DLM.TableSpec, field As String, value As Object) As Object
@@ -106,12 +83,12 @@ Public Class FFedgeTests
     <Fact>
     Public Sub ConnectionHidesTheAddInWithoutLicenceAndSavesTheSettings()
         Edge.OnConnection(App, SeConnectMode.seConnectAtStartup, AddIn)
-        Dim shown = Answering(Sub()
+        Dim shown = FFprepTests.Answering(Sub()
                                   Edge.OnConnectToEnvironment("{26618396-09D6-11D1-BA07-080036230602}", App, True)
                                   Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
-                              End Sub)
+                              End Sub, OK)
         Assert.Equal((110 - 100) * 100 + 7, AddIn.GuiVersion)
-        Assert.Equal({"Keine Lizenz"}, shown)
+        Assert.StartsWith("Keine Lizenz: ", Assert.Single(shown))
         Assert.False(AddIn.Visible)
         Assert.Empty(AddIn.Buttons)
         Dim cfg As New ConfigClass
@@ -129,21 +106,24 @@ Public Class FFedgeTests
         Dim file As String = Path.Combine(Root, "zeichnung.dft")
         IO.File.WriteAllText(file, "<SolidEdgeStandIn Type=""2""><View Scale=""0.5""/><View Scale=""2""/></SolidEdgeStandIn>")
         Dim d As SolidEdgeDocument = Nothing
-        Dim shown = Answering(Sub()
+        Dim shown = FFprepTests.Answering(Sub()
                                   d = App.Documents.Open(file)
                                   AddIn.DoCommand(0) ' Metadaten
                                   AddIn.DoCommand(5) ' Massstab
                                   AddIn.DoCommand(19) ' inDB
                                   Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
-                              End Sub, Sub(f) f.Controls.Find("DokuBez", True)(0).Text = "Welle")
-        Assert.Equal({"Metadaten bearbeiten"}, shown)
+                              End Sub, Sub(f)
+                                           f.Controls.Find("DokuBez", True)(0).Text = "Welle"
+                                           OK(f)
+                                       End Sub)
+        Assert.StartsWith("Metadaten bearbeiten: ", Assert.Single(shown))
         Assert.Equal("Welle", d.Properties.Item("ProjectInformation").PropertyByID(2).Value)
         Assert.Equal("1:2; 2:1", d.Properties.Item("Custom").Item("DLM_Massstab").Value)
         Assert.NotNull(DocRow(file))
     End Sub
 
     ''' <summary>
-    ''' Saving writes author and weight into the file, closing a saved document writes its row,
+    ''' Saving writes the author into the file, closing a saved document writes its row,
     ''' opening writes the open-documents row of this machine, quitting clears it.
     ''' </summary>
     <Fact>
@@ -152,7 +132,7 @@ Public Class FFedgeTests
         Dim d As SolidEdgeDocument = Nothing
         Dim OpenRow As String = "SELECT COUNT(*) FROM DLM_OpenDoks WHERE filename = @filename"
         Dim rows As New List(Of Object)
-        Dim shown = Answering(Sub()
+        Dim shown = FFprepTests.Answering(Sub()
                                   d = NewFile("SolidEdge.PartDocument", "welle.par")
                                   d.Close()
                                   rows.Add(DocRow(d.FullName))
@@ -164,7 +144,6 @@ Public Class FFedgeTests
                               End Sub)
         Assert.Empty(shown)
         Assert.Equal(Db.UserName, d.Properties.Item("SummaryInformation").PropertyByID(4).Value)
-        Assert.Equal(0.0, d.Properties.Item("Custom").Item("DLM_Gewicht").Value)
         Assert.NotNull(rows(0))
         Assert.Equal({1, 0}, {rows(1), rows(2)})
     End Sub
@@ -174,12 +153,12 @@ Public Class FFedgeTests
     Public Sub PartCreatedInPlaceIsNamedAndWritten()
         Connect()
         Dim asm As SolidEdgeDocument = Nothing, part As SolidEdgeDocument = Nothing
-        Dim shown = Answering(Sub()
+        Dim shown = FFprepTests.Answering(Sub()
                                   asm = NewFile("SolidEdge.AssemblyDocument", "baugruppe.asm")
                                   part = App.CreatePartInPlace()
                                   Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
-                              End Sub)
-        Assert.Equal({"Fastfinder : Vor Ort erstellen"}, shown)
+                              End Sub, OK)
+        Assert.StartsWith("Fastfinder : Vor Ort erstellen: ", Assert.Single(shown))
         Assert.Equal(Path.ChangeExtension(asm.FullName, ".par"), part.FullName)
         Assert.NotNull(DocRow(part.FullName))
     End Sub

@@ -48,12 +48,14 @@ Public Class SEViewerTests
         Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SEViewer.exe") & """ """ & missing & """") With {
             .UseShellExecute = False, .RedirectStandardError = True}
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
+        ' the log is only appended to: this run's lines are those after its present end
+        Dim log As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "BraleVo", "FastFinder", "SEViewerLog.txt")
+        Dim before As Integer = If(File.Exists(log), File.ReadAllText(log).Length, 0)
         Using p As Process = Process.Start(psi)
             p.StandardError.ReadToEnd()
             Assert.True(p.WaitForExit(30000))
         End Using
-        Dim log As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "BraleVo", "FastFinder", "SEViewerLog.txt")
-        Assert.Contains("Start OCX: ", File.ReadAllText(log))
+        Assert.Contains("Start OCX: ", File.ReadAllText(log).Substring(before))
     End Sub
 
     ''' <summary>The form's Load (its files: the test host's arguments); the log it opens is closed again.</summary>

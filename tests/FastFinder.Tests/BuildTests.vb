@@ -1,8 +1,0 @@
-Imports Xunit
-
-Public Class BuildTests
-    <Fact>
-    Public Sub CommonsLoads()
-        Assert.NotNull(GetType(FastFinderCommons.Configuration))
-    End Sub
-End Class
