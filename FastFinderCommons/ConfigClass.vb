@@ -399,14 +399,6 @@ Partial Public Module Configuration
             Return l
         End Function
 
-        Public Shared Function ReadServername() As String
-            Return SQLServerNameOfRegistry
-        End Function
-
-        Public Shared Sub WriteServername(Name As String)
-            SQLServerNameOfRegistry = Name
-        End Sub
-
 #End Region
 
     End Class

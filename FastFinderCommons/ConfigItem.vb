@@ -66,7 +66,6 @@ Partial Public Module Configuration
         DirectoryOfOriginals = WatchFolder
         PfadUnterSuchende = WatchFolder
         WatchFolderCap = WatchFolder
-        WorkspaceRootDirectory = WatchFolder
         DokumentLocalBase = WatchFolder
         TreatAsKomponent = WatchFolder
         LeereDatei = WatchFolder
@@ -286,9 +285,7 @@ Partial Public Module Configuration
         ColorOfFilteredTEXT = 89
         Company = 90
         CompletionTime = 91
-        DLM_CheckOverTypes = 92
         DLM_LongNr = 93
-        DLM_PrefixLength = 94
         DNAssiUeberSondertabellen = 95
         DialogInputDirectory = 96
         DirAsm = 97
@@ -346,9 +343,6 @@ Partial Public Module Configuration
         NameOfSENummer = 149
         NamensgebungAbschalten = 150
         NeueRevision = 151
-        NewDirTrim = 152
-        NewDirTrimString = 153
-        NoPreviewsForSolidEdge = 154
         NonWeldmentTemplate = 155
         NormalEditGui = 156
         P4SE_A = 157

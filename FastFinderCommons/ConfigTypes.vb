@@ -60,19 +60,15 @@ Partial Public Module Configuration
     ''' <summary>Category group: assembly, part or draft categories.</summary>
     Public Enum KatType
         Unknown = 0
-        none = Unknown
         [Assembly] = 1
         Geraet = [Assembly]
         KatTypeBaugruppe = [Assembly]
-        bg = [Assembly]
         Part = 2
         Bauteil = Part
         KatTypeBauteil = Part
-        bt = Part
         Draft = 3
         Zeichnung = Draft
         KatTypeZeichnung = Draft
-        dr = Draft
     End Enum
 
     ''' <summary>Solid Edge document types, with Solid Edge's values.</summary>

@@ -126,7 +126,7 @@ Partial Public Module Configuration
         If IsSEExtension(FileName) Then
             StartSE().Documents.Open(FileName)
         Else
-            Process.Start(FileName)
+            OpenWith(FileName, Nothing, Nothing)
         End If
     End Sub
 
@@ -148,11 +148,6 @@ Partial Public Module Configuration
         End If
         Process.Start(Program.Trim(""""c), args.Trim)
     End Sub
-
-    ''' <summary>Culture of decimal input (the user's culture).</summary>
-    Public Function GetDecimalCulture() As IFormatProvider
-        Return CultureInfo.CurrentCulture
-    End Function
 
 #End Region
 

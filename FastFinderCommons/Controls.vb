@@ -89,6 +89,8 @@ Public Class StatusLabel
         Set(ByVal value As Integer)
             _status = value
             ImageIndex = If(value >= 0 AndAlso value <= 5, value, 7)
+            ' Without UseDescription the text shows the name and number, clear of the icon.
+            Text = "       " & Description & " (" & value & ")"
             Invalidate()
         End Set
     End Property

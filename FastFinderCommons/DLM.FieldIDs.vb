@@ -340,8 +340,8 @@ Partial Public Class DLM
         BaselinedBy
         DateBaselined
         DocReference
-        Changes
-        FilesizeInBytes
+        Changes = RevisionText
+        FilesizeInBytes = 151 ' the number it had, which stored column setups hold
         SEForiegnKeyState
         BearbeitungsZustand
         Lieferadresse

@@ -19,9 +19,9 @@ Partial Public Module Configuration
             _isFolder = IsFolder
         End Sub
 
-        ''' <summary>The file Path\FileName+Extension (Extension with its dot).</summary>
+        ''' <summary>The file Path, the platform's separator, FileName+Extension (Extension with its dot).</summary>
         Public Sub New(Path As String, FileName As String, Extension As String, Base As String)
-            Me.New(Path.TrimEnd(Seps) & "\" & FileName & Extension, Base, False)
+            Me.New(Path.TrimEnd(Seps) & IO.Path.DirectorySeparatorChar & FileName & Extension, Base, False)
         End Sub
 
         Public Shared Widening Operator CType(f As MyFileClass) As String
@@ -152,13 +152,13 @@ Partial Public Module Configuration
         End Sub
 
         ''' <summary>
-        ''' The part of the name below the first watched folder that is a prefix of it (compared
-        ''' without case, in the folder's UNC or drive form); Nothing when none is.
+        ''' The part of the name below the first watched folder that holds it (whole folder names,
+        ''' compared without case, in the folder's UNC or drive form); Nothing when none does.
         ''' </summary>
         Private Function BelowWatchFolder() As String
             For Each w As String In _watchFolders.Split(";"c).Select(Function(x) x.Trim).Where(Function(x) x.Length > 0)
                 Dim p As String = If(unc.isUNC(w), unc.toUNC(RealName), unc.toLocal(RealName))
-                If p.StartsWith(w, StringComparison.OrdinalIgnoreCase) Then Return p.Substring(w.Length).TrimStart(Seps)
+                If p.StartsWith(w, StringComparison.OrdinalIgnoreCase) AndAlso (p.Length = w.Length OrElse Seps.Contains(p(w.Length)) OrElse Seps.Contains(w(w.Length - 1))) Then Return p.Substring(w.Length).TrimStart(Seps)
             Next
             Return Nothing
         End Function

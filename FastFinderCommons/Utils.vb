@@ -15,12 +15,6 @@ Public Module Utils
         Return InputBox.EingabeText(Nothing, Prompt, AllowCancel, Title, [Default])
     End Function
 
-    Public Function IsWinXP() As Boolean
-        With Environment.OSVersion
-            Return .Platform = PlatformID.Win32NT AndAlso .Version.Major = 5 AndAlso .Version.Minor >= 1
-        End With
-    End Function
-
     ''' <summary>Deletes the file, also a read-only one; a missing file is no error, others are thrown.</summary>
     Public Sub DeleteFile(ByVal FileName As String)
         If Not IO.File.Exists(FileName) Then Return

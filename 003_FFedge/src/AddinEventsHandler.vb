@@ -121,12 +121,9 @@ Friend Class AddinEventsHandler
                     NewRevision(doc)
                 Case Commands.inDB
                     SaveDocToDB(doc, False)
-                Case Commands.FFViewer
+                Case Commands.FFViewer, Commands.FFViewerSearch, Commands.FFViewerFilter
+                    ' FastFinder reads no command-line arguments: each of these starts it.
                     OpenWith(Path.Combine(ProgramFolder, "FastFinder.exe"), "", Nothing)
-                Case Commands.FFViewerSearch
-                    OpenWith(Path.Combine(ProgramFolder, "FastFinder.exe"), "", New List(Of String) From {doc.FileName.FullName})
-                Case Commands.FFViewerFilter
-                    OpenWith(Path.Combine(ProgramFolder, "FastFinder.exe"), "/filter", New List(Of String) From {doc.FileName.FullName})
                 Case Commands.debug
                     ' Debug messages go to the log (twTraceListenerName) while this is on.
                     If DbgLevel.ToLower.Contains("debug") Then DbgLevel = "" Else DbgLevel = "debug"

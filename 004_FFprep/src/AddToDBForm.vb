@@ -35,9 +35,9 @@ Public Class AddToDBForm
     Public Overloads Function Execute(pdlm As FastFinderCommons.DLM) As Boolean
         _dlm = pdlm
         trans = FFPrepMain.trans
-        AddToDBForm_Load()
 
         Config.Load("")
+        AddToDBForm_Load()
 
         Dim WatchFolders As String = Config.AsString(ConfigItem.WatchFolder, Nothing)
         ' Splitting twice gives two separate arrays with matching indexes, so the overwrites below
@@ -1189,6 +1189,12 @@ Public Class AddToDBForm
         Dim SelectedFiles As ArrayList = AddToDBErrorsForm.Execute(AddErrorFiles, Config.FirstWatchFolder(), trans)
         ' The counts are read again because the dialog receives the error list itself.
         AddedFilesChanged()
+        ' On retry the remaining files go back into the selection, as with ButtonRetryErrors.
+        If SelectedFiles IsNot Nothing Then
+            SelectedFilesList.Clear()
+            SelectedFilesList.AddRange(SelectedFiles)
+            CurrentPage = PageSelectFiles
+        End If
     End Sub
 
     Private Sub AddedFilesChanged()

@@ -8,15 +8,15 @@ Partial Public Class ConfigForm
 #Region "NEU 8.5.3 ohne verwendet? wegen Umlauten aufgeräumt"
 
     ''' <summary>
-    ''' Runs on every setting change. A changed rename delay marks the user for a database update. A
-    ''' changed column-backed setting relabels the matching column in every loaded user's
-    ''' search-engine column list.
+    ''' Runs on every setting change. A changed rename delay, or a user's group being set or unset,
+    ''' marks the user for a database update. A changed column-backed setting relabels the matching
+    ''' column in every loaded user's search-engine column list.
     ''' </summary>
     Private Sub TempConfig_ValueChangedEx(ByVal Sender As ConfigClass, ByVal which As ConfigItem, ByVal UserName As String, ByVal NewValue As Object) Handles TempConfig.ValueChangedEx
         ' NEU V8.1.0
         ' Wenn Mehrbenutzer und SW_TEMP_UMBENENNUNG_DELAY pro Benutzer ausgewertet werden soll, muss irgendwie nach UserName gefragt werden, ey.
 
-        If which = ConfigItem.SW_TEMP_UMBENENNUNG_DELAY Then
+        If which = ConfigItem.SW_TEMP_UMBENENNUNG_DELAY OrElse which = ConfigItem.UserGroup Then
             ' Es handelt sich um ein neuen Timeout:
             ' Datenbankfelder StatusBisU<NeuerTimeOutfÜrUser> neu anlegen und setzen!
 

@@ -239,9 +239,10 @@ Partial Public Class FFPrepMain
                 ' Shown, and followed by Close, even when the drop failed.
                 MsgBox(trans.Late(636, "Das Programm wird beendet. Bitte erneut starten!"), MsgBoxStyle.Exclamation, trans.Late(637, "Ende"))
                 Close()
+                Return
             End If
         End If
-        ' Refreshes the button text, the Tag and the group states after either branch.
+        ' Refreshes the button text, the Tag and the group states after creating or declining.
         UseNewServer(TextBoxServer.Text)
     End Sub
 
@@ -1070,7 +1071,7 @@ Partial Public Class FFPrepMain
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Critical, trans.Late(15, "Fehler"))
             Finally
-                mydatareader.Close()
+                If mydatareader IsNot Nothing Then mydatareader.Close()
             End Try
 
             ' Erfolg melden

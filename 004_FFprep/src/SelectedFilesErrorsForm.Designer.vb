@@ -45,6 +45,7 @@ Partial Class SelectedFilesErrorsForm
         '
         'Button3
         '
+        Me.Button3.DialogResult = System.Windows.Forms.DialogResult.Cancel
         Me.Button3.Location = New System.Drawing.Point(708, 8)
         Me.Button3.TabIndex = 5
         '

@@ -16,6 +16,8 @@ Public Class SelectedFilesErrorsForm
         Me.Text = trans.Late(640, "Fehlerprotokoll")
 
         Remove.Enabled = False
+        AddHandler ListView1.SelectedIndexChanged, AddressOf ListView1_SelectedIndexChanged
+        AddHandler Remove.Click, AddressOf RemoveClick
         If BasePath.Length = 0 Then
             Label1.Visible = False
         Else
@@ -56,7 +58,7 @@ Public Class SelectedFilesErrorsForm
             End If
             .EndUpdate()
 
-            ' Button2 and Button3 both return OK; closing by the title bar takes the Else branch.
+            ' Button2 returns OK; Button3 and closing by the title bar take the Else branch.
             If Me.ShowDialog() = Windows.Forms.DialogResult.OK Then
                 ' On OK the remaining names are returned for another try and ErrorFiles is
                 ' emptied; otherwise ErrorFiles keeps the remaining entries and Nothing is

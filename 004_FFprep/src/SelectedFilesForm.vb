@@ -65,11 +65,11 @@ Public Class SelectedFilesForm
         End If
     End Sub
 
-    Private Sub ListView1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
+    Protected Sub ListView1_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs)
         Remove.Enabled = ListView1.SelectedIndices.Count > 0
     End Sub
 
-    Private Sub RemoveClick(ByVal sender As Object, ByVal e As System.EventArgs)
+    Protected Sub RemoveClick(ByVal sender As Object, ByVal e As System.EventArgs)
         For Each li As ListViewItem In ListView1.SelectedItems
             li.Remove()
         Next

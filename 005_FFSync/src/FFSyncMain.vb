@@ -957,21 +957,27 @@ Module FFSyncMain
                 If uncPath Is Nothing Then
                     uncPath = unc.toUNC(PathToCheck)
                 End If
-                ' This is a plain case-insensitive prefix test with the entry trimmed. So watch
-                ' folder C:\a\b also matches C:\a\bc\x.
-                If uncPath.ToLower.StartsWith(item.ToLower.Trim) Then
+                ' Whole folder names are compared, without case, with the entry trimmed. So watch
+                ' folder C:\a\b matches C:\a\b\x but not C:\a\bc\x.
+                If isInFolder(uncPath, item) Then
                     Return True
                 End If
             Else
                 If localPath Is Nothing Then
                     localPath = unc.toLocal(PathToCheck)
                 End If
-                If localPath.ToLower.StartsWith(item.ToLower.Trim) Then
+                If isInFolder(localPath, item) Then
                     Return True
                 End If
             End If
         Next
         Return False
+    End Function
+    ''' <summary>Whether the path is the folder (trimmed, without case) or lies below it.</summary>
+    Private Function isInFolder(ByVal PathToCheck As String, ByVal Folder As String) As Boolean
+        Dim f As String = Folder.ToLower.Trim.TrimEnd("\"c, "/"c)
+        Dim p As String = PathToCheck.ToLower
+        Return p.StartsWith(f) AndAlso (p.Length = f.Length OrElse p(f.Length) = "\"c OrElse p(f.Length) = "/"c)
     End Function
     Private Function getWatchFolderOf(ByVal PathToCheck As String, ByVal configWatchFolder As String) As String
         'fuer Pfad PathToCheck wird aus den überwachten Folder in configWatchFolder das Watchfolder
@@ -1028,7 +1034,7 @@ Module FFSyncMain
                 If uncPath Is Nothing Then
                     uncPath = unc.toUNC(PathToCheck)
                 End If
-                If uncPath.ToLower.StartsWith(item.ToLower.Trim) Then
+                If isInFolder(uncPath, item) Then
                     Pathrest = uncPath.Substring(item.Trim.Length)
                     Exit For
                 End If
@@ -1036,7 +1042,7 @@ Module FFSyncMain
                 If localPath Is Nothing Then
                     localPath = unc.toLocal(PathToCheck)
                 End If
-                If localPath.ToLower.StartsWith(item.ToLower.Trim) Then
+                If isInFolder(localPath, item) Then
                     Pathrest = localPath.Substring(item.Trim.Length)
                     Exit For
                 End If
@@ -1046,7 +1052,7 @@ Module FFSyncMain
         ' Worked example: with watch folder E:\a\b and file E:\a\b\c\d\e\f.txt, the rest is
         ' "\c\d\e\f.txt", then "c\d\e\f.txt", then directory "c\d\e". The result is
         ' {"c","d","e","",""}.
-        If Pathrest.StartsWith("\") Then Pathrest = Pathrest.Substring(1)
+        If Pathrest.StartsWith("\") Or Pathrest.StartsWith("/") Then Pathrest = Pathrest.Substring(1)
 
         Pathrest = System.IO.Path.GetDirectoryName(Pathrest)
 
@@ -1059,7 +1065,7 @@ Module FFSyncMain
 
         'E:\a\b\c\d\e\FILE.TXT minus E:\a =
         '        \b\c\d\e\file.txt
-        Dim parts() As String = Pathrest.Split("\"c)
+        Dim parts() As String = Pathrest.Split("\"c, "/"c)
         'parts(0)=  b 
         'parts(1)   c 
         'parts(2)   d

@@ -136,6 +136,14 @@ Public Class ADO_DB
             LoadOrUpdateTable(t.TableName, False)
             t.AcceptChanges()
         Next
+        ' The custom search columns are filled anew, as the first load of each group fills them.
+        For Each DokGruppe As FFViewer.DokGruppenTypes In [Enum].GetValues(GetType(FFViewer.DokGruppenTypes))
+            If Config.AsBoolean(ConfigItem.UseCustomSearchColumns, Nothing) AndAlso ds.Relations.Contains(String.Concat(Tables(1).Name, CStr(CInt(DokGruppe)))) Then
+                For Each dok As DataRow In ds.Tables(DokGruppe.ToString).Rows
+                    AddCustomSearchColumns(dok, DokGruppe)
+                Next
+            End If
+        Next
         If ds.GetChanges Is Nothing Then RaiseEvent neuGeladen(Me) Else ds.AcceptChanges() : RaiseEvent neuGeladen(Me)
         Config.disableConfigChangedEvent()
         Config.AsObject(ConfigItem.AnwenderLetzteAktivitaet, Nothing) = Now()
@@ -172,12 +180,12 @@ Public Class ADO_DB
                             If SEProps.open(Dateiname, False) Then
                                 For i As Integer = 0 To RowChanged.ItemArray.Length - 1
                                     ' Only columns whose current value differs from the original
-                                    ' are written, to both the SQL parameters and the file
-                                    ' properties.
+                                    ' are written, to the SQL parameters and, where the column
+                                    ' has one, to the file property.
                                     If Not RowChanged(i, DataRowVersion.Current).Equals(RowChanged(i, DataRowVersion.Original)) Then
                                         GlobalDLM.SQLParam(Tables(0), TableChanged.Columns(i).ColumnName, RowChanged(i, DataRowVersion.Current))
                                         Dim pset As ColumnConfig = Config.DoKColumnByName(TableChanged.Columns(i).ColumnName)
-                                        SEProps.write(SEPropertySetNames(pset.SEProperty.SetNameId), pset.SEProperty.ID, RowChanged(i, DataRowVersion.Current))
+                                        If pset.SEProperty IsNot Nothing Then SEProps.write(SEPropertySetNames(pset.SEProperty.SetNameId), pset.SEProperty.ID, RowChanged(i, DataRowVersion.Current))
                                     End If
                                 Next
                                 SEProps.close()
@@ -250,8 +258,8 @@ Public Class ADO_DB
         If Not ds.Relations.Contains(String.Concat(Tables(1).Name, CStr(CInt(DokGruppe)))) Then
             Dim link As DataTable = GetOrLoadTable(Tables(1).Name)
             ds.Relations.Add(String.Concat(Tables(1).Name, CStr(CInt(DokGruppe))), tDokTable.Columns(DFN(1)), link.Columns(DFN(1)))
-            ' Custom search columns are filled only when this relation is first created, since
-            ' they read the child rows through it.
+            ' Custom search columns are filled when this relation is first created (and by
+            ' Reload), since they read the child rows through it.
             If Config.AsBoolean(ConfigItem.UseCustomSearchColumns, Nothing) Then
                 For Each dok As DataRow In tDokTable.Rows
                     AddCustomSearchColumns(dok, DokGruppe)

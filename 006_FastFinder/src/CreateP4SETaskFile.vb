@@ -127,18 +127,18 @@ Public Class CreateP4SETaskFile
                     Else
                         '1. Zeile in Drucker.txt nicht gefunden -> im Print4SE ist kein Drucker definiert.
                         MessageBox.Show(trans.Late(1206, "Im Print4SE sind keine Drucker definiert."))
-                        Me.Close()
+                        Me.DialogResult = DialogResult.Cancel
                     End If
                 Else
                     'Drucker.txt nicht gefunden -> im Print4SE wurde noch kein Drucker definiert.
                     MessageBox.Show(trans.Late(1205, "Im Print4SE wurde noch kein Drucker definiert."))
-                    Me.Close()
+                    Me.DialogResult = DialogResult.Cancel
                 End If
             Else
-                Me.Close()
+                Me.DialogResult = DialogResult.Cancel
             End If
         Else
-            Me.Close()
+            Me.DialogResult = DialogResult.Cancel
         End If
     End Sub
 

@@ -134,9 +134,6 @@ Namespace Global
                 p.Show(Usage.Pane, Nothing)
             Next
             MainViewForm.Activate()
-            ' Mono selects the first node of a tree when it makes the tree's window, which sets that
-            ' node's filter; the list starts unfiltered.
-            MainView.filterStop(Me)
         End Sub
 
         ''' <summary>A pane holding Content.</summary>
@@ -227,8 +224,9 @@ Namespace Global
             MainView.SelectRow(Row)
         End Sub
 
+        ''' <summary>A rename planned in the parts list: copy and new revision wait; the new project uses the planned names.</summary>
         Private Sub Usage_XableKopie(ByVal Xable As Boolean) Handles Usage.XableKopie
-            For Each b As MenuModul.MenueItem In CopyButtons
+            For Each b As MenuModul.MenueItem In CopyButtons.Take(2)
                 b.Enabled = Xable
             Next
         End Sub
@@ -304,6 +302,8 @@ Namespace Global
             Button(p, Main.trans.late(101, "Filter entfernen"), 19, Sub() MainView.filterStop(Me))
             p = t.AddPanel(Main.trans.late(44, "Filterfavoriten"))
             FavoritesButton = p.AddSplitButton(Main.trans.late(29, "Favorit anwenden"), 20)
+            ' Its main part has nothing to run of its own: a click on it opens the list too.
+            FavoritesButton.RibbonItem.Style = RibbonButtonStyle.DropDown
             FillFavorites()
             AddHandler Main.Config.ValueChanged, Sub(c, which) If which = ConfigItem.SearchFilterFavorites OrElse which = ConfigItem.AllItems Then FillFavorites()
             Button(p, Main.trans.late(44, "Filterfavoriten"), 21, AddressOf ManageFavorites)
@@ -499,13 +499,57 @@ Namespace Global
             Dim FileName As String = FileOf(Row)
             Select Case Command
                 Case "FFEXPLORER"
-                    Process.Start("explorer.exe", "/select,""" & FileName & """")
+                    ' Off Windows the folder goes to the desktop's opener.
+                    If Environment.OSVersion.Platform = PlatformID.Unix Then OpenWith(IO.Path.GetDirectoryName(FileName), Nothing, Nothing) Else Process.Start("explorer.exe", "/select,""" & FileName & """")
                 Case "FFCOPY"
                     Clipboard.SetFileDropList(New Specialized.StringCollection From {FileName})
+                Case "FFK1"
+                    ' The file name as a new revision names it: document number, separator, revision.
+                    Dim Sep As String = Main.Config.AsString(ConfigItem.SignSeparatorFileName)
+                    ChangeSelectedFiles(Sub(p, f)
+                                            Dim Name As String = IO.Path.GetFileNameWithoutExtension(f)
+                                            Dim i As Integer = If(Sep.Length > 0, Name.LastIndexOf(Sep), -1)
+                                            If i > 0 Then p.write(DLM.FieldIDs.Revision, Name.Substring(i + Sep.Length)) : Name = Name.Substring(0, i)
+                                            p.write(DLM.FieldIDs.DocNumber, Name)
+                                        End Sub)
+                Case "FFK2"
+                    Dim OldName As String = InputBox.EingabeText(Main.trans, Main.trans.late(270, "Name:"), True, Text, "")
+                    Dim NewName As String = If(String.IsNullOrEmpty(OldName), Nothing, InputBox.EingabeText(Main.trans, Main.trans.late(270, "Name:"), True, Text, OldName))
+                    If String.IsNullOrEmpty(NewName) OrElse NewName = OldName Then Return
+                    ChangeSelectedFiles(Sub(p, f)
+                                            Dim v As Object = p.read("Custom", OldName, Nothing)
+                                            If v IsNot Nothing Then p.write("Custom", NewName, v) : p.delete("Custom", OldName)
+                                        End Sub)
+                Case "FFK3"
+                    Dim OldName As String = InputBox.EingabeText(Main.trans, Main.trans.late(270, "Name:"), True, Text, "")
+                    If Not String.IsNullOrEmpty(OldName) Then ChangeSelectedFiles(Sub(p, f) p.delete("Custom", OldName))
+                Case "FFK4"
+                    ' The additional documents (ZusDoku_00..99) are looked for in the document's own folder.
+                    ChangeSelectedFiles(Sub(p, f)
+                                            For i As Integer = 0 To 99
+                                                Dim z As Object = p.read("Custom", "ZusDoku_" & Format(i, "00"), Nothing)
+                                                If z IsNot Nothing Then p.write("Custom", "ZusDoku_" & Format(i, "00"), IO.Path.Combine(IO.Path.GetDirectoryName(f), New MyFileClass(z.ToString, Nothing, False).FileName))
+                                            Next
+                                        End Sub)
                 Case Else
                     If Command.StartsWith("FF") Then Return
                     Process.Start(New ProcessStartInfo(FileName) With {.Verb = Command, .UseShellExecute = True})
             End Select
+        End Sub
+
+        ''' <summary>Changes the properties of each selected document in its file and saves its row anew; the list is reloaded.</summary>
+        Private Sub ChangeSelectedFiles(ByVal Change As Action(Of SEProperties, String))
+            Dim rm As New RevisionManager.Application
+            Dim Save As New SQL_Save(rm)
+            Dim Props As New SEProperties
+            For Each r As DataRow In SelectedRows()
+                Dim f As String = FileOf(r)
+                If Not Props.open(f) Then Continue For
+                Change(Props, f)
+                Save.SaveSEFileInfosToDB(New MyFileClass(f, Main.Config.AsString(ConfigItem.WatchFolder, Nothing), False), CType(rm.Open(f), RevisionManager.Document), Props)
+                Props.close()
+            Next
+            UpdateData()
         End Sub
 #End Region
 

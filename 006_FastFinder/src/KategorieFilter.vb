@@ -45,7 +45,6 @@ Friend Class KategorieFilter
 
         CBAll.Checked = Config.AsBoolean(ConfigItem.CatFilter_UnterKats, Nothing)
 
-        AddHandler TreeView1.AfterSelect, AddressOf TreeView1_AfterSelect
         AddHandler CBAll.CheckedChanged, AddressOf CBAll_CheckedChanged
         AddHandler TreeView1.GotFocus, AddressOf TreeView1_GotFocus
 

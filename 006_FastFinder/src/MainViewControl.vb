@@ -744,7 +744,11 @@ Public Class MainViewControl
 
     Private Sub ReinitColumns()
         For Each G As DataGridView In Grids.Values
+            ' A bound grid takes no new columns under Mono: it is unbound and bound again.
+            Dim Source As Object = G.DataSource
+            G.DataSource = Nothing
             InitColumns(G)
+            G.DataSource = Source
         Next
     End Sub
 

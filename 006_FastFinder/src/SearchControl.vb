@@ -699,7 +699,7 @@ Partial Public Class SearchControl
             If FC.Combinator = CombinatorType.And Then
                 For Each F2 As Filter In FC.Filters
                     If isSearchField(F2) Then
-                        sf.Add(F2)
+                        sf.Add(F2.Copy)
                     Else
                         sf = getFilters(F2, sf)
                     End If
@@ -708,7 +708,7 @@ Partial Public Class SearchControl
                 sf.Clear()
             End If
         Else
-            If isSearchField(F) Then sf.Add(F)
+            If isSearchField(F) Then sf.Add(F.Copy)
         End If
         Return sf
     End Function

@@ -88,13 +88,16 @@ Partial Public Class SEViewer
             If File.Exists(Filename) = False Then TP.BackColor = Color.Red
             TP.Tag = Filename
             ' Only ".dft" files get the draft control. Every other extension gets the part
-            ' control.
+            ' control. It is made at once, so that a viewer that cannot be made (no ActiveX)
+            ' takes the fallback below.
             If Path.GetExtension(Filename).ToLower.Equals(".dft") Then
                 Dim AxSEDraftX1 As New AxSEDRAFTXLib.AxSEDraftX
+                AxSEDraftX1.CreateControl()
                 TP.Controls.Add(AxSEDraftX1)
                 AxSEDraftX1.Dock = DockStyle.Fill
             Else
                 Dim SEpartX1 As New AxSEPARTXLib.AxSEpartX
+                SEpartX1.CreateControl()
                 TP.Controls.Add(SEpartX1)
                 SEpartX1.Dock = DockStyle.Fill
             End If

@@ -216,7 +216,6 @@ End Namespace
 Namespace SolidEdgeDraft
 
     Public Enum SheetFitConstants
-        igFitSheet = 0
         igBestFit = 1
     End Enum
 

@@ -33,26 +33,16 @@ Namespace SolidEdgeFramework
         seConnectAtStartup = 0
         seConnectByUser = 1
         seConnectExternally = 2
-        seConnectAfterCrash = 3
     End Enum
 
     Public Enum SeDisconnectMode
         seDisconnectAtShutdown = 0
-        seDisconnectByUser = 1
-        seDisconnectExternally = 2
     End Enum
 
     Public Enum SeButtonStyle
-        seButtonAutomatic = 0
         seButtonIconOnly = 1
         seButtonText = 2
         seButtonIconText = 3
-    End Enum
-
-    Public Enum SeImageQualityType
-        seImageQualityLow = 1
-        seImageQualityMedium = 2
-        seImageQualityHigh = 3
     End Enum
 
     ''' <summary>The global parameters the stand-in answers (GetGlobalParameter); others give Nothing.</summary>
@@ -74,10 +64,8 @@ Namespace SolidEdgeFramework
     Public Interface ISEApplicationEvents_Event
         Event AfterActiveDocumentChange(theDocument As Object)
         Event AfterDocumentOpen(theDocument As Object)
-        Event AfterNewDocumentOpen(theDocument As Object)
         Event BeforeDocumentClose(theDocument As Object)
         Event BeforeDocumentSave(theDocument As Object)
-        Event AfterDocumentSave(theDocument As Object)
         Event BeforeQuit()
     End Interface
 
@@ -88,7 +76,6 @@ Namespace SolidEdgeFramework
     Public Interface ISEAddInEvents_Event
         Event OnCommand(CommandID As Integer)
         Event OnCommandUpdateUI(CommandID As Integer, ByRef CommandFlags As Integer, ByRef MenuItemText As String, ByRef BitmapID As Integer)
-        Event OnCommandHelp(hFrameWnd As Integer, HelpCommandID As Integer, CommandID As Integer)
     End Interface
 
     ''' <summary>Raises events handler by handler; a handler that throws is logged and the others still run.</summary>
@@ -112,10 +99,8 @@ Namespace SolidEdgeFramework
         Implements ISEApplicationEvents_Event
         Public Event AfterActiveDocumentChange(theDocument As Object) Implements ISEApplicationEvents_Event.AfterActiveDocumentChange
         Public Event AfterDocumentOpen(theDocument As Object) Implements ISEApplicationEvents_Event.AfterDocumentOpen
-        Public Event AfterNewDocumentOpen(theDocument As Object) Implements ISEApplicationEvents_Event.AfterNewDocumentOpen
         Public Event BeforeDocumentClose(theDocument As Object) Implements ISEApplicationEvents_Event.BeforeDocumentClose
         Public Event BeforeDocumentSave(theDocument As Object) Implements ISEApplicationEvents_Event.BeforeDocumentSave
-        Public Event AfterDocumentSave(theDocument As Object) Implements ISEApplicationEvents_Event.AfterDocumentSave
         Public Event BeforeQuit() Implements ISEApplicationEvents_Event.BeforeQuit
         Friend Sub RaiseActiveChange(d As Object)
             Fire(AfterActiveDocumentChangeEvent, New Object() {d})
@@ -123,17 +108,11 @@ Namespace SolidEdgeFramework
         Friend Sub RaiseOpen(d As Object)
             Fire(AfterDocumentOpenEvent, New Object() {d})
         End Sub
-        Friend Sub RaiseNew(d As Object)
-            Fire(AfterNewDocumentOpenEvent, New Object() {d})
-        End Sub
         Friend Sub RaiseBeforeClose(d As Object)
             Fire(BeforeDocumentCloseEvent, New Object() {d})
         End Sub
         Friend Sub RaiseBeforeSave(d As Object)
             Fire(BeforeDocumentSaveEvent, New Object() {d})
-        End Sub
-        Friend Sub RaiseAfterSave(d As Object)
-            Fire(AfterDocumentSaveEvent, New Object() {d})
         End Sub
         Friend Sub RaiseQuit()
             Fire(BeforeQuitEvent, New Object() {})
@@ -156,7 +135,6 @@ Namespace SolidEdgeFramework
         Implements ISEAddInEvents_Event
         Public Event OnCommand(CommandID As Integer) Implements ISEAddInEvents_Event.OnCommand
         Public Event OnCommandUpdateUI(CommandID As Integer, ByRef CommandFlags As Integer, ByRef MenuItemText As String, ByRef BitmapID As Integer) Implements ISEAddInEvents_Event.OnCommandUpdateUI
-        Public Event OnCommandHelp(hFrameWnd As Integer, HelpCommandID As Integer, CommandID As Integer) Implements ISEAddInEvents_Event.OnCommandHelp
         Friend Sub RaiseCommand(id As Integer)
             Fire(OnCommandEvent, New Object() {id})
         End Sub
@@ -233,7 +211,7 @@ Namespace SolidEdgeFramework
     ''' <summary>The stand-in application: its document list, active document and events.</summary>
     <ProgId("SolidEdge.Application")>
     Public Class Application
-        Public Const StandInVersion As String = "110.00.00.119"
+        Public Const StandInVersion As String = "120.0.1"
         Private ReadOnly _events As New ApplicationEvents
         Private ReadOnly _fileUIEvents As New FileUIEvents
         Private ReadOnly _documents As Documents
@@ -283,15 +261,12 @@ Namespace SolidEdgeFramework
                 Return CType(ActiveDocument, SolidEdgeDocument).Windows.Item(1)
             End Get
         End Property
-        ''' <summary>Last command started with StartCommand (the stand-in runs no commands).</summary>
-        Public Property LastCommand As Integer
-
         Public Sub Activate()
             Visible = True
         End Sub
 
+        ''' <summary>The stand-in runs no commands.</summary>
         Public Sub StartCommand(CommandID As Object)
-            LastCommand = CInt(CommandID)
         End Sub
 
         Public Sub GetGlobalParameter(Parameter As ApplicationGlobalConstants, ByRef Value As Object)
@@ -435,7 +410,6 @@ Namespace SolidEdgeFramework
             Dim d = SolidEdgeDocument.Create(_app, data, "")
             d.NewName = SolidEdgeDocument.BaseName(type) & _newCount
             _list.Add(d)
-            _app.Events.RaiseNew(d)
             _app.SetActive(d)
             Return d
         End Function
@@ -546,11 +520,6 @@ Namespace SolidEdgeFramework
                 Return Data.CreatedVersion
             End Get
         End Property
-        Public ReadOnly Property LastSavedVersion As String
-            Get
-                Return Data.SavedVersion
-            End Get
-        End Property
         Public ReadOnly Property Properties As PropertySets
             Get
                 Return New PropertySets(Me)
@@ -585,7 +554,7 @@ Namespace SolidEdgeFramework
             App.SetActive(Me)
         End Sub
 
-        ''' <summary>Raises BeforeDocumentSave, writes the file and raises AfterDocumentSave.</summary>
+        ''' <summary>Raises BeforeDocumentSave and writes the file.</summary>
         Public Sub Save()
             If _fullName.Length = 0 Then Throw New COMException("The document has no file name yet; use SaveAs.", &H80004005)
             WriteTo(_fullName, True)
@@ -593,13 +562,14 @@ Namespace SolidEdgeFramework
 
         Public Sub SaveAs(NewName As String, Optional ReplaceExistingFile As Object = Nothing)
             Dim full = FileData.FullPath(NewName)
-            Dim old = _fullName
+            Dim old = _fullName, wasReadOnly = [ReadOnly]
+            ' A read-only document is saved under another name; only its own file is refused (WriteTo).
+            If Not String.Equals(full, old, StringComparison.OrdinalIgnoreCase) Then [ReadOnly] = False
             _fullName = full
             Try
                 WriteTo(full, True)
-                [ReadOnly] = False
             Catch
-                _fullName = old
+                _fullName = old : [ReadOnly] = wasReadOnly
                 Throw
             End Try
         End Sub
@@ -614,11 +584,12 @@ Namespace SolidEdgeFramework
             If [ReadOnly] AndAlso String.Equals(file, _fullName, StringComparison.OrdinalIgnoreCase) Then Throw New COMException("The document is read-only.", &H80030005)
             Data.SavedVersion = App.Version
             If Data.CreatedVersion.Length = 0 Then Data.CreatedVersion = App.Version
+            ' Creation and save time (SummaryInformation 12 and 13), as Solid Edge sets them on saving.
+            Dim si = Data.GetSet("SummaryInformation")
+            If PropStore.ById(si, 12).Value Is Nothing Then PropStore.SetValue(si, PropStore.ById(si, 12), Now)
+            PropStore.SetValue(si, PropStore.ById(si, 13), Now)
             Data.Save(file)
-            If raise Then
-                Dirty = False
-                App.Events.RaiseAfterSave(Me)
-            End If
+            If raise Then Dirty = False
         End Sub
 
         ''' <summary>Raises BeforeDocumentClose, saves when asked to and removes the document.</summary>
@@ -659,10 +630,8 @@ Namespace SolidEdgeFramework
     End Class
 
     Public Class View
-        ''' <summary>Times Fit was called (the stand-in draws nothing).</summary>
-        Public Property FitCount As Integer
+        ''' <summary>The stand-in draws nothing.</summary>
         Public Sub Fit()
-            FitCount += 1
         End Sub
     End Class
 
@@ -843,11 +812,6 @@ Namespace SolidEdgeFramework
                 Return Item.Name
             End Get
         End Property
-        Public ReadOnly Property Formula As String
-            Get
-                Return Item.Formula
-            End Get
-        End Property
         Public Property Value As Double
             Get
                 Return Item.Value
@@ -931,7 +895,7 @@ Namespace SolidEdgeStandIn
         ''' <summary>Names of the standard properties, by set and ID (OLE summary information and Solid Edge project information).</summary>
         Private ReadOnly StandardNames As New Dictionary(Of String, String) From {
             {"SummaryInformation|2", "Title"}, {"SummaryInformation|3", "Subject"}, {"SummaryInformation|4", "Author"}, {"SummaryInformation|5", "Keywords"},
-            {"SummaryInformation|6", "Comments"}, {"SummaryInformation|7", "Template"}, {"SummaryInformation|8", "Last Author"}, {"SummaryInformation|9", "Revision Number"},
+            {"SummaryInformation|6", "Comments"}, {"SummaryInformation|7", "Template"}, {"SummaryInformation|8", "Last Author"}, {"SummaryInformation|9", "Revision Number"}, {"SummaryInformation|12", "Create Time"}, {"SummaryInformation|13", "Last Save Time"},
             {"SummaryInformation|18", "Application Name"}, {"DocumentSummaryInformation|2", "Category"}, {"DocumentSummaryInformation|14", "Manager"},
             {"DocumentSummaryInformation|15", "Company"}, {"ExtendedSummaryInformation|8", "Status"}, {"MechanicalModeling|2", "Material"}, {"ProjectInformation|2", "Document Number"}, {"ProjectInformation|3", "Revision"}, {"ProjectInformation|4", "Project Name"}}
 

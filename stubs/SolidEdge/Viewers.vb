@@ -5,7 +5,7 @@
 Imports System.ComponentModel
 
 Namespace SEPARTXLib
-    <ComImport, Guid("E03935A3-FBAD-11D0-8AC7-0800362FB302"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)>
+    <ComImport, Guid("9D1DFB6D-ADF6-43ED-8AAA-A98CF8A57527"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)>
     Public Interface _DSEpartX
         <DispId(1)> Property DisplayMode As String
         <DispId(2)> Property ViewType As String
@@ -31,7 +31,7 @@ Namespace SEPARTXLib
         <DispId(-552)> Sub AboutBox()
     End Interface
 
-    <ComImport, Guid("E03935A4-FBAD-11D0-8AC7-0800362FB302"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)>
+    <ComImport, Guid("D32C98AD-2A8B-4685-8E77-0409C478B41B"), InterfaceType(ComInterfaceType.InterfaceIsIDispatch)>
     Public Interface _DSEpartXEvents
         <DispId(-609)> Sub ReadyStateChange(readyState As Integer)
     End Interface

@@ -246,9 +246,6 @@ Public Class HostForm
     Private Sub Events_AfterDocumentOpen(d As Object) Handles Events.AfterDocumentOpen
         WriteLog("AfterDocumentOpen: " & CType(d, SolidEdgeDocument).FullName)
     End Sub
-    Private Sub Events_AfterNewDocumentOpen(d As Object) Handles Events.AfterNewDocumentOpen
-        WriteLog("AfterNewDocumentOpen: " & CType(d, SolidEdgeDocument).Name)
-    End Sub
     Private Sub Events_BeforeDocumentSave(d As Object) Handles Events.BeforeDocumentSave
         WriteLog("BeforeDocumentSave: " & CType(d, SolidEdgeDocument).Name)
     End Sub

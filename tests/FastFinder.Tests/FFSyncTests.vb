@@ -55,7 +55,9 @@ Public Class FFSyncTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        Directory.Delete(Folder, True)
+        For Each f As String In {Folder, Folder & "2", Folder & "_private"}.Where(AddressOf Directory.Exists)
+            Directory.Delete(f, True)
+        Next
     End Sub
 
     ''' <summary>Runs FFSync.exe with the arguments; its exit code and console output.</summary>
@@ -79,7 +81,8 @@ Public Class FFSyncTests
     ''' <summary>
     ''' Without a folder FFSync scans the first watched folder: CAD files come in with their
     ''' properties (a mapped custom property in its column, the others as rows of their own) and
-    ''' links, other files when their type is listed; exit code 0.
+    ''' links, other files when their type is listed, each with its folder levels below the watched
+    ''' folder; exit code 0.
     ''' </summary>
     <Fact>
     Public Sub NewFilesAreAddedWithPropertiesAndLinks()
@@ -88,6 +91,7 @@ Public Class FFSyncTests
         Assert.Contains("5 neue Dateien", r.Item2)
         Assert.Equal("Welle", Value("Titel", "welle.par"))
         Assert.Equal("rot", Value("Custom01", "welle.par"))
+        Assert.Equal({"Proj", "Sub", ""}, {"Ebene1", "Ebene2", "Ebene3"}.Select(Function(c) Value(c, "welle.par")))
         d.SQLParam(DLM.Tables(DLM.TableIDs.DokUserProperty), "Name", "Laenge")
         Assert.Equal(120.5, d.SQLExecute("SELECT WertDouble FROM DLM_Benutzereigenschaften WHERE Name = @Name", 2))
         d.SQLParam(DLM.Tables(DLM.TableIDs.AsmLink), "LinkDateiname", "welle.par")
@@ -131,11 +135,27 @@ Public Class FFSyncTests
         Assert.Null(Value("Dateiname", "notes.txt"))
     End Sub
 
-    ''' <summary>A folder outside the watched folders is not scanned: exit code 1.</summary>
+    ''' <summary>
+    ''' A folder outside the watched folders is not scanned, nor one whose name only begins with a
+    ''' watched folder's: exit code 1. A watched folder whose name begins with another's gives its
+    ''' files the levels below itself.
+    ''' </summary>
     <Fact>
     Public Sub FolderOutsideWatchFoldersIsNotScanned()
         Dim r = Run(Path.GetTempPath())
         Assert.Equal(1, r.Item1)
         Assert.Null(Value("Dateiname", "spec.pdf"))
+        Dim cfg As New ConfigClass
+        cfg.Load("")
+        cfg.AsString(ConfigItem.WatchFolder, "") = Folder & ";" & Folder & "2"
+        cfg.Save(d)
+        For Each f As String In {Path.Combine(Folder & "2", "Teile", "plan.pdf"), Path.Combine(Folder & "_private", "secret.pdf")}
+            Directory.CreateDirectory(Path.GetDirectoryName(f))
+            File.WriteAllText(f, "%PDF-1.4")
+        Next
+        Assert.Equal(1, Run(Folder & "_private").Item1)
+        Assert.Null(Value("Dateiname", "secret.pdf"))
+        Assert.Equal(0, Run(Folder & "2").Item1)
+        Assert.Equal("Teile", Value("Ebene1", "plan.pdf"))
     End Sub
 End Class

@@ -87,7 +87,7 @@ Public Class FFedgeTests
                                   Edge.OnConnectToEnvironment("{26618396-09D6-11D1-BA07-080036230602}", App, True)
                                   Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
                               End Sub, OK)
-        Assert.Equal((110 - 100) * 100 + 7, AddIn.GuiVersion)
+        Assert.Equal((120 - 100) * 100 + 7, AddIn.GuiVersion)
         Assert.StartsWith("Keine Lizenz: ", Assert.Single(shown))
         Assert.False(AddIn.Visible)
         Assert.Empty(AddIn.Buttons)
@@ -123,8 +123,9 @@ Public Class FFedgeTests
     End Sub
 
     ''' <summary>
-    ''' Saving writes the author into the file, closing a saved document writes its row,
-    ''' opening writes the open-documents row of this machine, quitting clears it.
+    ''' Saving writes the author into the file, closing a saved document writes its row (with the
+    ''' file's creation and save time), opening writes the open-documents row of this machine,
+    ''' quitting clears it.
     ''' </summary>
     <Fact>
     Public Sub DocumentEventsWritePropertiesAndRows()
@@ -146,7 +147,82 @@ Public Class FFedgeTests
         Assert.Equal(Db.UserName, d.Properties.Item("SummaryInformation").PropertyByID(4).Value)
         Assert.NotNull(rows(0))
         Assert.Equal({1, 0}, {rows(1), rows(2)})
+        For Each column As String In {"Erstellt", "Gespeichert"}
+            Assert.IsType(Of Date)(Scalar("SELECT " & column & " FROM DLM_Dokumente WHERE PathAndName = @PathAndName", DLM.Tables(0), "PathAndName", New MyFileClass(d.FullName, Root, False).FullName))
+        Next
     End Sub
+
+    ''' <summary>A released (read-only) part is revised: "Revision" saves welle-B.par as welle-C.par, available again.</summary>
+    <Fact>
+    Public Sub ReleasedPartIsRevisedUnderTheNextRevision()
+        Connect()
+        Dim d As SolidEdgeDocument = NewFile("SolidEdge.PartDocument", "welle-B.par")
+        d.Properties.Item("ProjectInformation").PropertyByID(3).Value = "B"
+        d.Status = DocumentStatus.igStatusReleased
+        d.Close(True)
+        Dim released As String = d.FullName
+        File.SetAttributes(released, FileAttributes.ReadOnly)
+        Dim shown = FFprepTests.Answering(Sub()
+                                  d = App.Documents.Open(released)
+                                  AddIn.DoCommand(13) ' Revision
+                                  Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
+                              End Sub, OK)
+        Assert.StartsWith("Neue Revision erstellen: ", Assert.Single(shown))
+        Assert.Equal(released.Replace("welle-B.par", "welle-C.par"), d.FullName)
+        Assert.True(File.Exists(d.FullName))
+        Assert.Equal(DocumentStatus.igStatusAvailable, d.Status)
+    End Sub
+
+    ''' <summary>
+    ''' The program buttons start FastFinder (FFViewer and its search and filter buttons, without
+    ''' arguments: it reads none) and FFprep (Excel import/export) from the add-in's folder, where
+    ''' the build puts them beside the add-in as an installation does.
+    ''' </summary>
+    <Fact>
+    Public Sub ProgramButtonsStartTheProgramsBesideTheAddIn()
+        Dim built As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "FFedge", "bin", "Debug", "net48")
+        If Not Directory.Exists(built) Then built = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "003_FFedge", "src", "bin", "Debug", "net48")
+        Assert.True(File.Exists(Path.Combine(built, "FFedge.dll")), built)
+        Assert.True(File.Exists(Path.Combine(built, "FastFinder.exe")) AndAlso File.Exists(Path.Combine(built, "FFprep.exe")))
+        Connect()
+        Dim started As New List(Of String)
+        Dim shown = FFprepTests.Answering(Sub()
+                                  NewFile("SolidEdge.PartDocument", "welle.par")
+                                  For Each cmd As Integer In {14, 15, 16, 1} ' FFViewer, FFViewerSearch, FFViewerFilter, ImportExport
+                                      Dim before As List(Of Integer) = Process.GetProcesses().Select(Function(p) p.Id).ToList
+                                      AddIn.DoCommand(cmd)
+                                      started.Add(StartedProgram(before))
+                                  Next
+                                  Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
+                              End Sub)
+        Assert.Empty(shown)
+        Assert.Equal({"FastFinder.exe", "FastFinder.exe", "FastFinder.exe", "FFprep.exe"}, started)
+    End Sub
+
+    ''' <summary>
+    ''' The program a command started from the add-in's folder, with its arguments (its command
+    ''' line from /proc, after the program); the process is ended at once.
+    ''' </summary>
+    Private Shared Function StartedProgram(before As List(Of Integer)) As String
+        Dim folder As String = Path.GetDirectoryName(GetType(FFedge.Addin).Assembly.Location)
+        Dim Until As Date = Now.AddSeconds(20)
+        Do
+            For Each p As Process In Process.GetProcesses().Where(Function(x) Not before.Contains(x.Id))
+                Dim args As String()
+                Try
+                    args = File.ReadAllText("/proc/" & p.Id & "/cmdline").TrimEnd(ChrW(0)).Split(ChrW(0))
+                Catch ex As IOException
+                    Continue For
+                End Try
+                Dim i As Integer = Array.FindIndex(args, Function(a) a.EndsWith(".exe") AndAlso Path.GetDirectoryName(Path.GetFullPath(a)) = folder)
+                If i < 0 Then Continue For
+                p.Kill()
+                Return String.Join(" ", {Path.GetFileName(args(i))}.Concat(args.Skip(i + 1)))
+            Next
+            Threading.Thread.Sleep(100)
+        Loop Until Now > Until
+        Return Nothing
+    End Function
 
     ''' <summary>A part created in place gets its name from CreateInPlacePartForm and its row when it opens.</summary>
     <Fact>

@@ -224,15 +224,17 @@ Public Class FFprepTests
         Assert.Equal(Fx.ServerName.Replace("localhost", "127.0.0.1"), SQLServerNameOfRegistry)
     End Sub
 
-    ''' <summary>Job 4: "Entfernen" asks, drops the database and ends the program.</summary>
+    ''' <summary>Job 4: "Entfernen" asks, drops the database and ends the program there, without asking for a language when none is set.</summary>
     <Fact>
     Public Sub RemoveDatabaseAsksDropsItAndEnds()
         CreateDatabase(Fx.ServerName)
         Dim main = StartMain()
+        CType(Member(main, "trans"), TranslationClass).Language = ""
         Dim shown = Answering(Sub() Member(main, "btnCreateDelete").PerformClick(), Press("Yes"), Press("OK"))
         SqlClient.SqlConnection.ClearAllPools()
         Assert.StartsWith("Wirklich entfernen?", shown(0))
         Assert.StartsWith("Ende: Das Programm wird beendet", shown(1))
+        Assert.Equal(2, shown.Count)
         Assert.True(main.IsDisposed)
         Assert.Null(Db.SQLExecute("SELECT * FROM MASTER.DBO.SYSDATABASES WHERE NAME='DLM_SE'", 2, "master"))
     End Sub
@@ -253,8 +255,9 @@ Public Class FFprepTests
     End Function
 
     ''' <summary>
-    ''' Job 5: the settings window binds its controls to the settings and writes changes back;
-    ''' then the licence check asks for a licence file and, with none, refuses the window.
+    ''' Job 5: the settings window binds its controls to the settings and writes changes back, its
+    ''' permission rows each showing their status; then the licence check asks for a licence file
+    ''' and, with none, refuses the window.
     ''' </summary>
     <Fact>
     Public Sub ConfigureBindsTheSettingsThenRefusesWithoutLicence()
@@ -268,6 +271,7 @@ Public Class FFprepTests
         Assert.Equal({"/a", "/b"}, Member(f, "gbWatchFolder").Items)
         Assert.Equal({"Welle", "Nabe"}, Member(f, "gbSchluesselwoerterList").Items)
         Assert.Equal("M", Member(f, "TextBoxManager").Text)
+        Assert.Equal("       Ungültig (5)", Member(Member(f, "AnwenderStatus5Perm"), "StatusLabel2").Text)
         Member(f, "TextBoxManager").Text = "N"
         Member(f, "gbWatchFolder").Items = New String() {" /c ", "", "/d"}
         [Call](f, "StringList_Changed", Member(f, "gbWatchFolder"))
@@ -277,8 +281,9 @@ Public Class FFprepTests
     End Sub
 
     ''' <summary>
-    ''' Job 5, users (behind the licence check): adding a user creates his login (AddUserForm),
-    ''' giving him a group creates his database user in that role, removing him drops both.
+    ''' Job 5, users (behind the licence check): a user added (his login by AddUserForm) and made
+    ''' Prüfer has, after OK, his database user in the Prüfer role; removed, after OK, he has
+    ''' neither database user nor login.
     ''' </summary>
     <Fact>
     Public Sub UserGetsLoginAndDatabaseUserAndIsRemoved()
@@ -286,18 +291,47 @@ Public Class FFprepTests
         Configure()
         Dim f As New FFprep.ConfigForm
         Answering(Sub() f.Execute(Db), Press("Cancel"), Press("OK"))
+        ' "Hinzufügen" as its click goes on when the licence allows another user
         Dim add As New FFprep.AddUserForm With {.UserName = "anna"}
-        Answering(Sub() add.Execute(Db, Nothing), Press("OK"))
-        Assert.Empty(Answering(Sub() [Call](f, "UpdateDBUser", "anna", UserGroup.Prüfer)))
+        Answering(Sub() add.Execute(Db, CType(Member(f, "TempConfig"), ConfigClass)), Press("OK"))
+        OnUsersTab(f, Sub()
+                          [Call](f, "CreateUser", "anna", False)
+                          Member(f, "cbGroup").SelectedIndex = UserGroup.Prüfer
+                      End Sub)
         Using c As New SqlClient.SqlConnection("Data Source=" & Fx.ServerName & ";Initial Catalog=DLM_SE;User ID=anna;Password=anna")
             c.Open()
         End Using
-        Const member As String = "SELECT count(*) FROM sysmembers m JOIN sysusers u ON u.uid = m.memberuid JOIN sysusers r ON r.uid = m.groupuid WHERE u.name = 'anna' AND r.name = 'DLM_SldEdgePruefer'"
-        Assert.Equal(1, CInt(Db.SQLExecute(member, 2)))
+        Const inRole As String = "SELECT count(*) FROM sysmembers m JOIN sysusers u ON u.uid = m.memberuid JOIN sysusers r ON r.uid = m.groupuid WHERE u.name = 'anna' AND r.name = 'DLM_SldEdgePruefer'"
+        Assert.Equal(1, CInt(Db.SQLExecute(inRole, 2)))
         SqlClient.SqlConnection.ClearAllPools()
-        Assert.Empty(Answering(Sub() [Call](f, "RemoveDBUser", "anna")))
+        Dim again As New FFprep.ConfigForm
+        Answering(Sub() again.Execute(Db), Press("Cancel"), Press("OK"))
+        ' choosing anna tells that the (missing) licence allows no more users; "Entfernen" asks
+        OnUsersTab(again, Sub()
+                              CType(Member(again, "UserList"), ListView).Items.Cast(Of ListViewItem).First(Function(i) i.Text = "anna").Selected = True
+                              Member(again, "BtnEntfernen").PerformClick()
+                          End Sub, Press("OK"), Press("Yes"))
         Assert.Equal(0, CInt(Db.SQLExecute("SELECT count(*) FROM sysusers WHERE name = 'anna'", 2)))
         Assert.Equal(0, CInt(Db.SQLExecute("SELECT count(*) FROM master.dbo.syslogins WHERE name = 'anna'", 2, "master")))
+    End Sub
+
+    ''' <summary>
+    ''' The settings window as Execute shows it behind the licence check, on its users tab: use,
+    ''' then OK, after which Execute gives each user marked for the database his role there (or
+    ''' drops him when he has no group) and saves the settings.
+    ''' </summary>
+    Private Shared Sub OnUsersTab(f As FFprep.ConfigForm, use As Action, ParamArray answers() As Action(Of Form))
+        Dim onTab As Action(Of Form) = Sub(w)
+                                           Member(f, "tcConfig").SelectedTab = Member(f, "tpBenutzer")
+                                           use()
+                                           f.DialogResult = DialogResult.OK
+                                       End Sub
+        Answering(Sub() f.ShowDialog(), {onTab}.Concat(answers).ToArray)
+        Dim temp As ConfigClass = CType(Member(f, "TempConfig"), ConfigClass)
+        For Each usr As String In CType(Member(f, "UpdateDatabaseUsers"), ArrayList)
+            If temp.IsSet(ConfigItem.UserGroup, usr) Then [Call](f, "UpdateDBUser", usr, temp.AsInteger(ConfigItem.UserGroup, usr)) Else [Call](f, "RemoveDBUser", usr)
+        Next
+        temp.Save(CType(Member(f, "_dlm"), DLM))
     End Sub
 
     ''' <summary>Writes a CAD file through the Solid Edge stand-in, with an occurrence or a custom property if given.</summary>
@@ -329,7 +363,9 @@ Public Class FFprepTests
     ''' <summary>
     ''' Job 6: a folder with its subfolders under the watched folder and a file from outside, copied
     ''' in: each CAD file's row, its user properties and its links come through the stand-ins; a
-    ''' file of a type the settings allow is added too.
+    ''' file of a type the settings allow is added too. The hint names the watched folder. Two files
+    ''' gone while adding fail; their error list, closed, keeps them; one discarded there, the
+    ''' other is added on "erneut hinzufügen".
     ''' </summary>
     <Fact>
     Public Sub AddDocumentsWritesRowsUserPropertiesAndLinks()
@@ -341,22 +377,41 @@ Public Class FFprepTests
         Dim outside As String = Path.Combine(Path.GetTempPath(), "ff-out-" & Guid.NewGuid.ToString("N"), "fremd.par")
         CadFile(app, "SolidEdge.PartDocument", outside)
         File.WriteAllText(Path.Combine(Root, "notiz.txt"), "x")
+        Dim gone As String() = {Path.Combine(Root, "a.par"), Path.Combine(Root, "b.par")}
+        For Each f As String In gone
+            CadFile(app, "SolidEdge.PartDocument", f)
+        Next
         Member(GetType(FFprep.FFPrepMain), "OpenSolidEdgeFiles").FileName = outside
         Dim main = StartMain()
+        Dim hint As String = Nothing, failed As String = Nothing
         Try
             Answering(Sub() Member(main, "btnAddToDB").PerformClick(),
                       Sub(w)
+                          hint = Member(w, "LabelWatchFolder").Text
                           Member(w, "MI_DoFolderAndSubFolders").PerformClick()
                           Member(w, "MI_DoOnlyFiles").PerformClick()
+                          Array.ForEach(gone, Sub(f) File.Move(f, f & "~"))
+                          Member(w, "ButtonNext").PerformClick()
+                          Array.ForEach(gone, Sub(f) File.Move(f & "~", f))
+                          Member(w, "ButtonSeeErrors").PerformClick()
+                          failed = Member(w, "LabelFailedFiles").Text
+                          Member(w, "ButtonSeeErrors").PerformClick()
                           Member(w, "ButtonNext").PerformClick()
                           Member(w, "ButtonCancel").PerformClick()
-                      End Sub, Press("OK"), Press("Open"), Press("Yes"), Press("OK"))
+                      End Sub, Press("OK"), Press("Open"), Press("Yes"), Press("OK"), Press("Schließen"),
+                      Sub(e)
+                          CType(Member(e, "ListView1"), ListView).Items.Cast(Of ListViewItem).First(Function(i) i.Text = "b.par").Selected = True
+                          Press("Auswahl verwerfen")(e)
+                          Press("Restliche Dateien erneut hinzufügen")(e)
+                      End Sub)
         Finally
             main.Close()
             Directory.Delete(Path.GetDirectoryName(outside), True)
         End Try
+        Assert.Contains(Root, hint)
+        Assert.Equal("2", failed)
         Assert.True(File.Exists(Path.Combine(Root, "fremd.par")))
-        Assert.Equal({"bg.asm", "fremd.par", "notiz.txt", "teil.par"}, Rows("SELECT Dateiname FROM DLM_Dokumente ORDER BY Dateiname"))
+        Assert.Equal({"a.par", "bg.asm", "fremd.par", "notiz.txt", "teil.par"}, Rows("SELECT Dateiname FROM DLM_Dokumente ORDER BY Dateiname"))
         Assert.Equal({"Farbe"}, Rows("SELECT Name FROM DLM_Benutzereigenschaften"))
         Assert.Equal({"teil.par"}, Rows("SELECT LinkDateiname FROM DLM_Links_Baugruppe"))
     End Sub
@@ -403,7 +458,8 @@ Public Class FFprepTests
     ''' <summary>
     ''' Job 8: sheet formats are read from an Excel file and title-block properties written to one
     ''' through OleDb; without the Windows provider each ends in the program's own error message
-    ''' (the import has emptied the sheet formats before, as it does).
+    ''' (the import has emptied the sheet formats before, as it does). The category import (its
+    ''' menu's "Bauteile") shows its one error, no second one of closing the reader.
     ''' </summary>
     <Fact>
     Public Sub ExcelImportAndExportEndInTheirErrorMessages()
@@ -415,10 +471,14 @@ Public Class FFprepTests
         Dim main = StartMain()
         Dim import = Answering(Sub() Member(main, "btnBlattformate").PerformClick(), Press("Open", Path.Combine(Root, "Blattformat.xls")), Press("OK"))
         Dim export = Answering(Sub() Member(main, "btnEigenschaftenExport").PerformClick(), Press("Save", Path.Combine(Root, "Properties.xls")), Press("OK"))
+        File.WriteAllText(Path.Combine(Root, "Kategorien_Bauteile.xls"), "")
+        ' what the menu item "Bauteile" of "Kategorisierung einlesen..." calls (Mono's pop-up menu waits for a click)
+        Dim categories = Answering(Sub() [Call](main, "einlesenKategorisierung", KatType.KatTypeBauteil), Press("Open", Path.Combine(Root, "Kategorien_Bauteile.xls")), Press("Yes"), Press("OK"))
         main.Close()
         Assert.Equal("Fehler: Die Blattformate können nicht eingelesen werden.", import(1))
         Assert.Equal(0, CInt(Db.SQLExecute("SELECT count(*) FROM " & DLM.Tables(11).Name, 2)))
         Assert.Equal("Fehler: Unerwarteter Ausnahemfehler beim Schreiben der Eigenschaften.", export(1))
+        Assert.Single(categories.Where(Function(x) x.StartsWith("Fehler: ")))
     End Sub
 
     ''' <summary>

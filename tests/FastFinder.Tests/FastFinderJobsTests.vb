@@ -6,7 +6,8 @@ Imports Xunit
 ''' <summary>
 ''' The rest of jobs 1, 6 and 9 of the main program, started as in FastFinderTests (behind the
 ''' licence check, on the SQL Server stand-in with the documents of FastFinderTests.Prepare): the
-''' documents open in the CAD program, the rename in the parts list and the column setup.
+''' documents open in the CAD program, the rename in the parts list, Print4SE, the copy into the
+''' source folder, the new revision, the file's context menu and the column setup.
 ''' </summary>
 <Collection("SqlServer")>
 Public Class FastFinderJobsTests
@@ -68,6 +69,8 @@ Public Class FastFinderJobsTests
                                   FFprepTests.Press("OK")(w)
                               End Sub, FFprepTests.Press("OK", "welle_neu"))
         Assert.EndsWith("--> welle_neu.par", node.Text)
+        Dim projectButtons = CType(FastFinderTests.M(Viewer, "CopyButtons"), FastFinder.MenuModul.MenueItem())
+        Assert.Equal({False, False, True}, projectButtons.Select(Function(b) b.MenuItem.Enabled))
         Dim d As New DLM(SQLServerNameOfRegistry)
         d.SQLParam(DLM.Tables(0), "PNMD5", DLM.Checksum(Path.Combine(FastFinderTests.Root, "welle_neu.par")))
         Assert.Equal("dummy", d.SQLExecute("SELECT " & DLM.DFN(DLM.FieldIDs.Sachnummer) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", 2))
@@ -87,6 +90,8 @@ Public Class FastFinderJobsTests
         End Using
         Try
             Viewer = FastFinderTests.StartViewer()
+            FastFinderTests.Call(FastFinderTests.M(Viewer, "MainView"), "SelectRow", FastFinderTests.Row("welle.par"))
+            Assert.Empty(FFprepTests.Answering(Sub() FastFinderTests.Command(Viewer, "Print4SE Druckauftrag")))
             FastFinderTests.Call(FastFinderTests.M(Viewer, "MainView"), "SelectRow", FastFinderTests.Row("getriebe.dft"))
             FFprepTests.Answering(Sub() FastFinderTests.Command(Viewer, "Print4SE Druckauftrag"),
                                   Sub(w)
@@ -98,6 +103,80 @@ Public Class FastFinderJobsTests
         End Try
         Dim job As String = File.ReadAllText(Assert.Single(Directory.GetFiles(input, "*.sep")))
         Assert.Matches("^[^;]*getriebe\.dft;Plotter A0;;;;-?\d+;;1;n;;;;j;;\r?\n$", job)
+    End Sub
+
+    ''' <summary>Copying the assembly into its own folder copies nothing (source = target) and keeps the sources.</summary>
+    <Fact>
+    Public Sub CopyIntoTheSourceFolderKeepsTheSources()
+        Viewer = FastFinderTests.StartViewer()
+        FastFinderTests.Call(FastFinderTests.M(Viewer, "MainView"), "SelectRow", FastFinderTests.Row("getriebe.asm"))
+        FFprepTests.Answering(Sub() FastFinderTests.Command(Viewer, "Kopieren"),
+                              Sub(w)
+                                  CType(FastFinderTests.M(w, "dstPath"), TextBox).Text = FastFinderTests.Root
+                                  FFprepTests.Press("Ok")(w)
+                                  FFprepTests.Press("Fertig")(w)
+                              End Sub)
+        Assert.All(FastFinderTests.Files, Sub(f) Assert.True(File.Exists(f), f))
+    End Sub
+
+    ''' <summary>
+    ''' A new revision of welle.par (A), whose revision B exists as welle2.par, becomes revision C and
+    ''' carries the revision text in its file and row.
+    ''' </summary>
+    <Fact>
+    Public Sub NewRevisionSkipsTheExistingRevision()
+        FastFinderTests.Setting(ConfigItem.RevisionsShowUnseeable, 1)
+        Viewer = FastFinderTests.StartViewer()
+        FastFinderTests.Call(FastFinderTests.M(Viewer, "MainView"), "SelectRow", FastFinderTests.Row("welle.par"))
+        FFprepTests.Answering(Sub() FastFinderTests.Command(Viewer, "Neue Revision"),
+                              Sub(w)
+                                  FFprepTests.Press("Ok")(w)
+                                  FFprepTests.Press("Fertig")(w)
+                              End Sub, FFprepTests.Press("OK", "Lager getauscht"))
+        Dim revised As String = Assert.Single(Directory.GetFiles(FastFinderTests.Root, "welle?*C.par"))
+        Dim d As New DLM(SQLServerNameOfRegistry)
+        d.SQLParam(DLM.Tables(0), "PNMD5", DLM.Checksum(revised))
+        Assert.Equal("Lager getauscht", d.SQLExecute("SELECT " & DLM.DFN(DLM.FieldIDs.RevisionText) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", 2))
+    End Sub
+
+    ''' <summary>
+    ''' The file's context menu (ViewerButtons 3): "Anwahl im Explorer" hands the file's folder to the
+    ''' desktop's opener (here one that notes its argument); "Dokumentnummer/Revision aus Dateinamen"
+    ''' writes the number the file name gives into the file and its row.
+    ''' </summary>
+    <Fact>
+    Public Sub ContextMenuShowsTheFolderAndTakesTheNumberFromTheName()
+        FastFinderTests.Setting(ConfigItem.ViewerButtons, 3)
+        Dim bin As String = Path.Combine(FastFinderTests.Root, "bin"), opened As String = Path.Combine(FastFinderTests.Root, "bin", "opened.txt")
+        Directory.CreateDirectory(bin)
+        File.WriteAllText(Path.Combine(bin, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" > """ & opened & """" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(bin, "xdg-open") & """").WaitForExit()
+        Dim oldPath As String = Environment.GetEnvironmentVariable("PATH")
+        Environment.SetEnvironmentVariable("PATH", bin & ":" & oldPath)
+        Try
+            Viewer = FastFinderTests.StartViewer()
+            FastFinderTests.Call(FastFinderTests.M(Viewer, "MainView"), "SelectRow", FastFinderTests.Row("welle2.par"))
+            Dim menu As ContextMenuStrip = CType(FastFinderTests.M(Viewer, "ContextMenu"), ContextMenuStrip)
+            FastFinderTests.Call(Viewer, "ContextMenu_Opening", menu, New System.ComponentModel.CancelEventArgs)
+            Assert.Empty(FFprepTests.Answering(Sub()
+                                                   menu.Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Anwahl im Explorer").PerformClick()
+                                                   menu.Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Dokumentnummer/Revision aus Dateinamen").PerformClick()
+                                               End Sub))
+        Finally
+            Environment.SetEnvironmentVariable("PATH", oldPath)
+        End Try
+        Dim Until As Date = Now.AddSeconds(10)
+        Do While Now < Until AndAlso Not File.Exists(opened)
+            Threading.Thread.Sleep(100)
+        Loop
+        Assert.Equal(FastFinderTests.Root, File.ReadAllText(opened).Trim)
+        Dim d As New DLM(SQLServerNameOfRegistry)
+        d.SQLParam(DLM.Tables(0), "PNMD5", DLM.Checksum(FastFinderTests.Files(4)))
+        Assert.Equal("welle2", d.SQLExecute("SELECT " & DLM.DFN(DLM.FieldIDs.DocNumber) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", 2))
+        Dim props As New FastFinder.SEProperties
+        props.open(FastFinderTests.Files(4), True)
+        Assert.Equal("welle2", props.read(DLM.FieldIDs.DocNumber, Nothing))
+        props.close()
     End Sub
 
     ''' <summary>The column setup renames and hides a column; the user's settings keep both.</summary>

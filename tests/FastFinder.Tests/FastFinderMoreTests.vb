@@ -112,6 +112,14 @@ Public Class FastFinderMoreTests
         Assert.Equal(4, parts.Count)
         tree.SelectedNode = tree.Nodes(0).Nodes(0).Nodes(0)
         Assert.Equal("bolzen.par", Assert.Single(parts.Cast(Of DataRowView)).Item(DLM.DFN(DLM.FieldIDs.Dateiname)))
+        ' taken over by "<" and typed over in the search panel, the folder's filter stays as it was for "="
+        Dim view As Object = FastFinderTests.M(Viewer, "MainView"), search As Object = FastFinderTests.M(Viewer, "Search")
+        CType(FastFinderTests.M(view, "btnAddBeforeSearchFilter"), Button).PerformClick()
+        Dim fields As Control.ControlCollection = CType(FastFinderTests.M(search, "ItemsPanel"), Panel).Controls
+        CType(FastFinderTests.M(fields(fields.Count - 1), "EingabeFeld"), Control).Text = "x"
+        CType(FastFinderTests.M(view, "btnReplaceSearchFilter"), Button).PerformClick()
+        CType(FastFinderTests.M(search, "ButtonFilter"), Button).PerformClick()
+        Assert.Equal("bolzen.par", Assert.Single(parts.Cast(Of DataRowView)).Item(DLM.DFN(DLM.FieldIDs.Dateiname)))
         tree.SelectedNode = tree.Nodes(0).Nodes(0)
         Assert.Equal(3, parts.Count)
     End Sub
@@ -125,8 +133,14 @@ Public Class FastFinderMoreTests
         Viewer = FastFinderTests.StartViewer()
         CType(FastFinderTests.M(Viewer, "KategorienForm"), WeifenLuo.WinFormsUI.Docking.DockContent).Activate()
         Dim tree As TreeView = CType(FastFinderTests.M(FastFinderTests.M(Viewer, "KategorieFilter"), "TreeView1"), TreeView)
-        tree.Focus()
         Dim parts As DataView = CType(FastFinderTests.Grid(Viewer, FFViewer.DokGruppenTypes.Parts).DataSource, DataView)
+        ' a tab change and a reload leave the list unfiltered
+        Dim tabs As TabControl = CType(FastFinderTests.M(FastFinderTests.M(Viewer, "MainView"), "TabCtrl"), TabControl)
+        tabs.SelectedIndex = 1
+        tabs.SelectedIndex = 0
+        FastFinderTests.Command(Viewer, "Aktualisieren")
+        Assert.Equal(3, parts.Count)
+        tree.Focus()
         tree.SelectedNode = tree.Nodes(0).Nodes("Normteil")
         Assert.Equal("lager.par", Assert.Single(parts.Cast(Of DataRowView)).Item(DLM.DFN(DLM.FieldIDs.Dateiname)))
         tree.SelectedNode = tree.Nodes(0)

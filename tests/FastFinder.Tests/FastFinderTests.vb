@@ -147,6 +147,11 @@ Public Class FastFinderTests
         Assert.Equal("welle2.par", g.Rows(0).Cells(0).Value)
         g.Columns(0).Width = 222
         Dim column As String = g.Columns(0).DataPropertyName
+        ' the column setup, confirmed, shows the columns at once
+        Dim count As Integer = g.Columns.Count
+        g.CurrentCell = g.Rows(0).Cells(count - 1)
+        FFprepTests.Answering(Sub() Command(Viewer, "Spalten einrichten"), FFprepTests.Press("OK"))
+        Assert.Equal(count, g.Columns.Count)
         Viewer.Close()
         Dim cfg As New ConfigClass
         cfg.Load(New DLM(SQLServerNameOfRegistry))
@@ -164,6 +169,12 @@ Public Class FastFinderTests
         Assert.EndsWith("lager.par", CStr(M(M(Viewer, "MainView"), "CurrentFileName")))
         Dim shown = FFprepTests.Answering(Sub() button.PerformClick(), FFprepTests.Press("No"))
         Assert.Single(shown)
+        ' typed anew, the search goes on to the next tabs: the assembly, then (search next) its drawing
+        CType(M(CType(M(search, "ItemsPanel"), Panel).Controls(0), "EingabeFeld"), Control).Text = "getriebe"
+        FFprepTests.Answering(Sub() button.PerformClick(), FFprepTests.Press("Yes"))
+        Assert.EndsWith("getriebe.asm", CStr(M(M(Viewer, "MainView"), "CurrentFileName")))
+        FFprepTests.Answering(Sub() button.PerformClick(), FFprepTests.Press("Yes"))
+        Assert.EndsWith("getriebe.dft", CStr(M(M(Viewer, "MainView"), "CurrentFileName")))
     End Sub
 
     ''' <summary>
@@ -181,8 +192,17 @@ Public Class FastFinderTests
         FFprepTests.Answering(Sub() [Call](search, "SaveLabel_LinkClicked", Nothing, Nothing), FFprepTests.Press("OK", "Lager"), FFprepTests.Press("OK"))
         Command(Viewer, "Filter entfernen")
         Assert.Equal(3, parts.Count)
-        Dim favourites = CType(M(Viewer, "FavoritesButton"), FastFinder.MenuModul.MenueItem).RibbonItem.DropDownItems.OfType(Of RibbonButton)
-        favourites.Single(Function(b) b.Text = "Lager").PerformClick()
+        ' a click on the main part of "Favorit anwenden" in the menu band opens its list
+        Dim ribbon As Ribbon = Viewer.Controls.OfType(Of Ribbon).Single
+        Dim favourites As RibbonButton = CType(M(Viewer, "FavoritesButton"), FastFinder.MenuModul.MenueItem).RibbonItem
+        ribbon.ActiveTab = ribbon.Tabs.Single(Function(t) t.Panels.Any(Function(p) p.Items.Contains(favourites)))
+        [Call](ribbon, "OnMouseMove", New MouseEventArgs(MouseButtons.None, 0, 0, 0, 0))
+        Dim at As Rectangle = CType(M(favourites, "Bounds"), Rectangle)
+        Dim click As New MouseEventArgs(MouseButtons.Left, 1, at.X + at.Width \ 2, at.Y + 4, 0)
+        [Call](ribbon, "OnMouseDown", click)
+        [Call](ribbon, "OnMouseUp", click)
+        Dim list As ContextMenuStrip = CType(M(GetType(ToolStripManager), "toolstrips"), List(Of WeakReference)).Select(Function(w) TryCast(w.Target, ContextMenuStrip)).Single(Function(m) m IsNot Nothing AndAlso m.Visible)
+        list.Items.Cast(Of ToolStripItem).Single(Function(i) i.Text = "Lager").PerformClick()
         Assert.Equal(1, parts.Count)
     End Sub
 
@@ -191,12 +211,37 @@ Public Class FastFinderTests
     Public Sub ChangedPropertyIsSavedToFileAndDatabase()
         Viewer = StartViewer()
         Row("welle.par")(DLM.DFN(DLM.FieldIDs.Titel)) = "Antriebswelle"
-        Command(Viewer, "Speichern")
+        ' a column without a file property goes into the database only
+        Row("welle.par")(DLM.DFN(DLM.FieldIDs.Ebene2)) = "Getriebe"
+        Assert.Empty(FFprepTests.Answering(Sub() Command(Viewer, "Speichern")))
         Assert.Equal("Antriebswelle", Db("SELECT Titel FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(Files(0))))
+        Assert.Equal("Getriebe", Db("SELECT " & DLM.DFN(DLM.FieldIDs.Ebene2) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(Files(0))))
         Dim props As New FastFinder.SEProperties
         props.open(Files(0), True)
         Assert.Equal("Antriebswelle", props.read(DLM.FieldIDs.Titel, Nothing))
         props.close()
+    End Sub
+
+    ''' <summary>Job 4b: a custom property chosen as search field ("Benutzerdefiniert") filters the list in the same session.</summary>
+    <Fact>
+    Public Sub ChosenCustomPropertyFiltersTheList()
+        Dim d As New DLM(SQLServerNameOfRegistry)
+        d.SQLParam(DLM.Tables(1), "DokID", Db("SELECT DokID FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(Files(1))))
+        d.SQLParam(DLM.Tables(1), "Name", "Lieferant")
+        d.SQLParam(DLM.Tables(1), "Type", CInt(DLM.cBenTypeIDs.String))
+        d.SQLParam(DLM.Tables(1), "Wert", "Meyer")
+        d.SQLExecute(d.CreateInsertCommandText(DLM.Tables(1)), 1)
+        Viewer = StartViewer()
+        FFprepTests.Answering(Sub() Command(Viewer, "Benutzerdefiniert"), Sub(w)
+                                                                              CType(M(M(w, "lbm"), "lstHidden"), ListBox).SelectedIndex = 0
+                                                                              FFprepTests.Press("<")(w)
+                                                                              FFprepTests.Press("OK")(w)
+                                                                          End Sub)
+        Dim search As Object = M(Viewer, "Search")
+        [Call](search, "ChangeSearchControls", "="c, New FilterUserDefinedStringField("Lieferant", "Mey", FilterStringField.CompareType.BeginsWith))
+        Assert.Empty(FFprepTests.Answering(Sub() CType(M(search, "ButtonFilter"), Button).PerformClick()))
+        Dim parts As DataView = CType(Grid(Viewer, FFViewer.DokGruppenTypes.Parts).DataSource, DataView)
+        Assert.Equal("lager.par", Assert.Single(parts.Cast(Of DataRowView)).Item(DLM.DFN(DLM.FieldIDs.Dateiname)))
     End Sub
 
     ''' <summary>Sets a setting of all users in the database, before the main window loads them.</summary>
@@ -216,6 +261,18 @@ Public Class FastFinderTests
         Viewer = StartViewer()
         Assert.Empty(FFprepTests.Answering(Sub() Command(Viewer, "Öffnen"), FFprepTests.Press("OK")))
         Dim r As DataRow = CType(M(M(Viewer, "MainView"), "DataViewsCurrentRow"), DataRow)
+        ' a plain file is handed to the desktop's opener (xdg-open, here with a BROWSER that copies it)
+        Dim plain As String = Path.Combine(Root, "preise.xls"), opened As String = Path.Combine(Root, "geoeffnet.xls")
+        File.WriteAllText(plain, "Preise")
+        r(DLM.DFN(DLM.FieldIDs.i9_PfadNameTyp)) = plain
+        Environment.SetEnvironmentVariable("BROWSER", "cp %s " & opened)
+        Assert.Empty(FFprepTests.Answering(Sub() Command(Viewer, "Öffnen"), FFprepTests.Press("OK")))
+        Environment.SetEnvironmentVariable("BROWSER", Nothing)
+        Dim until As Date = Now.AddSeconds(10)
+        While Not File.Exists(opened) AndAlso Now < until
+            Threading.Thread.Sleep(100)
+        End While
+        Assert.True(File.Exists(opened))
         r(DLM.DFN(DLM.FieldIDs.Status)) = 1
         r(DLM.DFN(DLM.FieldIDs.DLMStatus)) = "jemand"
         Dim shown = FFprepTests.Answering(Sub() Command(Viewer, "Öffnen"), FFprepTests.Press("OK"))

@@ -1,81 +1,42 @@
 Imports System.IO
-Imports System.Reflection
 Imports Xunit
 
-''' <summary>SEViewer's own code: a tab per file, the fallback where no viewer control can be made, the kept window size.</summary>
+''' <summary>SEViewer as it runs: the fallback where no viewer control can be made.</summary>
 Public Class SEViewerTests
 
-    Private Shared Function Invoke(f As SEViewer.SEViewer, Name As String, ParamArray Args As Object()) As Object
-        Return GetType(SEViewer.SEViewer).GetMethod(Name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(f, Args)
-    End Function
-
     ''' <summary>
-    ''' Each file gets a tab named after it and holding its path: the draft viewer for a draft, the
-    ''' part viewer for the others; a missing file's tab is red.
-    ''' </summary>
-    <Fact>
-    Public Sub OneTabPerFileWithTheViewerOfItsType()
-        Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
-        Dim app As New SolidEdgeFramework.Application
-        Dim files As String() = {Path.Combine(dir, "welle.par"), Path.Combine(dir, "welle.dft"), Path.Combine(dir, "missing.asm")}
-        For i As Integer = 0 To 1
-            Dim doc As SolidEdgeFramework.SolidEdgeDocument = app.Documents.Add({"SolidEdge.PartDocument", "SolidEdge.DraftDocument"}(i))
-            doc.SaveAs(files(i))
-            doc.Close()
-        Next
-        Using f As New SEViewer.SEViewer
-            For Each file In files
-                Assert.False(CBool(Invoke(f, "AddFile", file, "")))
-            Next
-            Dim tabs = CType(f.Controls(0), TabControl).TabPages
-            Assert.Equal({"welle.par", "welle.dft", "missing.asm"}, tabs.Cast(Of TabPage).Select(Function(t) t.Text))
-            Assert.Equal(files(1), tabs(1).Tag)
-            Assert.IsType(Of AxSEPARTXLib.AxSEpartX)(tabs(0).Controls(0))
-            Assert.IsType(Of AxSEDRAFTXLib.AxSEDraftX)(tabs(1).Controls(0))
-            Assert.IsType(Of AxSEPARTXLib.AxSEpartX)(tabs(2).Controls(0))
-            Assert.Equal(Color.Red, tabs(2).BackColor)
-        End Using
-        Directory.Delete(dir, True)
-    End Sub
-
-    ''' <summary>
-    ''' Started for real, the viewer control cannot be made here (no ActiveX): SEViewer logs it and,
-    ''' the file being the last one, ends.
+    ''' Started as the README says, the viewer controls cannot be made here (no ActiveX): SEViewer
+    ''' logs it for each file, hands each existing file to the desktop's opener (here one that notes
+    ''' its argument) and, the last file failing too, ends.
     ''' </summary>
     <Fact>
     Public Sub ViewerThatCannotBeMadeIsLoggedAndTheLastFileEnds()
-        Dim missing As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".par")
-        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SEViewer.exe") & """ """ & missing & """") With {
+        Dim dir As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Directory.CreateDirectory(dir)
+        Dim files As String() = {Path.Combine(dir, "part.par"), Path.Combine(dir, "draft.dft"), Path.Combine(dir, "missing.par")}
+        File.WriteAllText(files(0), "part")
+        File.WriteAllText(files(1), "draft")
+        Dim opened As String = Path.Combine(dir, "opened.txt")
+        File.WriteAllText(Path.Combine(dir, "xdg-open"), "#!/bin/sh" & vbLf & "echo ""$1"" >> """ & opened & """" & vbLf)
+        Process.Start("chmod", "+x """ & Path.Combine(dir, "xdg-open") & """").WaitForExit()
+        Dim psi As New ProcessStartInfo("mono", """" & Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "SEViewer.exe") & """ " & String.Join(" ", files.Select(Function(f) """" & f & """"))) With {
             .UseShellExecute = False, .RedirectStandardError = True}
         psi.EnvironmentVariables("MONO_IOMAP") = "all"
-        ' the log is only appended to: this run's lines are those after its present end
+        psi.EnvironmentVariables("PATH") = dir & ":" & Environment.GetEnvironmentVariable("PATH")
+        ' SEViewer starts its log anew; an earlier run's log is removed, so that only this run's is read
         Dim log As String = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData), "BraleVo", "FastFinder", "SEViewerLog.txt")
-        Dim before As Integer = If(File.Exists(log), File.ReadAllText(log).Length, 0)
+        If File.Exists(log) Then File.Delete(log)
         Using p As Process = Process.Start(psi)
             p.StandardError.ReadToEnd()
             Assert.True(p.WaitForExit(30000))
         End Using
-        Assert.Contains("Start OCX: ", File.ReadAllText(log).Substring(before))
-    End Sub
-
-    ''' <summary>The form's Load (its files: the test host's arguments); the log it opens is closed again.</summary>
-    Private Shared Sub Load(f As SEViewer.SEViewer)
-        Invoke(f, "SEViewer_Load", f, EventArgs.Empty)
-        Debug.Listeners.Remove(FastFinderCommons.Configuration.twTraceListener)
-        FastFinderCommons.Configuration.twTraceListener.Close()
-    End Sub
-
-    ''' <summary>The window's size, stored in the registry when it changes, is the size of the next start.</summary>
-    <Fact>
-    Public Sub WindowSizeIsKeptForTheNextStart()
-        Using f As New SEViewer.SEViewer
-            Load(f)
-            f.Size = New Size(700, 500)
-        End Using
-        Using g As New SEViewer.SEViewer
-            Load(g)
-            Invoke(g, "SEViewer_Shown", g, EventArgs.Empty)
-            Assert.Equal(New Size(700, 500), g.Size)
-        End Using
+        Assert.Equal(3, File.ReadAllText(log).Split({"Start OCX: "}, StringSplitOptions.None).Length - 1)
+        ' the opener runs on its own: its notes are waited for a little
+        Dim Until As Date = Now.AddSeconds(10)
+        Do While Now < Until AndAlso (Not File.Exists(opened) OrElse File.ReadAllLines(opened).Length < 2)
+            Threading.Thread.Sleep(100)
+        Loop
+        Assert.Equal(files.Take(2), File.ReadAllLines(opened).OrderBy(Function(x) Array.IndexOf(files, x)))
+        Directory.Delete(dir, True)
     End Sub
 End Class

@@ -22,6 +22,6 @@ Namespace Global.SolidEdgeFramework
         seConvertCommand = 10452
         seRefreshViewCommand = 32876
         seSurfaceVisualCommand = 11129
-        seDimensionNewDrawingView = 10065
+        seDimensionNewDrawingView = 90001
     End Enum
 End Namespace
