@@ -158,9 +158,15 @@ Partial Public Module Configuration
         Private Function BelowWatchFolder() As String
             For Each w As String In _watchFolders.Split(";"c).Select(Function(x) x.Trim).Where(Function(x) x.Length > 0)
                 Dim p As String = If(unc.isUNC(w), unc.toUNC(RealName), unc.toLocal(RealName))
-                If p.StartsWith(w, StringComparison.OrdinalIgnoreCase) AndAlso (p.Length = w.Length OrElse Seps.Contains(p(w.Length)) OrElse Seps.Contains(w(w.Length - 1))) Then Return p.Substring(w.Length).TrimStart(Seps)
+                If IsInFolder(p, w) Then Return p.Substring(w.TrimEnd(Seps).Length).TrimStart(Seps)
             Next
             Return Nothing
+        End Function
+
+        ''' <summary>Whether PathToCheck is Folder (trimmed, without its closing separator) or lies below it: whole folder names, compared without case.</summary>
+        Public Shared Function IsInFolder(PathToCheck As String, Folder As String) As Boolean
+            Dim f As String = Folder.Trim.TrimEnd(Seps)
+            Return PathToCheck.StartsWith(f, StringComparison.OrdinalIgnoreCase) AndAlso (PathToCheck.Length = f.Length OrElse Seps.Contains(PathToCheck(f.Length)))
         End Function
 
         Public ReadOnly Property IsWatched As Boolean

@@ -959,25 +959,19 @@ Module FFSyncMain
                 End If
                 ' Whole folder names are compared, without case, with the entry trimmed. So watch
                 ' folder C:\a\b matches C:\a\b\x but not C:\a\bc\x.
-                If isInFolder(uncPath, item) Then
+                If MyFileClass.IsInFolder(uncPath, item) Then
                     Return True
                 End If
             Else
                 If localPath Is Nothing Then
                     localPath = unc.toLocal(PathToCheck)
                 End If
-                If isInFolder(localPath, item) Then
+                If MyFileClass.IsInFolder(localPath, item) Then
                     Return True
                 End If
             End If
         Next
         Return False
-    End Function
-    ''' <summary>Whether the path is the folder (trimmed, without case) or lies below it.</summary>
-    Private Function isInFolder(ByVal PathToCheck As String, ByVal Folder As String) As Boolean
-        Dim f As String = Folder.ToLower.Trim.TrimEnd("\"c, "/"c)
-        Dim p As String = PathToCheck.ToLower
-        Return p.StartsWith(f) AndAlso (p.Length = f.Length OrElse p(f.Length) = "\"c OrElse p(f.Length) = "/"c)
     End Function
     Private Function getWatchFolderOf(ByVal PathToCheck As String, ByVal configWatchFolder As String) As String
         'fuer Pfad PathToCheck wird aus den überwachten Folder in configWatchFolder das Watchfolder
@@ -1034,7 +1028,7 @@ Module FFSyncMain
                 If uncPath Is Nothing Then
                     uncPath = unc.toUNC(PathToCheck)
                 End If
-                If isInFolder(uncPath, item) Then
+                If MyFileClass.IsInFolder(uncPath, item) Then
                     Pathrest = uncPath.Substring(item.Trim.Length)
                     Exit For
                 End If
@@ -1042,7 +1036,7 @@ Module FFSyncMain
                 If localPath Is Nothing Then
                     localPath = unc.toLocal(PathToCheck)
                 End If
-                If isInFolder(localPath, item) Then
+                If MyFileClass.IsInFolder(localPath, item) Then
                     Pathrest = localPath.Substring(item.Trim.Length)
                     Exit For
                 End If
