@@ -11,18 +11,10 @@ Imports Xunit
 ''' </summary>
 <Collection("SqlServer")>
 Public Class FastFinderJobsTests
-    Implements IDisposable
-
-    Private ReadOnly Base As FastFinderTests
-    Private Viewer As FFViewer
+    Inherits ViewerTests
 
     Public Sub New(f As SqlServerFixture)
-        Base = New FastFinderTests(f)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If Viewer IsNot Nothing Then Viewer.Dispose()
-        Base.Dispose()
+        MyBase.New(f)
     End Sub
 
     ''' <summary>The documents open in the CAD program lists the rows of the open-documents table; "Wechseln zu" selects the chosen one in the list.</summary>

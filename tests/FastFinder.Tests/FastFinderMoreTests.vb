@@ -12,18 +12,10 @@ Imports Xunit
 ''' </summary>
 <Collection("SqlServer")>
 Public Class FastFinderMoreTests
-    Implements IDisposable
-
-    Private ReadOnly Base As FastFinderTests
-    Private Viewer As FFViewer
+    Inherits ViewerTests
 
     Public Sub New(f As SqlServerFixture)
-        Base = New FastFinderTests(f)
-    End Sub
-
-    Public Sub Dispose() Implements IDisposable.Dispose
-        If Viewer IsNot Nothing Then Viewer.Dispose()
-        Base.Dispose()
+        MyBase.New(f)
     End Sub
 
     ''' <summary>

@@ -395,3 +395,23 @@ Public Class FastFinderTests
     End Sub
 
 End Class
+
+''' <summary>
+''' Tests of more jobs of the main program, started as in FastFinderTests (its preparation for each
+''' test); the viewer a test starts is closed after it.
+''' </summary>
+Public MustInherit Class ViewerTests
+    Implements IDisposable
+
+    Private ReadOnly Base As FastFinderTests
+    Protected Viewer As FFViewer
+
+    Protected Sub New(f As SqlServerFixture)
+        Base = New FastFinderTests(f)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        If Viewer IsNot Nothing Then Viewer.Dispose()
+        Base.Dispose()
+    End Sub
+End Class
