@@ -80,7 +80,18 @@ Public Class StatusLabel
     Private _status As Integer
     Private _useDescription As Boolean
     Private _distance As Integer
+    Private _config As Configuration.ConfigClass
+
+    ''' <summary>The settings the status names come from; setting it renews the text.</summary>
     Public Property Config As Configuration.ConfigClass
+        Get
+            Return _config
+        End Get
+        Set(ByVal value As Configuration.ConfigClass)
+            _config = value
+            Status = _status
+        End Set
+    End Property
 
     Public Property Status() As Integer
         Get

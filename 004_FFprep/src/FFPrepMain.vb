@@ -1070,6 +1070,7 @@ Partial Public Class FFPrepMain
                 mydatareader.Close()
             Catch ex As Exception
                 MsgBox(ex.Message, MsgBoxStyle.Critical, trans.Late(15, "Fehler"))
+                Exit Sub
             Finally
                 If mydatareader IsNot Nothing Then mydatareader.Close()
             End Try

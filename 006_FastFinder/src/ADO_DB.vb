@@ -171,7 +171,8 @@ Public Class ADO_DB
                         [Enum].GetName(GetType(FFViewer.DokGruppenTypes), FFViewer.DokGruppenTypes.Special2), _
                         [Enum].GetName(GetType(FFViewer.DokGruppenTypes), FFViewer.DokGruppenTypes.Special3)
 
-                        For Each RowChanged As DataRow In TableChanged.Rows
+                        ' Only the edited rows: GetChanges also holds the unchanged parent rows of the relations.
+                        For Each RowChanged As DataRow In TableChanged.Select(Nothing, Nothing, DataViewRowState.ModifiedCurrent)
                             Dim Dateiname As String = DLM.RemoveMemberName(RowChanged(DFN(9)).ToString)
                             Dim isReadOnly As Boolean = False
                             ' The read-only flag is cleared only to write properties and restored

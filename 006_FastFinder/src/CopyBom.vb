@@ -862,6 +862,10 @@ Public Class CopyBom
 
         Dim destinationProperties As Dictionary(Of String, String) = Me.GetDestinationValues(srcRevisionManagerDocument, srcProperties, srcFileName)
         Dim destinationFileName As New FastFinderCommons.Configuration.MyFileClass(destinationProperties("DestinationPath"), destinationProperties("DestinationFileName"), destinationProperties("Extension"), Config.AsString(FastFinderCommons.Configuration.ConfigItem.DokumentLocalBase))
+        If destinationFileName.RealName.Equals(srcFileName.RealName) Then
+            RaiseEvent ProgressInfo(srcFileName.RealName, Main.trans.Late(1065, " --> nicht kopiert (Quelle = Ziel)"))
+            Exit Sub
+        End If
 
         destinationFileName.CreatePath()
 

@@ -535,13 +535,19 @@ Public Class Usage
 
     Friend Sub DataReloaded()
         ' Re-roots the tree at the previously shown document. If that rebuild throws, the tree is
-        ' rebuilt with only the all-documents node.
+        ' rebuilt with only the all-documents node. Only where a document node was chosen (this
+        ' pane's filter) does the rebuilt tree set its filter again; otherwise the active one stays
+        ' and the all-documents node stays chosen.
+        handlingCallBack = TreeView1.SelectedNode Is Nothing OrElse TreeView1.SelectedNode.Tag Is Nothing
         CreateFromDataRow = TopNode
         Try
             UpdateTree()
         Catch ex As Exception
             CreateFromDataRow = Nothing
             UpdateTree()
+        Finally
+            If handlingCallBack Then TreeView1.SelectedNode = TreeView1.Nodes(0)
+            handlingCallBack = False
         End Try
     End Sub
 

@@ -315,6 +315,10 @@ Namespace SolidEdgeFramework
             data.Type = DocumentTypeConstants.igPartDocument
             data.CreatedVersion = Version
             data.SavedVersion = Version
+            ' Created and saved now (SummaryInformation 12 and 13), as any saved document.
+            Dim si = data.GetSet("SummaryInformation")
+            PropStore.SetValue(si, PropStore.ById(si, 12), Now)
+            PropStore.SetValue(si, PropStore.ById(si, 13), Now)
             data.Save(fileName)
             asm.Occurrences.AddByFilename(fileName)
             Return CType(Documents.Open(fileName), SolidEdgeDocument)
@@ -406,6 +410,9 @@ Namespace SolidEdgeFramework
                 data = New FileData(type)
             End If
             data.CreatedVersion = _app.Version
+            ' Created now, not when its template was (SummaryInformation 12).
+            Dim si = data.GetSet("SummaryInformation")
+            PropStore.SetValue(si, PropStore.ById(si, 12), Now)
             _newCount += 1
             Dim d = SolidEdgeDocument.Create(_app, data, "")
             d.NewName = SolidEdgeDocument.BaseName(type) & _newCount

@@ -224,10 +224,11 @@ Public Class FFedgeTests
         Return Nothing
     End Function
 
-    ''' <summary>A part created in place gets its name from CreateInPlacePartForm and its row when it opens.</summary>
+    ''' <summary>A part created in place gets its name from CreateInPlacePartForm and its row, created and saved now, when it opens.</summary>
     <Fact>
     Public Sub PartCreatedInPlaceIsNamedAndWritten()
         Connect()
+        Dim start As Date = Now.AddSeconds(-1)
         Dim asm As SolidEdgeDocument = Nothing, part As SolidEdgeDocument = Nothing
         Dim shown = FFprepTests.Answering(Sub()
                                   asm = NewFile("SolidEdge.AssemblyDocument", "baugruppe.asm")
@@ -236,7 +237,9 @@ Public Class FFedgeTests
                               End Sub, OK)
         Assert.StartsWith("Fastfinder : Vor Ort erstellen: ", Assert.Single(shown))
         Assert.Equal(Path.ChangeExtension(asm.FullName, ".par"), part.FullName)
-        Assert.NotNull(DocRow(part.FullName))
+        For Each column As String In {"Erstellt", "Gespeichert"}
+            Assert.InRange(CDate(Scalar("SELECT " & column & " FROM DLM_Dokumente WHERE PathAndName = @PathAndName", DLM.Tables(0), "PathAndName", New MyFileClass(part.FullName, Root, False).FullName)), start, Now)
+        Next
     End Sub
 
 End Class

@@ -262,7 +262,7 @@ Public Class FFprepTests
     <Fact>
     Public Sub ConfigureBindsTheSettingsThenRefusesWithoutLicence()
         CreateDatabase(Fx.ServerName)
-        Configure(Setting(ConfigItem.WatchFolder, "/a;/b"), Setting(ConfigItem.Keywords, New String() {"Welle", "Nabe"}), Setting(ConfigItem.Manager, "M"))
+        Configure(Setting(ConfigItem.WatchFolder, "/a;/b"), Setting(ConfigItem.Keywords, New String() {"Welle", "Nabe"}), Setting(ConfigItem.Manager, "M"), Setting(ConfigItem.Status_2, "In Pruefung Nord"))
         Dim f As New FFprep.ConfigForm
         Dim shown = Answering(Sub() f.Execute(Db), Press("Cancel"), Press("OK"))
         Assert.StartsWith("Bitte die Lizenzdatei auswählen", shown(0))
@@ -272,6 +272,7 @@ Public Class FFprepTests
         Assert.Equal({"Welle", "Nabe"}, Member(f, "gbSchluesselwoerterList").Items)
         Assert.Equal("M", Member(f, "TextBoxManager").Text)
         Assert.Equal("       Ungültig (5)", Member(Member(f, "AnwenderStatus5Perm"), "StatusLabel2").Text)
+        Assert.Equal("       In Pruefung Nord (2)", Member(Member(f, "PrueferStatus2Perm"), "StatusLabel2").Text)
         Member(f, "TextBoxManager").Text = "N"
         Member(f, "gbWatchFolder").Items = New String() {" /c ", "", "/d"}
         [Call](f, "StringList_Changed", Member(f, "gbWatchFolder"))
@@ -479,18 +480,20 @@ Public Class FFprepTests
         Assert.Equal(0, CInt(Db.SQLExecute("SELECT count(*) FROM " & DLM.Tables(11).Name, 2)))
         Assert.Equal("Fehler: Unerwarteter Ausnahemfehler beim Schreiben der Eigenschaften.", export(1))
         Assert.Single(categories.Where(Function(x) x.StartsWith("Fehler: ")))
+        Assert.StartsWith("Fehler: ", categories.Last)
     End Sub
 
     ''' <summary>
-    ''' Job 9: "Lizenzdatei einlesen" reads the chosen file; it does not verify (no key exists
-    ''' here), so nothing is stored, and "Lizenzprüfung" reports no valid licence.
+    ''' Job 9: "Lizenzdatei einlesen" reads the chosen file, a licence in Licence's form whose
+    ''' signature does not verify (no key exists here), so nothing is stored, and "Lizenzprüfung"
+    ''' reports no valid licence.
     ''' </summary>
     <Fact>
     Public Sub LicenceFileIsReadButRefused()
         CreateDatabase(Fx.ServerName)
         Configure()
         Dim licence As String = Path.Combine(Root, "FFlic.xml")
-        File.WriteAllText(licence, "<Lizenz><Kunde>Test</Kunde><Signatur>AAAA</Signatur></Lizenz>")
+        File.WriteAllText(licence, "<Licence><Customer>Test</Customer><Kind>Full</Kind><Users>5</Users><Signature>" & Convert.ToBase64String(New Byte(255) {}) & "</Signature></Licence>")
         Dim main = StartMain()
         Answering(Sub() Member(main, "btnLizenzEinlesen").PerformClick(), Press("Open", licence))
         Dim check = Answering(Sub() Member(main, "btnLizenzPruefen").PerformClick(), Press("OK"))

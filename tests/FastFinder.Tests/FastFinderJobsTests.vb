@@ -97,14 +97,15 @@ Public Class FastFinderJobsTests
         Assert.Matches("^[^;]*getriebe\.dft;Plotter A0;;;;-?\d+;;1;n;;;;j;;\r?\n$", job)
     End Sub
 
-    ''' <summary>Copying the assembly into its own folder copies nothing (source = target) and keeps the sources.</summary>
+    ''' <summary>Copying the drawing with all drawings into its own folder copies neither it nor its assembly (source = target) and keeps the sources.</summary>
     <Fact>
     Public Sub CopyIntoTheSourceFolderKeepsTheSources()
         Viewer = FastFinderTests.StartViewer()
-        FastFinderTests.Call(FastFinderTests.M(Viewer, "MainView"), "SelectRow", FastFinderTests.Row("getriebe.asm"))
+        FastFinderTests.Call(FastFinderTests.M(Viewer, "MainView"), "SelectRow", FastFinderTests.Row("getriebe.dft"))
         FFprepTests.Answering(Sub() FastFinderTests.Command(Viewer, "Kopieren"),
                               Sub(w)
                                   CType(FastFinderTests.M(w, "dstPath"), TextBox).Text = FastFinderTests.Root
+                                  CType(FastFinderTests.M(w, "handleDrafts"), CheckBox).CheckState = CheckState.Checked
                                   FFprepTests.Press("Ok")(w)
                                   FFprepTests.Press("Fertig")(w)
                               End Sub)

@@ -84,7 +84,7 @@ Public Class FastFinderMoreTests
         Assert.Equal("Liste" & vbCrLf & "lager;lager.par" & vbCrLf & "Ende" & vbCrLf, File.ReadAllText(out))
     End Sub
 
-    ''' <summary>Selecting a subfolder in the folder tree filters the list to its documents; the watched folder's node (without subfolders) to the others.</summary>
+    ''' <summary>Selecting a subfolder in the folder tree filters the list to its documents, also after a reload; the watched folder's node (without subfolders) to the others.</summary>
     <Fact>
     Public Sub FolderTreeFiltersTheList()
         Dim f As String = Path.Combine(FastFinderTests.Root, "normteile", "bolzen.par")
@@ -103,6 +103,9 @@ Public Class FastFinderMoreTests
         Dim parts As DataView = CType(FastFinderTests.Grid(Viewer, FFViewer.DokGruppenTypes.Parts).DataSource, DataView)
         Assert.Equal(4, parts.Count)
         tree.SelectedNode = tree.Nodes(0).Nodes(0).Nodes(0)
+        Assert.Equal("bolzen.par", Assert.Single(parts.Cast(Of DataRowView)).Item(DLM.DFN(DLM.FieldIDs.Dateiname)))
+        FastFinderTests.Command(Viewer, "Aktualisieren")
+        parts = CType(FastFinderTests.Grid(Viewer, FFViewer.DokGruppenTypes.Parts).DataSource, DataView)
         Assert.Equal("bolzen.par", Assert.Single(parts.Cast(Of DataRowView)).Item(DLM.DFN(DLM.FieldIDs.Dateiname)))
         ' taken over by "<" and typed over in the search panel, the folder's filter stays as it was for "="
         Dim view As Object = FastFinderTests.M(Viewer, "MainView"), search As Object = FastFinderTests.M(Viewer, "Search")

@@ -206,9 +206,11 @@ Public Class FastFinderTests
         Assert.Equal(1, parts.Count)
     End Sub
 
-    ''' <summary>Job 4: a property changed in the list is saved into the file and into the database.</summary>
+    ''' <summary>Job 4: a property changed in the list is saved into the file and into the database; the assembly using the part stays as it was.</summary>
     <Fact>
     Public Sub ChangedPropertyIsSavedToFileAndDatabase()
+        Dim ChangeOfAssembly As String = "SELECT " & DLM.DFN(DLM.FieldIDs.Changed) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5"
+        Dim unchanged As Object = Db(ChangeOfAssembly, "PNMD5", DLM.Checksum(Files(2)))
         Viewer = StartViewer()
         Row("welle.par")(DLM.DFN(DLM.FieldIDs.Titel)) = "Antriebswelle"
         ' a column without a file property goes into the database only
@@ -216,6 +218,7 @@ Public Class FastFinderTests
         Assert.Empty(FFprepTests.Answering(Sub() Command(Viewer, "Speichern")))
         Assert.Equal("Antriebswelle", Db("SELECT Titel FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(Files(0))))
         Assert.Equal("Getriebe", Db("SELECT " & DLM.DFN(DLM.FieldIDs.Ebene2) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(Files(0))))
+        Assert.Equal(unchanged, Db(ChangeOfAssembly, "PNMD5", DLM.Checksum(Files(2))))
         Dim props As New FastFinder.SEProperties
         props.open(Files(0), True)
         Assert.Equal("Antriebswelle", props.read(DLM.FieldIDs.Titel, Nothing))
