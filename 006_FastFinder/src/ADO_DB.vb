@@ -138,11 +138,7 @@ Public Class ADO_DB
         Next
         ' The custom search columns are filled anew, as the first load of each group fills them.
         For Each DokGruppe As FFViewer.DokGruppenTypes In [Enum].GetValues(GetType(FFViewer.DokGruppenTypes))
-            If Config.AsBoolean(ConfigItem.UseCustomSearchColumns, Nothing) AndAlso ds.Relations.Contains(String.Concat(Tables(1).Name, CStr(CInt(DokGruppe)))) Then
-                For Each dok As DataRow In ds.Tables(DokGruppe.ToString).Rows
-                    AddCustomSearchColumns(dok, DokGruppe)
-                Next
-            End If
+            If ds.Relations.Contains(String.Concat(Tables(1).Name, CStr(CInt(DokGruppe)))) Then FillCustomSearchColumns(ds.Tables(DokGruppe.ToString), DokGruppe)
         Next
         If ds.GetChanges Is Nothing Then RaiseEvent neuGeladen(Me) Else ds.AcceptChanges() : RaiseEvent neuGeladen(Me)
         Config.disableConfigChangedEvent()
@@ -247,6 +243,15 @@ Public Class ADO_DB
         End Get
     End Property
 
+    ''' <summary>Fills the custom search columns of each document of the group, where they are used.</summary>
+    Private Sub FillCustomSearchColumns(ByVal tDokTable As DataTable, ByVal DokGruppe As FFViewer.DokGruppenTypes)
+        If Config.AsBoolean(ConfigItem.UseCustomSearchColumns, Nothing) Then
+            For Each dok As DataRow In tDokTable.Rows
+                AddCustomSearchColumns(dok, DokGruppe)
+            Next
+        End If
+    End Sub
+
     ''' <summary>Lädt die Tabelle der Dokumentgruppe samt verknüpfter Tabellen in das ds.
     ''' </summary>
     ''' <param name="DokGruppe">Dokumentgruppe</param>
@@ -261,11 +266,7 @@ Public Class ADO_DB
             ds.Relations.Add(String.Concat(Tables(1).Name, CStr(CInt(DokGruppe))), tDokTable.Columns(DFN(1)), link.Columns(DFN(1)))
             ' Custom search columns are filled when this relation is first created (and by
             ' Reload), since they read the child rows through it.
-            If Config.AsBoolean(ConfigItem.UseCustomSearchColumns, Nothing) Then
-                For Each dok As DataRow In tDokTable.Rows
-                    AddCustomSearchColumns(dok, DokGruppe)
-                Next
-            End If
+            FillCustomSearchColumns(tDokTable, DokGruppe)
         End If
 
         Dim column As DataColumn = tDokTable.Columns(DFN(1))

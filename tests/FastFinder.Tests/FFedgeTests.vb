@@ -57,6 +57,11 @@ Public Class FFedgeTests
         Return Scalar("SELECT DokID FROM DLM_Dokumente WHERE PathAndName = @PathAndName", DLM.Tables(0), "PathAndName", New MyFileClass(file, Root, False).FullName)
     End Function
 
+    ''' <summary>The creation and save time of the file's row.</summary>
+    Private Function Dates(file As String) As IEnumerable(Of Object)
+        Return {"Erstellt", "Gespeichert"}.Select(Function(column) Scalar("SELECT " & column & " FROM DLM_Dokumente WHERE PathAndName = @PathAndName", DLM.Tables(0), "PathAndName", New MyFileClass(file, Root, False).FullName)).ToList
+    End Function
+
     Private Function NewFile(progId As String, name As String) As SolidEdgeDocument
         Dim d As SolidEdgeDocument = App.Documents.Add(progId)
         d.SaveAs(Path.Combine(Root, Guid.NewGuid().ToString("N").Substring(0, 8) & name))
@@ -147,9 +152,7 @@ Public Class FFedgeTests
         Assert.Equal(Db.UserName, d.Properties.Item("SummaryInformation").PropertyByID(4).Value)
         Assert.NotNull(rows(0))
         Assert.Equal({1, 0}, {rows(1), rows(2)})
-        For Each column As String In {"Erstellt", "Gespeichert"}
-            Assert.IsType(Of Date)(Scalar("SELECT " & column & " FROM DLM_Dokumente WHERE PathAndName = @PathAndName", DLM.Tables(0), "PathAndName", New MyFileClass(d.FullName, Root, False).FullName))
-        Next
+        Assert.All(Dates(d.FullName), Sub(v) Assert.IsType(Of Date)(v))
     End Sub
 
     ''' <summary>A released (read-only) part is revised: "Revision" saves welle-B.par as welle-C.par, available again.</summary>
@@ -237,9 +240,7 @@ Public Class FFedgeTests
                               End Sub, OK)
         Assert.StartsWith("Fastfinder : Vor Ort erstellen: ", Assert.Single(shown))
         Assert.Equal(Path.ChangeExtension(asm.FullName, ".par"), part.FullName)
-        For Each column As String In {"Erstellt", "Gespeichert"}
-            Assert.InRange(CDate(Scalar("SELECT " & column & " FROM DLM_Dokumente WHERE PathAndName = @PathAndName", DLM.Tables(0), "PathAndName", New MyFileClass(part.FullName, Root, False).FullName)), start, Now)
-        Next
+        Assert.All(Dates(part.FullName), Sub(v) Assert.InRange(CDate(v), start, Now))
     End Sub
 
 End Class

@@ -63,9 +63,7 @@ Public Class FastFinderJobsTests
         Assert.EndsWith("--> welle_neu.par", node.Text)
         Dim projectButtons = CType(FastFinderTests.M(Viewer, "CopyButtons"), FastFinder.MenuModul.MenueItem())
         Assert.Equal({False, False, True}, projectButtons.Select(Function(b) b.MenuItem.Enabled))
-        Dim d As New DLM(SQLServerNameOfRegistry)
-        d.SQLParam(DLM.Tables(0), "PNMD5", DLM.Checksum(Path.Combine(FastFinderTests.Root, "welle_neu.par")))
-        Assert.Equal("dummy", d.SQLExecute("SELECT " & DLM.DFN(DLM.FieldIDs.Sachnummer) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", 2))
+        Assert.Equal("dummy", FastFinderTests.Db("SELECT " & DLM.DFN(DLM.FieldIDs.Sachnummer) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(Path.Combine(FastFinderTests.Root, "welle_neu.par"))))
     End Sub
 
     ''' <summary>
@@ -127,9 +125,7 @@ Public Class FastFinderJobsTests
                                   FFprepTests.Press("Fertig")(w)
                               End Sub, FFprepTests.Press("OK", "Lager getauscht"))
         Dim revised As String = Assert.Single(Directory.GetFiles(FastFinderTests.Root, "welle?*C.par"))
-        Dim d As New DLM(SQLServerNameOfRegistry)
-        d.SQLParam(DLM.Tables(0), "PNMD5", DLM.Checksum(revised))
-        Assert.Equal("Lager getauscht", d.SQLExecute("SELECT " & DLM.DFN(DLM.FieldIDs.RevisionText) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", 2))
+        Assert.Equal("Lager getauscht", FastFinderTests.Db("SELECT " & DLM.DFN(DLM.FieldIDs.RevisionText) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(revised)))
     End Sub
 
     ''' <summary>
@@ -163,9 +159,7 @@ Public Class FastFinderJobsTests
             Threading.Thread.Sleep(100)
         Loop
         Assert.Equal(FastFinderTests.Root, File.ReadAllText(opened).Trim)
-        Dim d As New DLM(SQLServerNameOfRegistry)
-        d.SQLParam(DLM.Tables(0), "PNMD5", DLM.Checksum(FastFinderTests.Files(4)))
-        Assert.Equal("welle2", d.SQLExecute("SELECT " & DLM.DFN(DLM.FieldIDs.DocNumber) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", 2))
+        Assert.Equal("welle2", FastFinderTests.Db("SELECT " & DLM.DFN(DLM.FieldIDs.DocNumber) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(FastFinderTests.Files(4))))
         Dim props As New FastFinder.SEProperties
         props.open(FastFinderTests.Files(4), True)
         Assert.Equal("welle2", props.read(DLM.FieldIDs.DocNumber, Nothing))

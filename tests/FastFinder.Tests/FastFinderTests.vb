@@ -118,7 +118,7 @@ Public Class FastFinderTests
     End Function
 
     ''' <summary>The first value of sql, whose one parameter @field of the documents table is value.</summary>
-    Private Shared Function Db(sql As String, field As String, value As Object) As Object
+    Friend Shared Function Db(sql As String, field As String, value As Object) As Object
         Dim d As New DLM(SQLServerNameOfRegistry)
         d.SQLParam(DLM.Tables(0), field, value)
         Return d.SQLExecute(sql, 2)
