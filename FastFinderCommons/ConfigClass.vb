@@ -283,6 +283,7 @@ Partial Public Module Configuration
                 Case ConfigItem.CompletionTime : Return 3
                 Case ConfigItem.CheckUpdateDBInterval : Return 60
                 Case ConfigItem.P4SE_NR_OF_COPIES : Return 1
+                Case ConfigItem.Show_Selection_BoxesInUsage : Return True
             End Select
             ' status names, as FFedge shows them
             Dim i As Integer = Array.IndexOf({ConfigItem.Status_0, ConfigItem.Status_1, ConfigItem.Status_2, ConfigItem.Status_3, ConfigItem.Status_4, ConfigItem.Status_5}, which)

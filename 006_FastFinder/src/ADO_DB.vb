@@ -530,22 +530,22 @@ Public Class ADO_DB
                 put = String.Concat(DFN(8), " = '.dft'")
             Case FFViewer.DokGruppenTypes.Special1.ToString
                 ' Special paths are lowercased, quotes are doubled to keep the SQL literal intact,
-                ' and a backslash is appended for a prefix match. Example: "C:\Norm" gives LIKE
-                ' 'c:\norm\%'.
-                put = String.Concat(Config.AsString(ConfigItem.Sonderpfad1, Nothing).ToLower.Replace("'", "''"), "\")
+                ' and the directory separator is appended for a prefix match. Example: "C:\Norm" gives
+                ' LIKE 'c:\norm\%'.
+                put = String.Concat(Config.AsString(ConfigItem.Sonderpfad1, Nothing).ToLower.Replace("'", "''"), IO.Path.DirectorySeparatorChar)
             Case FFViewer.DokGruppenTypes.Special2.ToString
-                put = String.Concat(Config.AsString(ConfigItem.Sonderpfad2, Nothing).ToLower.Replace("'", "''"), "\")
+                put = String.Concat(Config.AsString(ConfigItem.Sonderpfad2, Nothing).ToLower.Replace("'", "''"), IO.Path.DirectorySeparatorChar)
             Case FFViewer.DokGruppenTypes.Special3.ToString
-                put = String.Concat(Config.AsString(ConfigItem.Sonderpfad3, Nothing).ToLower.Replace("'", "''"), "\")
+                put = String.Concat(Config.AsString(ConfigItem.Sonderpfad3, Nothing).ToLower.Replace("'", "''"), IO.Path.DirectorySeparatorChar)
         End Select
         Return put
     End Function
 
     Private Function ExcludeSpecialFolders() As String
         Dim put = ""
-        If Config.AsBoolean(ConfigItem.ExcludeGroups, Nothing) Then put = String.Concat(put, " AND NOT LOWER(", DFN(9), ") LIKE '", Config.AsString(ConfigItem.Sonderpfad1, Nothing).ToLower.Replace("'", "''"), "\%'")
-        If Config.AsBoolean(ConfigItem.Sonderpfad1SD, Nothing) Then put = String.Concat(put, " AND NOT LOWER(", DFN(9), ") LIKE '", Config.AsString(ConfigItem.Sonderpfad2, Nothing).ToLower.Replace("'", "''"), "\%'")
-        If Config.AsBoolean(ConfigItem.Sonderpfad2SD, Nothing) Then put = String.Concat(put, " AND NOT LOWER(", DFN(9), ") LIKE '", Config.AsString(ConfigItem.Sonderpfad3, Nothing).ToLower.Replace("'", "''"), "\%'")
+        If Config.AsBoolean(ConfigItem.ExcludeGroups, Nothing) Then put = String.Concat(put, " AND NOT LOWER(", DFN(9), ") LIKE '", Config.AsString(ConfigItem.Sonderpfad1, Nothing).ToLower.Replace("'", "''"), IO.Path.DirectorySeparatorChar, "%'")
+        If Config.AsBoolean(ConfigItem.Sonderpfad1SD, Nothing) Then put = String.Concat(put, " AND NOT LOWER(", DFN(9), ") LIKE '", Config.AsString(ConfigItem.Sonderpfad2, Nothing).ToLower.Replace("'", "''"), IO.Path.DirectorySeparatorChar, "%'")
+        If Config.AsBoolean(ConfigItem.Sonderpfad2SD, Nothing) Then put = String.Concat(put, " AND NOT LOWER(", DFN(9), ") LIKE '", Config.AsString(ConfigItem.Sonderpfad3, Nothing).ToLower.Replace("'", "''"), IO.Path.DirectorySeparatorChar, "%'")
         Return put
     End Function
 

@@ -1020,8 +1020,8 @@ Public Class CopyBom
 
     ''' <summary>
     ''' Returns True when the file must not be copied. Project, baseline and release tests apply
-    ''' only to Solid Edge files. The path and the configured server folder tests apply to every
-    ''' file.
+    ''' only to Solid Edge files. The path, the configured server folder and the special table
+    ''' tests apply to every file.
     ''' </summary>
     Private Function IsRestricted(ByVal DoksRow As DataRow, ByVal srcFileName As FastFinderCommons.Configuration.MyFileClass) As Boolean
         If srcFileName.IsSEExtension Then
@@ -1075,6 +1075,10 @@ Public Class CopyBom
         If Config.AsBoolean(FastFinderCommons.Configuration.ConfigItem.SeriennummerVerzeichnis) = True Then
             If srcFileName.Path.ToLower.StartsWith(Config.AsString(FastFinderCommons.Configuration.ConfigItem.SrvSPVault).ToLower) Then Return True
         End If
+        ' Documents of a special table whose "Ohne" the dialog ticked are not copied either.
+        If Config.AsBoolean(FastFinderCommons.Configuration.ConfigItem.notSondertabelle1) AndAlso FastFinderCommons.Configuration.MyFileClass.IsInFolder(srcFileName.Path, Config.AsString(FastFinderCommons.Configuration.ConfigItem.Sonderpfad1)) Then Return True
+        If Config.AsBoolean(FastFinderCommons.Configuration.ConfigItem.notSondertabelle2) AndAlso FastFinderCommons.Configuration.MyFileClass.IsInFolder(srcFileName.Path, Config.AsString(FastFinderCommons.Configuration.ConfigItem.Sonderpfad2)) Then Return True
+        If Config.AsBoolean(FastFinderCommons.Configuration.ConfigItem.notSondertabelle3) AndAlso FastFinderCommons.Configuration.MyFileClass.IsInFolder(srcFileName.Path, Config.AsString(FastFinderCommons.Configuration.ConfigItem.Sonderpfad3)) Then Return True
         Return False
     End Function
 

@@ -85,12 +85,14 @@ Partial Friend Class FolderFilter
             SelectedDir = node.Text
             While node.Parent IsNot TreeView1.TopNode
                 node = node.Parent
-                SelectedDir = node.Text & "\" & SelectedDir
+                SelectedDir = node.Text & IO.Path.DirectorySeparatorChar & SelectedDir
             End While
         End If
 
         Dim newSelectedNode As TreeNode = Nothing
 
+        ' Mono keeps a cleared node as SelectedNode, so the selection is dropped first.
+        TreeView1.SelectedNode = Nothing
         TreeView1.Nodes.Clear()
         ' The root has no filter, so Filter returns Nothing and the list is unfiltered.
         With TreeView1.Nodes.Add("""" & trans.late(257, "Alle Dokumente (keine Filterung)") & """")

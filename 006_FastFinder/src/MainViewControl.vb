@@ -422,20 +422,20 @@ Public Class MainViewControl
             getDokGruppeFromRow = DokGruppenTypes.Drafts
         End If
 
-        ' Special folders are checked after the type, case-insensitively by path prefix. With
+        ' Special folders are checked after the type, case-insensitively by folder prefix. With
         ' overlapping prefixes the later check wins, so Special3 beats Special1.
         If Main.Config.AsBoolean(ConfigItem.Specials1NameUseOwn) Then
-            If DokFilename.ToLower.StartsWith(Main.Config.AsString(ConfigItem.Specials1RemoveFromFile).ToLower) Then
+            If DokFilename.ToLower.StartsWith(Main.Config.AsString(ConfigItem.Specials1RemoveFromFile).ToLower & IO.Path.DirectorySeparatorChar) Then
                 getDokGruppeFromRow = DokGruppenTypes.Special1
             End If
         End If
         If Main.Config.AsBoolean(ConfigItem.Specials2NameUseOwn) Then
-            If DokFilename.ToLower.StartsWith(Main.Config.AsString(ConfigItem.Specials2RemoveFromFile).ToLower) Then
+            If DokFilename.ToLower.StartsWith(Main.Config.AsString(ConfigItem.Specials2RemoveFromFile).ToLower & IO.Path.DirectorySeparatorChar) Then
                 getDokGruppeFromRow = DokGruppenTypes.Special2
             End If
         End If
         If Main.Config.AsBoolean(ConfigItem.Specials3NameUseOwn) Then
-            If DokFilename.ToLower.StartsWith(Main.Config.AsString(ConfigItem.Specials3RemoveFromFile).ToLower) Then
+            If DokFilename.ToLower.StartsWith(Main.Config.AsString(ConfigItem.Specials3RemoveFromFile).ToLower & IO.Path.DirectorySeparatorChar) Then
                 getDokGruppeFromRow = DokGruppenTypes.Special3
             End If
         End If

@@ -599,7 +599,7 @@ Public Class Usage
                     If SQL_SaveInstance Is Nothing Then SQL_SaveInstance = New SQL_Save(Nothing)
                     ' DoksRow here is the field dictionary built above, indexed by field id, not
                     ' the DataRow.
-                    Dim fn = IO.Path.GetDirectoryName(DoksRow(FastFinderCommons.DLM.FieldIDs.LocalFiletimeWoOffset)) & "\" & NewBennenung & IO.Path.GetExtension(Name)
+                    Dim fn = IO.Path.GetDirectoryName(DoksRow(FastFinderCommons.DLM.FieldIDs.LocalFiletimeWoOffset)) & IO.Path.DirectorySeparatorChar & NewBennenung & IO.Path.GetExtension(Name)
                     SQL_SaveInstance.SaveReservationToDB(New FastFinderCommons.Configuration.MyFileClass(fn, Main.Config.AsString(FastFinderCommons.Configuration.ConfigItem.md5_ChksAlgorithm, Nothing), False))
                 End If
             Else

@@ -53,8 +53,9 @@ Public Class FastFinderJobsTests
         FastFinderTests.Call(FastFinderTests.M(Viewer, "MainView"), "SelectRow", FastFinderTests.Row("getriebe.asm"))
         usage.Show()
         CType(FastFinderTests.M(usage, "BtnErstellen"), Button).PerformClick()
-        CType(FastFinderTests.M(usage, "withCheckBoxes"), CheckBox).Checked = True
         Dim node As TreeNode = CType(FastFinderTests.M(usage, "TreeView1"), TreeView).Nodes(1).Nodes("welle.par")
+        ' on a new installation the boxes group shows and names can be edited
+        Assert.True(CType(FastFinderTests.M(usage, "gbAuswahl"), Control).Visible AndAlso node.TreeView.LabelEdit)
         FFprepTests.Answering(Sub() node.BeginEdit(),
                               Sub(w)
                                   FFprepTests.Press("Assistent...")(w)
@@ -63,7 +64,7 @@ Public Class FastFinderJobsTests
         Assert.EndsWith("--> welle_neu.par", node.Text)
         Dim projectButtons = CType(FastFinderTests.M(Viewer, "CopyButtons"), FastFinder.MenuModul.MenueItem())
         Assert.Equal({False, False, True}, projectButtons.Select(Function(b) b.MenuItem.Enabled))
-        Assert.Equal("dummy", FastFinderTests.Db("SELECT " & DLM.DFN(DLM.FieldIDs.Sachnummer) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(Path.Combine(FastFinderTests.Root, "welle_neu.par"))))
+        Assert.Equal(Path.Combine(FastFinderTests.Root, "welle_neu.par"), FastFinderTests.Db("SELECT " & DLM.DFN(DLM.FieldIDs.DokPathAndName) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(Path.Combine(FastFinderTests.Root, "welle_neu.par"))))
     End Sub
 
     ''' <summary>

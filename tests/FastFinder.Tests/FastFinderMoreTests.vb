@@ -105,6 +105,13 @@ Public Class FastFinderMoreTests
         tree.SelectedNode = tree.Nodes(0).Nodes(0).Nodes(0)
         Assert.Equal("bolzen.par", Assert.Single(parts.Cast(Of DataRowView)).Item(DLM.DFN(DLM.FieldIDs.Dateiname)))
         FastFinderTests.Command(Viewer, "Aktualisieren")
+        ' the subfolder is chosen again after a second reload; after a tab without it nothing is chosen
+        FastFinderTests.Command(Viewer, "Aktualisieren")
+        Assert.Equal("normteile", tree.SelectedNode.Text)
+        Dim tabs As TabControl = CType(FastFinderTests.M(FastFinderTests.M(Viewer, "MainView"), "TabCtrl"), TabControl)
+        tabs.SelectedIndex = 1
+        tabs.SelectedIndex = 0
+        Assert.Null(tree.SelectedNode)
         parts = CType(FastFinderTests.Grid(Viewer, FFViewer.DokGruppenTypes.Parts).DataSource, DataView)
         Assert.Equal("bolzen.par", Assert.Single(parts.Cast(Of DataRowView)).Item(DLM.DFN(DLM.FieldIDs.Dateiname)))
         ' taken over by "<" and typed over in the search panel, the folder's filter stays as it was for "="
@@ -157,6 +164,48 @@ Public Class FastFinderMoreTests
                               End Sub, FFprepTests.Press("Yes"))
         Dim favourites = CType(FastFinderTests.M(Viewer, "FavoritesButton"), FastFinder.MenuModul.MenueItem).RibbonItem.DropDownItems.OfType(Of RibbonButton)
         Assert.Equal({"Wellen"}, favourites.Select(Function(b) b.Text))
+    End Sub
+
+    ''' <summary>
+    ''' Special table 1 (FFprep's Sondertabellen) lists the documents inside its folder, which the other
+    ''' tabs leave out; copying with "Ohne" its name leaves them out of the copy.
+    ''' </summary>
+    <Fact>
+    Public Sub SpecialTableListsItsFolderAndCopyLeavesItOut()
+        Dim norm As String = Path.Combine(FastFinderTests.Root, "norm")
+        Dim files As String() = {Path.Combine(norm, "schraube.par"), Path.Combine(FastFinderTests.Root, "normal", "platte.par"), Path.Combine(FastFinderTests.Root, "verbund.asm")}
+        Dim app As New SolidEdgeFramework.Application, rm As New RevisionManager.Application
+        For Each f As String In files
+            Directory.CreateDirectory(Path.GetDirectoryName(f))
+            Dim doc As Object = app.Documents.Add(If(f.EndsWith(".par"), "SolidEdge.PartDocument", "SolidEdge.AssemblyDocument"))
+            If f.EndsWith(".asm") Then doc.Occurrences.AddByFilename(files(0)) : doc.Occurrences.AddByFilename(files(1))
+            doc.SaveAs(f)
+            doc.Close()
+            Dim props As New FastFinder.SEProperties
+            props.open(f)
+            FastFinderTests.Call(New FastFinder.SQL_Save(rm), "SaveSEFileInfosToDB", New MyFileClass(f, FastFinderTests.Root, False), rm.Open(f), props)
+            props.close()
+        Next
+        FastFinderTests.Setting(ConfigItem.UseST1, True)
+        FastFinderTests.Setting(ConfigItem.ST1Name, "Normteile")
+        FastFinderTests.Setting(ConfigItem.ST1Path, norm)
+        Viewer = FastFinderTests.StartViewer()
+        Dim names = Function(g As FFViewer.DokGruppenTypes) CType(FastFinderTests.Call(FastFinderTests.MainMember("_ADO_DB"), "get_DokTable", g), DataTable).Rows.Cast(Of DataRow).Select(Function(r) r(DLM.DFN(DLM.FieldIDs.Dateiname)).ToString)
+        Assert.Equal({"schraube.par"}, names(FFViewer.DokGruppenTypes.Special1))
+        Assert.DoesNotContain("schraube.par", names(FFViewer.DokGruppenTypes.Parts))
+        Dim view As Object = FastFinderTests.M(Viewer, "MainView")
+        FastFinderTests.Call(view, "SelectRow", FastFinderTests.Row(Path.Combine("normal", "platte.par")))
+        Assert.Equal(FFViewer.DokGruppenTypes.Parts, FastFinderTests.M(view, "CurrentDokGruppe"))
+        Dim target As String = Path.Combine(FastFinderTests.Root, "kopie")
+        Dim gui As Form = CType(Activator.CreateInstance(GetType(FastFinder.CopyBomGui), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public, Nothing,
+                                                         New Object() {FastFinder.CopyBom.Possibilities.copyProject, FastFinderTests.Row("verbund.asm"), Nothing}, Nothing), Form)
+        FFprepTests.Answering(Sub() gui.ShowDialog(), Sub(w)
+                                                          CType(FastFinderTests.M(w, "dstPath"), TextBox).Text = target
+                                                          CType(FastFinderTests.M(w, "notSondertabelle1"), CheckBox).Checked = True
+                                                          CType(FastFinderTests.M(w, "btnFertig"), Button).PerformClick()
+                                                          CType(FastFinderTests.M(w, "btnFertig"), Button).PerformClick()
+                                                      End Sub)
+        Assert.Equal({"platte.par", "verbund.asm"}, Directory.GetFiles(target, "*", SearchOption.AllDirectories).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
     End Sub
 
 End Class
