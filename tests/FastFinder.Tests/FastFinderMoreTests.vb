@@ -87,15 +87,7 @@ Public Class FastFinderMoreTests
     ''' <summary>Selecting a subfolder in the folder tree filters the list to its documents, also after a reload; the watched folder's node (without subfolders) to the others.</summary>
     <Fact>
     Public Sub FolderTreeFiltersTheList()
-        Dim f As String = Path.Combine(FastFinderTests.Root, "normteile", "bolzen.par")
-        Directory.CreateDirectory(Path.GetDirectoryName(f))
-        Dim doc As Object = New SolidEdgeFramework.Application().Documents.Add("SolidEdge.PartDocument")
-        doc.SaveAs(f)
-        doc.Close()
-        Dim rm As New RevisionManager.Application, props As New FastFinder.SEProperties
-        props.open(f)
-        FastFinderTests.Call(New FastFinder.SQL_Save(rm), "SaveSEFileInfosToDB", New MyFileClass(f, FastFinderTests.Root, False), rm.Open(f), props)
-        props.close()
+        FastFinderTests.AddDocument(Path.Combine(FastFinderTests.Root, "normteile", "bolzen.par"))
         Viewer = FastFinderTests.StartViewer()
         Dim folders As Object = FastFinderTests.M(Viewer, "FolderFilter")
         CType(FastFinderTests.M(Viewer, "FolderForm"), WeifenLuo.WinFormsUI.Docking.DockContent).Activate()
@@ -173,19 +165,10 @@ Public Class FastFinderMoreTests
     <Fact>
     Public Sub SpecialTableListsItsFolderAndCopyLeavesItOut()
         Dim norm As String = Path.Combine(FastFinderTests.Root, "norm")
-        Dim files As String() = {Path.Combine(norm, "schraube.par"), Path.Combine(FastFinderTests.Root, "normal", "platte.par"), Path.Combine(FastFinderTests.Root, "verbund.asm")}
-        Dim app As New SolidEdgeFramework.Application, rm As New RevisionManager.Application
-        For Each f As String In files
-            Directory.CreateDirectory(Path.GetDirectoryName(f))
-            Dim doc As Object = app.Documents.Add(If(f.EndsWith(".par"), "SolidEdge.PartDocument", "SolidEdge.AssemblyDocument"))
-            If f.EndsWith(".asm") Then doc.Occurrences.AddByFilename(files(0)) : doc.Occurrences.AddByFilename(files(1))
-            doc.SaveAs(f)
-            doc.Close()
-            Dim props As New FastFinder.SEProperties
-            props.open(f)
-            FastFinderTests.Call(New FastFinder.SQL_Save(rm), "SaveSEFileInfosToDB", New MyFileClass(f, FastFinderTests.Root, False), rm.Open(f), props)
-            props.close()
-        Next
+        Dim parts As String() = {Path.Combine(norm, "schraube.par"), Path.Combine(FastFinderTests.Root, "normal", "platte.par")}
+        FastFinderTests.AddDocument(parts(0))
+        FastFinderTests.AddDocument(parts(1))
+        FastFinderTests.AddDocument(Path.Combine(FastFinderTests.Root, "verbund.asm"), parts)
         FastFinderTests.Setting(ConfigItem.UseST1, True)
         FastFinderTests.Setting(ConfigItem.ST1Name, "Normteile")
         FastFinderTests.Setting(ConfigItem.ST1Path, norm)
@@ -197,14 +180,14 @@ Public Class FastFinderMoreTests
         FastFinderTests.Call(view, "SelectRow", FastFinderTests.Row(Path.Combine("normal", "platte.par")))
         Assert.Equal(FFViewer.DokGruppenTypes.Parts, FastFinderTests.M(view, "CurrentDokGruppe"))
         Dim target As String = Path.Combine(FastFinderTests.Root, "kopie")
-        Dim gui As Form = CType(Activator.CreateInstance(GetType(FastFinder.CopyBomGui), Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.Public, Nothing,
-                                                         New Object() {FastFinder.CopyBom.Possibilities.copyProject, FastFinderTests.Row("verbund.asm"), Nothing}, Nothing), Form)
-        FFprepTests.Answering(Sub() gui.ShowDialog(), Sub(w)
-                                                          CType(FastFinderTests.M(w, "dstPath"), TextBox).Text = target
-                                                          CType(FastFinderTests.M(w, "notSondertabelle1"), CheckBox).Checked = True
-                                                          CType(FastFinderTests.M(w, "btnFertig"), Button).PerformClick()
-                                                          CType(FastFinderTests.M(w, "btnFertig"), Button).PerformClick()
-                                                      End Sub)
+        FastFinderTests.Call(view, "SelectRow", FastFinderTests.Row("verbund.asm"))
+        FFprepTests.Answering(Sub() FastFinderTests.Command(Viewer, "Kopieren"),
+                              Sub(w)
+                                  CType(FastFinderTests.M(w, "dstPath"), TextBox).Text = target
+                                  CType(FastFinderTests.M(w, "notSondertabelle1"), CheckBox).Checked = True
+                                  FFprepTests.Press("Ok")(w)
+                                  FFprepTests.Press("Fertig")(w)
+                              End Sub)
         Assert.Equal({"platte.par", "verbund.asm"}, Directory.GetFiles(target, "*", SearchOption.AllDirectories).Select(Function(f) Path.GetFileName(f)).OrderBy(Function(f) f))
     End Sub
 

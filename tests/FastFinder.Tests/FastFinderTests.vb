@@ -117,6 +117,21 @@ Public Class FastFinderTests
         Return CType([Call](MainMember("_ADO_DB"), "FindRowByLinkColumn", DLM.Checksum(Path.Combine(Root, name)), DLM.FieldIDs.Checksum), DataRow)
     End Function
 
+    ''' <summary>A new part (or, with links, assembly) of the stand-in at f, saved into the database by SQL_Save.</summary>
+    Friend Shared Sub AddDocument(f As String, ParamArray links As String())
+        Directory.CreateDirectory(Path.GetDirectoryName(f))
+        Dim doc As Object = New SolidEdgeFramework.Application().Documents.Add(If(links.Length = 0, "SolidEdge.PartDocument", "SolidEdge.AssemblyDocument"))
+        For Each link As String In links
+            doc.Occurrences.AddByFilename(link)
+        Next
+        doc.SaveAs(f)
+        doc.Close()
+        Dim rm As New RevisionManager.Application, props As New FastFinder.SEProperties
+        props.open(f)
+        [Call](New FastFinder.SQL_Save(rm), "SaveSEFileInfosToDB", New MyFileClass(f, Root, False), rm.Open(f), props)
+        props.close()
+    End Sub
+
     ''' <summary>The first value of sql, whose one parameter @field of the documents table is value.</summary>
     Friend Shared Function Db(sql As String, field As String, value As Object) As Object
         Dim d As New DLM(SQLServerNameOfRegistry)
