@@ -79,11 +79,11 @@ Partial Friend Class FolderFilter
         ' below. For example, watch folder C:\Docs, subfolder A and level B give C:\Docs\A\B.
         Dim SelectedDir As String = Nothing
         Dim SelectedWasExpanded As Boolean = False
-        If TreeView1.SelectedNode IsNot Nothing AndAlso TreeView1.SelectedNode IsNot TreeView1.TopNode Then
+        If TreeView1.SelectedNode IsNot Nothing AndAlso TreeView1.SelectedNode IsNot TreeView1.Nodes(0) Then
             SelectedWasExpanded = TreeView1.SelectedNode.IsExpanded
             Dim node As TreeNode = TreeView1.SelectedNode
             SelectedDir = node.Text
-            While node.Parent IsNot TreeView1.TopNode
+            While node.Parent IsNot TreeView1.Nodes(0)
                 node = node.Parent
                 SelectedDir = node.Text & IO.Path.DirectorySeparatorChar & SelectedDir
             End While
@@ -187,7 +187,7 @@ Partial Friend Class FolderFilter
         Next
         ' Selecting the restored node raises AfterSelect and therefore FilterChanged. If the
         ' previous folder is gone, nothing is selected.
-        TreeView1.ExpandAll()
+        TreeView1.Nodes(0).ExpandAll()
         If newSelectedNode IsNot Nothing Then
             TreeView1.SelectedNode = newSelectedNode
             If SelectedWasExpanded Then
@@ -237,7 +237,7 @@ Partial Friend Class FolderFilter
             setNormalColor()
         ElseIf TreeView1.SelectedNode Is Nothing Then
             setNormalColor()
-        ElseIf TreeView1.SelectedNode.Equals(TreeView1.TopNode) Then
+        ElseIf TreeView1.SelectedNode.Equals(TreeView1.Nodes(0)) Then
             setNormalColor()
         Else
             setFilteredColor()

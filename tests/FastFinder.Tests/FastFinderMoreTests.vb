@@ -100,6 +100,13 @@ Public Class FastFinderMoreTests
         ' the subfolder is chosen again after a second reload; after a tab without it nothing is chosen
         FastFinderTests.Command(Viewer, "Aktualisieren")
         Assert.Equal("normteile", tree.SelectedNode.Text)
+        ' in a short tree pane scrolled past the root, a reload keeps the subfolder and its filter
+        Viewer.Height -= tree.ClientSize.Height - 2 * tree.ItemHeight
+        tree.TopNode = tree.Nodes(0).Nodes(0)
+        FastFinderTests.Command(Viewer, "Aktualisieren")
+        Assert.Equal("normteile", tree.SelectedNode.Text)
+        parts = CType(FastFinderTests.Grid(Viewer, FFViewer.DokGruppenTypes.Parts).DataSource, DataView)
+        Assert.Equal("bolzen.par", Assert.Single(parts.Cast(Of DataRowView)).Item(DLM.DFN(DLM.FieldIDs.Dateiname)))
         Dim tabs As TabControl = CType(FastFinderTests.M(FastFinderTests.M(Viewer, "MainView"), "TabCtrl"), TabControl)
         tabs.SelectedIndex = 1
         tabs.SelectedIndex = 0
