@@ -385,15 +385,7 @@ Public Class FastFinderTests
         Viewer = StartViewer()
         Dim parts As DataView = CType(Grid(Viewer, FFViewer.DokGruppenTypes.Parts).DataSource, DataView)
         Dim count As Integer = parts.Table.Rows.Count
-        Dim app As New SolidEdgeFramework.Application
-        Dim f As String = Path.Combine(Root, "bolzen.par")
-        Dim doc As Object = app.Documents.Add("SolidEdge.PartDocument")
-        doc.SaveAs(f)
-        doc.Close()
-        Dim rm As New RevisionManager.Application, props As New FastFinder.SEProperties
-        props.open(f)
-        [Call](New FastFinder.SQL_Save(rm), "SaveSEFileInfosToDB", New MyFileClass(f, Root, False), rm.Open(f), props)
-        props.close()
+        AddDocument(Path.Combine(Root, "bolzen.par"))
         Threading.Thread.Sleep(600)
         Call New DLM(SQLServerNameOfRegistry).SetRevision(Now)
         Dim until As Date = Now.AddSeconds(10)
