@@ -70,7 +70,7 @@ Public Class FFprepTests
     ''' window left over is closed with Cancel); returns "title: message" of each window.
     ''' </summary>
     Public Shared Function Answering(action As Action, ParamArray answers() As Action(Of Form)) As List(Of String)
-        Dim seen As New List(Of String), handled As New Dictionary(Of Form, Date)
+        Dim seen As New List(Of String), handled As New Dictionary(Of Form, Date), closing As New HashSet(Of Form)
         Using t As New Timer With {.Interval = 50}
             AddHandler t.Tick, Sub()
                                    For Each w As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.Modal AndAlso x.Visible).ToList
@@ -79,6 +79,8 @@ Public Class FFprepTests
                                            If Now > handled(w).AddSeconds(60) Then handled(w) = Now : w.DialogResult = DialogResult.Cancel : w.Close()
                                            Continue For
                                        End If
+                                       ' a window whose DialogResult is set closes itself: it counts only if still open a tick later
+                                       If w.DialogResult <> DialogResult.None AndAlso closing.Add(w) Then Continue For
                                        handled(w) = Now
                                        Dim msg As FieldInfo = w.GetType.GetField("msgbox_text", BindingFlags.NonPublic Or BindingFlags.Instance)
                                        seen.Add(w.Text & ": " & If(msg IsNot Nothing, CStr(msg.GetValue(w)), String.Join(" ", w.Controls.OfType(Of Label).Select(Function(l) l.Text))))
