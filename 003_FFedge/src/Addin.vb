@@ -445,6 +445,8 @@ Public Class Addin
         Try
             ' The handler is disposed before the application object is released. An exception here
             ' also skips Config.Save and the release.
+            ApplicationEvents = Nothing
+            FileUIEvents = Nothing
             addinEventsHandler.Dispose()
             Config.Save(GlobalDLM)
             ' Release the SE ApplicationObject
@@ -651,15 +653,15 @@ Public Class Addin
                         Doc(ersteller) = New FFDocument.SEPropType(theName, Config.DokColumnByFieldID(ersteller))
                     End If
                     ' Reviewer and version date are filled only once, at the first save in status
-                    ' 1. They take the database user name, not the configured name. Every other
-                    ' status, including 2 and above, goes to the Else branch and clears both
-                    ' fields.
+                    ' 1. They take the database user name, not the configured name. A status
+                    ' below 1 goes to the ElseIf branch and clears both fields; 2 and above keep
+                    ' them.
                     If Doc.Status = 1 Then
                         If Doc(prüfer).isSet = False Then ' nur zum ersten Mal 
                             Doc(prüfer) = New FFDocument.SEPropType(GlobalDLM.UserName, Config.DokColumnByFieldID(prüfer))
                             Doc(versionsdatum) = New FFDocument.SEPropType(Now(), Config.DokColumnByFieldID(versionsdatum))
                         End If
-                    Else  ' wird nur benötigt falls status wieder von 1 nach 0 geht und hatte früher mal Freigabedaten
+                    ElseIf Doc.Status < 1 Then  ' wird nur benötigt falls status wieder von 1 nach 0 geht und hatte früher mal Freigabedaten
                         If Doc(prüfer).isSet Then
                             Doc(prüfer) = Nothing
                         End If
