@@ -204,10 +204,11 @@ Friend Class CopyFilenameForm
                 Erweiterung = ""
             End If
         End If
-        Dim vorschlag As New FastFinderCommons.DateinamenAssistent(DoksRow, DB.Config, DB.GlobalDLM)
-        If vorschlag.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            TbFilename.Text = vorschlag.FileName
-        End If
+        Using vorschlag As New FastFinderCommons.DateinamenAssistent(DoksRow, DB.Config, DB.GlobalDLM)
+            If vorschlag.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                TbFilename.Text = vorschlag.FileName
+            End If
+        End Using
     End Sub
 
     Private Sub CopyFilenameForm_Load(ByVal sender As Object, ByVal e As System.EventArgs)
