@@ -68,20 +68,25 @@ Friend Class CreateInPlacePartForm
     End Property
 
     Private Sub ButtonAssi_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonAssi.Click
-        ' This local DoksRow hides the field. It holds every field of the first table, read
-        ' without a guard, and no separate extension entry.
+        ' This local DoksRow hides the field. It holds every readable field of the first table
+        ' and no separate extension entry.
         Dim DoksRow As New Dictionary(Of FastFinderCommons.DLM.FieldIDs, String)
         If _Daten IsNot Nothing Then
             For Each fieldspec As FastFinderCommons.DLM.FieldSpec In FastFinderCommons.DLM.Tables(0).Fields
 
-                DoksRow.Add(fieldspec.FieldID, _Daten.Item(fieldspec.FieldID).asString)
+                Try
+                    DoksRow.Add(fieldspec.FieldID, _Daten.Item(fieldspec.FieldID).asString)
+                Catch ex As Exception
+
+                End Try
             Next
         End If
-        Dim vorschlag As New FastFinderCommons.DateinamenAssistent(DoksRow, DB.Config, DB.GlobalDLM)
-        vorschlag.Erweiterung = System.IO.Path.GetExtension(_Template)
-        If vorschlag.ShowDialog() = Windows.Forms.DialogResult.OK Then
-            TbFilename.Text = vorschlag.FileName
-        End If
+        Using vorschlag As New FastFinderCommons.DateinamenAssistent(DoksRow, DB.Config, DB.GlobalDLM)
+            vorschlag.Erweiterung = System.IO.Path.GetExtension(_Template)
+            If vorschlag.ShowDialog() = Windows.Forms.DialogResult.OK Then
+                TbFilename.Text = vorschlag.FileName
+            End If
+        End Using
     End Sub
 
     Private Sub BtnVorlage_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles BtnVorlage.Click
