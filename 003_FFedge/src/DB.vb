@@ -96,8 +96,8 @@ Module DB
 
         End If
         ' The first entry is the document itself. For an assembly family, each member follows
-        ' as "name!member" with its own new Guid, even when PreserveGuid is set. Add throws if
-        ' a member name repeats.
+        ' as "name!member" with its own new Guid. With PreserveGuid a member keeps the Guid
+        ' already stored for its checksum. Add throws if a member name repeats.
         Dim IDs As New Dictionary(Of String, Guid) From {{ThisDoc.RealName, Guid}}
         If (Doc.SEDocument.Type = SolidEdgeFramework.DocumentTypeConstants.igAssemblyDocument _
             Or Doc.SEDocument.Type = SolidEdgeFramework.DocumentTypeConstants.igWeldmentAssemblyDocument) Then
@@ -105,7 +105,17 @@ Module DB
                 Dim seAssDoc As SolidEdgeAssembly.AssemblyDocument = Doc.SEDocument
                 If seAssDoc.IsFileFamilyByDocument Then
                     For Each seAFM As SolidEdgeAssembly.AssemblyFamilyMember In seAssDoc.AssemblyFamilyMembers
-                        IDs.Add(ThisDoc.RealName & "!" & seAFM.MemberName, Guid.NewGuid)
+                        Dim MemberID As Guid = Guid.NewGuid
+                        If PreserveGuid Then
+                            Dim MemberFile As New Configuration.MyFileClass(ThisDoc.RealName & "!" & seAFM.MemberName, Config.AsString(Configuration.ConfigItem.DirectoryOfOriginals), False)
+                            GlobalDLM.SQLParam(Tables(0), DFN(FieldIDs.FileChecksum), MemberFile.Checksum)
+                            Dim OldID As Guid = GlobalDLM.SQLExecute("SELECT " & DFN(FieldIDs.DocID) & " FROM " & Tables(0).Name & _
+                                                  String.Format(" WHERE {0} = @{0}", DFN(FieldIDs.FileChecksum)), 2, "DLM_SE")
+                            If Not (OldID = Nothing Or OldID.ToString = "00000000-0000-0000-0000-000000000000") Then
+                                MemberID = OldID
+                            End If
+                        End If
+                        IDs.Add(ThisDoc.RealName & "!" & seAFM.MemberName, MemberID)
                     Next
                 End If
             End If
@@ -630,6 +640,9 @@ Module DB
                             End If
                             If SEPField.FieldID = FieldIDs.LastSaveTime Then
                                 FileDateTime = FileDate.LastWriteTime
+                            End If
+                            If FileDateTime.Year < 1753 Then
+                                FileDateTime = Now
                             End If
 
                             GlobalDLM.SQLParam(Tables(0), _
@@ -1383,9 +1396,7 @@ Module DB
             GlobalDLM.SQLParam(DLM.Tables(0), DLM.DFN(FieldIDs.DokBez), sDokuBez)
             GlobalDLM.SQLParam(DLM.Tables(0), DLM.DFN(FieldIDs.DocExtension), sTyp)
             reader = GlobalDLM.SQLExecute(sSQL, 3, "DLM_SE")
-            ' The first row read is always skipped. The rows are ordered by revision, so the
-            ' lowest-sorting revision is left out of the result.
-            Dim FirstLine As Boolean = False
+            Dim FirstLine As Boolean = True
             Try
                 While reader.Read()
                     If FirstLine = True Then
@@ -1403,6 +1414,7 @@ Module DB
                     End If
                 End While
             Catch ex As Exception
+                Throw
 
             Finally
                 reader.Close()
@@ -1415,8 +1427,8 @@ Module DB
             ExceptionBoxForm.ExceptionBox("GetAllRevisionsFromDB", ex)
         End Try
 
-        ' The array is indexed (field, row). For example, three rows read with the first
-        ' skipped gives FeldArray(3, 1): four fields for two revisions.
+        ' The array is indexed (field, row). For example, three rows read give
+        ' FeldArray(3, 2): four fields for three revisions.
         Dim FeldArray(3, Felder.Count - 1) As String
         For i As Integer = 0 To Felder.Count - 1
             For e As Integer = 0 To 3
@@ -1476,6 +1488,7 @@ Module DB
             End Try
         Catch ex As Exception
             ExceptionBoxForm.ExceptionBox(trans.Late(818, "Ausnahmefehler beim Laden der Daten vom Server."), ex)
+            GlobalDLM.ServerName = Nothing
             Return False
         End Try
 
