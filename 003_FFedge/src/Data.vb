@@ -50,6 +50,7 @@ Module Data
         Dim State As ConnectionState = Conn.State
         If State <> ConnectionState.Open Then Conn.Open()
 
+        Dim Tx As SqlClient.SqlTransaction = Nothing
         Try
             Dim MyCmd As SqlClient.SqlCommand
             Dim DokID As Object
@@ -71,7 +72,9 @@ Module Data
                 DokID = Guid.NewGuid
             ElseIf PreserveGuid = False Then
                 ' Vorhandene Datei: Objekt löschen und neu definieren
+                Tx = Conn.BeginTransaction()
                 MyCmd = New SqlClient.SqlCommand("DELETE FROM DLM_SldEdgeDoks WHERE DokId = @DokId", Conn)
+                MyCmd.Transaction = Tx
                 MyCmd.Parameters.Add("@DokId", SqlDbType.UniqueIdentifier).Value = DokID
                 MyCmd.ExecuteNonQuery()
 
@@ -83,6 +86,7 @@ Module Data
             End If
 
             SldEdgeDok.Connection = Conn
+            SldEdgeDok.Transaction = Tx
 
             ' SolidEdgeDokumentbez anhand des überwachten Verzeichnisses 
             ' der Methode GetEbenen an Doc übergeben und Ebenen zurückerhalten
@@ -213,8 +217,8 @@ Module Data
                 ' One decimal parameter per Hauptwert enum member. An empty value is stored as
                 ' NULL. Any other value is parsed with the configured decimal culture and
                 ' multiplied by 1000, e.g. "12,5" under a comma culture gives 12500. A value that
-                ' does not parse throws before the row is written; in the replace path the old row
-                ' has already been deleted by then.
+                ' does not parse throws before the row is written; in the replace path the deletion
+                ' of the old row is then rolled back.
                 For Each HW As DLM.Hauptwert In [Enum].GetValues(GetType(DLM.Hauptwert))
                     Dim s As String = Doc.GetHauptwert(HW)
                     If s = "" Then
@@ -246,6 +250,7 @@ Module Data
 
             ' Das Objekt in den Server einspeichern
             SldEdgeDok.ExecuteNonQuery()
+            If Tx IsNot Nothing Then Tx.Commit()
 
             ' Bei Update: Benutzerdefinierte Eigenschaft aller Objekte löschen
             If PreserveGuid = True Then
@@ -312,7 +317,9 @@ Module Data
             ' Ressource Revision sperren
             DLM.SetRevision(Now)
 
+            SaveDocToDB = CType(DokID, Guid)
         Finally
+            If Tx IsNot Nothing AndAlso Tx.Connection IsNot Nothing Then Tx.Rollback()
             If State = ConnectionState.Closed Then Conn.Close()
         End Try
     End Function
@@ -342,6 +349,7 @@ Module Data
 
         Dim img As Bitmap
         img = New Bitmap(New MemoryStream(Vorschau, False))
+        img.Dispose()
 
         Call FastFinderCommons.DLM.AddPreview(Vorschau, DokId, Doc.Filename, Conn)
     End Sub
