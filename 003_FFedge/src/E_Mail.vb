@@ -116,7 +116,7 @@ Friend Class E_Mail
         Try
             Dim ma1 As New MailAddress(from, vonAlias)
             Dim ma2 As New MailAddress(an, anAlias)
-            Dim msg As New MailMessage(ma1, ma2) With {.Subject = Betreff, .Body = Mitteilung}
+            Using msg As New MailMessage(ma1, ma2) With {.Subject = Betreff, .Body = Mitteilung}
 
             Dim ServerAndPort As String = DB.Config.AsString(ConfigItem._ServerUndPort)
 
@@ -144,8 +144,14 @@ Friend Class E_Mail
             End If
 
             smtp.Send(msg)
+            End Using
         Catch ex As Exception
             ExceptionBox(DB.trans.Late(866, "E-Mail Versand") & " vonAlias:'" & vonAlias & "' von:'" & from & "' anAlias:'" & anAlias & "' an:'" & an & "'", ex)
+        Finally
+            If smtp IsNot Nothing Then
+                smtp.Dispose()
+                smtp = Nothing
+            End If
         End Try
     End Sub
 
