@@ -674,7 +674,7 @@ Partial Friend Class FFDocument
                             Catch ex As Exception
                                 doubleValue = 0.0
                             End Try
-                            If CInt(prop.Type) <> CustomProperty.tNumber Then
+                            If CInt(prop.Type) <> CustomProperty.tNumber AndAlso CInt(prop.Type) <> CustomProperty.tNumber1 Then
                                 Try
                                     If setNameId = FastFinderCommons.DLM.SEPropertySetNameIds.Custom Then
                                         unSet(setName, CStr(id))
@@ -1301,8 +1301,9 @@ Partial Friend Class FFDocument
         ' and re-create, so the property ends up numeric. A numeric property is rewritten only
         ' when its value changed.
         If valueDLM_Gewicht.Type <> CustomProperty.tNumber Then
+            Dim g As Double = Me.getGewichtNormiert
             unSet("Custom", "DLM_Gewicht")
-            setPropertyByName("Custom", "DLM_Gewicht", getGewichtNormiert)
+            setPropertyByName("Custom", "DLM_Gewicht", g)
         Else
             Dim h As Double = Me.getGewichtNormiert
             If Not CDbl(valueDLM_Gewicht.Value) = h Then
