@@ -98,9 +98,9 @@ Friend Class FileForm
 
             Dim myExtension As String = Path.GetExtension(MyPathAndName)
             Dim whereClause As String
-            ' String.Equals compares ordinally and ignores Option Compare Text, so only a
-            ' lower-case ".dft" takes the exact-name branch.
-            If (myExtension.Equals(".dft")) And (Config.AsBoolean(ConfigItem.doFilenameCheckExcludeExtension, Nothing) = False) Then
+            ' The extension is compared ignoring case, so ".dft" in any case takes the
+            ' exact-name branch.
+            If (myExtension.Equals(".dft", StringComparison.OrdinalIgnoreCase)) And (Config.AsBoolean(ConfigItem.doFilenameCheckExcludeExtension, Nothing) = False) Then
                 ' Drawings are matched by their full file name.
                 GlobalDLM.SQLParam(DLM.Tables(0), DLM.DFN(7), Path.GetFileName(MyPathAndName))
                 whereClause = String.Format(" WHERE {0} = @{0}", DLM.DFN(7))
@@ -119,7 +119,7 @@ Friend Class FileForm
                 ' With overwrite allowed the user decides; otherwise a duplicate always blocks
                 ' saving.
                 If _AskForOverwrite Then
-                    ret = MsgBox(String.Format(DB.trans.Late(867, "Es existiert bereits die Datei {0} in der Datenbank."), exists) & FastFinderCommons.Configuration.neueZeile & DB.trans.Late(868, "Soll Die Datei trotzdem gespeichert werden?"), MsgBoxStyle.Critical Or MsgBoxStyle.Question Or MsgBoxStyle.YesNo, DB.trans.Late(1021, "Dateiname existiert bereits")) = MsgBoxResult.Yes
+                    ret = MsgBox(String.Format(DB.trans.Late(867, "Es existiert bereits die Datei {0} in der Datenbank."), exists) & FastFinderCommons.Configuration.neueZeile & DB.trans.Late(868, "Soll Die Datei trotzdem gespeichert werden?"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, DB.trans.Late(1021, "Dateiname existiert bereits")) = MsgBoxResult.Yes
                 Else
                     MsgBox(String.Format(DB.trans.Late(867, "Es existiert bereits die Datei {0} in der Datenbank."), exists), MsgBoxStyle.Exclamation, DB.trans.Late(1021, "Dateiname existiert bereits"))
                     ret = False
@@ -163,9 +163,9 @@ Friend Class FileForm
     End Sub
     Private Sub ButtonOrdnerwahl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles ButtonOrdnerwahl.Click
 
-        ' The folder browser opens only when the current folder is watched; otherwise the
-        ' watch-folder menu is shown instead.
-        If Not (New MyFileClass(tbOrdner.Text, Config.AsString(ConfigItem.WatchFolderCap, Nothing), True).IsWatched) Then
+        ' When the current folder is not watched and the watch-folder button is visible, the
+        ' watch-folder menu is shown; otherwise the folder browser opens.
+        If Not (New MyFileClass(tbOrdner.Text, Config.AsString(ConfigItem.WatchFolderCap, Nothing), True).IsWatched) AndAlso ButtonWatchFolder.Visible Then
             ContextMenu1.Show(ButtonWatchFolder, New System.Drawing.Point(0, ButtonWatchFolder.Height))
         Else
             Dim Ordnerdialog As New FolderBrowserDialog With {.SelectedPath = tbOrdner.Text}
