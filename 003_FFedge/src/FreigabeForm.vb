@@ -124,10 +124,12 @@ Friend Class FreigabeForm
             End If
 
             ' Draw item text.
-            e.Graphics.DrawString(txt, _
-            e.Font, New SolidBrush(e.ForeColor), _
-            New RectangleF(e.Bounds.X + 16, e.Bounds.Y, _
-            e.Bounds.Width, e.Bounds.Height))
+            Using textBrush As New SolidBrush(e.ForeColor)
+                e.Graphics.DrawString(txt, _
+                e.Font, textBrush, _
+                New RectangleF(e.Bounds.X + 16, e.Bounds.Y, _
+                e.Bounds.Width, e.Bounds.Height))
+            End Using
         End If
 
         e.DrawFocusRectangle()
