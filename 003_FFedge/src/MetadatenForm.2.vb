@@ -60,7 +60,7 @@ Partial Friend Class MetadatenForm
                             For Each itm As String In cbMaterial.Items
                                 ' String.IndexOf is not affected by Option Compare Text, so this
                                 ' lookup is case-sensitive.
-                                If itm.IndexOf(cbMaterial.Text) > -1 Then
+                                If cbMaterial.Text.Length > 0 AndAlso itm.IndexOf(cbMaterial.Text) > -1 Then
                                     _FFDocument.Material = itm
                                     foundit = True
                                     Exit For
