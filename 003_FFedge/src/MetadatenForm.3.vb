@@ -349,6 +349,7 @@ Partial Class MetadatenForm
 
         KatForm.Document = _FFDocument
         KatForm.ShowDialog()
+        KatForm.Dispose()
 
         'hole bezeichnungen aus katTab oder alias
         If Me.cbAliasA.Text.Length + Me.cbAliasB.Text.Length + Me.cbAliasC.Text.Length + _
