@@ -1,4 +1,4 @@
-Option Compare Text
+Option Compare Binary
 Imports System.ComponentModel
 Friend Class MultiComboBox
     Private F As Form
@@ -80,7 +80,7 @@ Friend Class MultiComboBox
     End Property
 
     Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
-        If F.Visible Then
+        If F.Visible OrElse dropDownClosedByButton Then
             F.Hide()
         Else
             F.Width = DropDownWidth
@@ -97,9 +97,17 @@ Friend Class MultiComboBox
         End If
     End Sub
 
+    Private dropDownClosedByButton As Boolean
+
     Private Sub DropDownDeactivate(ByVal sender As System.Object, ByVal e As System.EventArgs)
         Dim dropDownForm As Form = sender
         dropDownForm.Hide()
+        ' A press on the drop-down button hides the list here; its click must then leave it closed.
+        dropDownClosedByButton = Control.MouseButtons = System.Windows.Forms.MouseButtons.Left AndAlso Button1.RectangleToScreen(Button1.ClientRectangle).Contains(Control.MousePosition)
+    End Sub
+
+    Private Sub Button1_MouseUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.MouseEventArgs) Handles Button1.MouseUp
+        dropDownClosedByButton = False
     End Sub
 
     Private sSeparator As String
