@@ -200,7 +200,7 @@ Partial Friend Class NewRevisionForm
         ElseIf (Not OrigRevBez Is Nothing) AndAlso (Not OrigFilename Is Nothing) AndAlso OrigRevBez.Length > 0 Then
             Dim ext As String = System.IO.Path.GetExtension(OrigFilename)
             Dim basename As String = System.IO.Path.GetFileNameWithoutExtension(OrigFilename)
-            If basename.EndsWith(OrigRevBez) Then
+            If basename.EndsWith(OrigRevBez) AndAlso basename.Length > OrigRevBez.Length Then
                 'letztes Zeichen vor Rev kontrollieren
                 Dim LastChar As Char = CChar(basename.Substring(basename.Length - OrigRevBez.Length - 1, 1))
                 ' Swap the revision in place only when the character before it is outside "0".."z"
@@ -252,15 +252,20 @@ Partial Friend Class NewRevisionForm
         ' Without a document only the extension is passed, under the Filename key.
         For Each field As DLM.FieldSpec In DLM.Tables(0).Fields
             If Not _Daten Is Nothing Then
-                Properties.Add(field.FieldID, _Daten(field.FieldID).asString)
+                Try
+                    Properties.Add(field.FieldID, _Daten(field.FieldID).asString)
+                Catch ex As Exception
+
+                End Try
             Else
                 Properties.Add(DLM.FieldIDs.Filename, Ext)
                 Exit For
             End If
         Next
         If withDialog Then
-            Dim Assi As New DateinamenAssistent(Properties, DB.Config, DB.GlobalDLM)
-            If Assi.ShowDialog() = Windows.Forms.DialogResult.OK Then TbFilename.Text = Assi.FileName
+            Using Assi As New DateinamenAssistent(Properties, DB.Config, DB.GlobalDLM)
+                If Assi.ShowDialog() = Windows.Forms.DialogResult.OK Then TbFilename.Text = Assi.FileName
+            End Using
         Else
             If DB.Config.AsBoolean(ConfigItem.UseDateinameGen) Then
                 Dim Gen As New GenerateFileName(DB.Config, DB.GlobalDLM)
