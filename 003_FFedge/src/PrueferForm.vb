@@ -32,7 +32,7 @@ Partial Friend Class PrueferForm
                             Dim su As String = DB.Config.AsString(FastFinderCommons.Configuration.ConfigItem.Shortname, s)
                             If su.Length = 0 Then
                                 Dim t As Integer = s.IndexOf("\")
-                                If t >= 0 Then su = s.Substring(t + 1)
+                                If t >= 0 Then su = s.Substring(t + 1) Else su = s
                             End If
                             .Items.Add(su)
                         End If
