@@ -96,7 +96,7 @@ Friend Class SelRevisionControl
                 DB.trans.Late(976, "Blechteil - Dateien (*.psm)|*.psm|") &
                 DB.trans.Late(977, "Schweissteil - Dateien (*.pwd)|*.pwd|") &
                 DB.trans.Late(978, "Solid Edge - Dateien (*.asm; *.par; *.psm; *.pwd)|*.asm; *.par; *.psm; *.pwd|") &
-                DB.trans.Late(891, "Alle Dateien (*.*)|*.*)")
+                DB.trans.Late(891, "Alle Dateien (*.*)|*.*")
         If OpenFileDialog1.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' The chosen file becomes an entry with only Filename set. SelectedRevision then
             ' returns it like any listed revision.
