@@ -57,6 +57,11 @@ Friend Class frmAssiDateiname
 
         If rbLfdNr.Checked Then
             ' Prefix.Text must have at least the configured prefix length, or Substring throws.
+            If Prefix.Text.Length < Data.Config.AsInteger(ConfigItem.DLM_PrefixLength, Nothing) Then
+                MsgBox("Das Prefix muss " & Data.Config.AsInteger(ConfigItem.DLM_PrefixLength, Nothing).ToString & " Stellen haben.", MsgBoxStyle.Exclamation, "Eingabefehler")
+                Prefix.Focus()
+                Return False
+            End If
             DisplayPrefix = Prefix.Text.Substring(0, Data.Config.AsInteger(ConfigItem.DLM_PrefixLength, Nothing))
             DoGenerate_Filename = DoGenerateFilenameLfdNr(Connection)
             DisplayPrefix = Prefix.Text.Substring(0, Data.Config.AsInteger(ConfigItem.DLM_PrefixLength, Nothing))
@@ -167,6 +172,10 @@ Friend Class frmAssiDateiname
                     datReaderSQL.Close()
                 End Try
                 Me.Prefix.EndUpdate()
+                If LfdNummer > nTo.Value Then
+                    MsgBox("Im gewählten Bereich ist keine laufende Nummer mehr frei.", MsgBoxStyle.Exclamation, "Eingabefehler")
+                    Return False
+                End If
                 ' GenFilename holds only the digits. The prefix stays in DisplayPrefix and the
                 ' type in DisplaySuffix, and the caller puts them together.
                 GenFilename = Format(LfdNummer, FormatStr)
@@ -361,7 +370,7 @@ Friend Class frmAssiDateiname
         If DialogResult = DialogResult.OK Then
             ' If Preview was never pressed, a name is generated now. If that fails, closing is
             ' cancelled and the dialog stays open.
-            If Filename = Nothing Then
+            If Filename = Nothing OrElse (rbLfdNr.Checked AndAlso Prefix.Text.Length < Data.Config.AsInteger(ConfigItem.DLM_PrefixLength, Nothing)) Then
                 If Not DoGenerate_Filename() Then
                     e.Cancel = True
                 End If
@@ -404,6 +413,7 @@ Friend Class frmAssiDateiname
     End Sub
 
     Private Sub nFrom_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nFrom.ValueChanged
+        GenFilename = Nothing
         If Not cbRangeChanging Then
             ' A manual edit selects "Benutzerdefiniert", which widens both limits to the full
             ' digit range.
@@ -412,9 +422,14 @@ Friend Class frmAssiDateiname
     End Sub
 
     Private Sub nTo_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles nTo.ValueChanged
+        GenFilename = Nothing
         If Not cbRangeChanging Then
             cbRange.SelectedIndex = 0
         End If
+    End Sub
+
+    Private Sub rbMode_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbLfdNr.CheckedChanged, rbDatum.CheckedChanged, rbTime.CheckedChanged
+        GenFilename = Nothing
     End Sub
 
 End Class
