@@ -224,7 +224,7 @@ Public Class AddToDBForm
                 Dim tf As New Configuration.MyFileClass(FolderToAdd, Config.AsString(ConfigItem.WatchFolder, Nothing), True)
                 If tf.IsWatched = False Then
                     If AskForImportPathAndMethod(TargetPathForImport, ImportMethod) = False Then
-                        Exit Sub
+                        Exit Try
                     End If
                 End If
                 AddFolderToSelection(FolderToAdd, IncludeSubFolders, TargetPathForImport, ImportMethod)
@@ -293,14 +293,21 @@ Public Class AddToDBForm
             Return True
         End If
 
-        ' The extension is checked as a substring of the configured list, so "xls" matches a list
-        ' that contains "xlsx". Because And and Or are used here, all three settings are read
-        ' every time.
-        If ((cfg.AsBoolean(ConfigItem.DocCFG, Nothing) And cfg.AsString(ConfigItem.DocCFGItems, Nothing).ToLower.Contains(Extension)) Or
-            (cfg.AsBoolean(ConfigItem.ExcelFiles, Nothing) And cfg.AsString(ConfigItem.ExcelFilesItems, Nothing).ToLower.Contains(Extension)) Or
-            (cfg.AsBoolean(ConfigItem.MailFiles, Nothing) And cfg.AsString(ConfigItem.MailFilesItems, Nothing).ToLower.Contains(Extension))) Then
+        ' The extension must equal a whole entry of the configured list, so "xls" does not match
+        ' a list that contains only "xlsx". Because And and Or are used here, all three settings
+        ' are read every time.
+        If ((cfg.AsBoolean(ConfigItem.DocCFG, Nothing) And ListHasExtension(cfg.AsString(ConfigItem.DocCFGItems, Nothing), Extension)) Or
+            (cfg.AsBoolean(ConfigItem.ExcelFiles, Nothing) And ListHasExtension(cfg.AsString(ConfigItem.ExcelFilesItems, Nothing), Extension)) Or
+            (cfg.AsBoolean(ConfigItem.MailFiles, Nothing) And ListHasExtension(cfg.AsString(ConfigItem.MailFilesItems, Nothing), Extension))) Then
             Return True
         End If
+        Return False
+    End Function
+
+    Private Shared Function ListHasExtension(List As String, Extension As String) As Boolean
+        For Each Item As String In System.Text.RegularExpressions.Regex.Split(List.ToLower, "[^\p{L}\p{N}_-]+")
+            If Item.Length > 0 AndAlso Item = Extension Then Return True
+        Next
         Return False
     End Function
 
@@ -323,6 +330,7 @@ Public Class AddToDBForm
                 End If
             Next
         Catch ex As Exception
+            SelectedFilesErrorList.Add(New FileError(Path, ex.Message))
         End Try
         Application.DoEvents()
         If CancelPressed Then Return
@@ -568,10 +576,10 @@ Public Class AddToDBForm
     Public Function TimeRemainingString(StartTime As DateTime, ProgressBar As System.Windows.Forms.ProgressBar) As String
         If ProgressBar.Value <> 0 Then
             Dim ElapseTicks As Long = Now.Subtract(StartTime).Ticks
-            ' The ratio is rounded to a whole number before multiplying, so the estimate moves in
-            ' steps of the elapsed time. For example, Maximum 11 and Value 4 give 11/4 - 1 = 1.75,
-            ' which rounds to 2; with 40 s elapsed that shows 80 s.
-            Dim RemainTicksL As Long = ElapseTicks * CLng(ProgressBar.Maximum / ProgressBar.Value - 1)
+            ' The ratio keeps its fraction when multiplying, so the estimate follows the progress
+            ' smoothly. For example, Maximum 11 and Value 4 give 11/4 - 1 = 1.75; with 40 s
+            ' elapsed that shows 70 s.
+            Dim RemainTicksL As Long = CLng(ElapseTicks * (ProgressBar.Maximum / ProgressBar.Value - 1))
             Dim RemainTicks As New TimeSpan(RemainTicksL)
             Return TimeSpanToString(RemainTicks)
         End If
@@ -699,9 +707,10 @@ Public Class AddToDBForm
 
             For Each PathAndName In FilesList
                 Dim mf As New Configuration.MyFileClass(PathAndName, Config.AsString(ConfigItem.WatchFolder, Nothing), False)
-                ' oPropSets is cleared for each row so that GetProp opens the property sets
-                ' afresh. CustomProperties is built only once per call.
+                ' oPropSets and CustomProperties are cleared for each row so that GetProp opens
+                ' the property sets and reads the custom properties afresh.
                 oPropSets = Nothing
+                CustomProperties = Nothing
                 Dim docId As Guid = Guid.NewGuid
                 _dlm.clearSQLParams()
                 _dlm.SQLParam(DLM.Tables(DLM.TableIDs.Dok), DLM.DFN(DLM.FieldIDs.DokID), docId)
@@ -773,6 +782,10 @@ Public Class AddToDBForm
                 End Select
             Next
         Catch ex As Exception
+            Try
+                If oPropSets IsNot Nothing Then oPropSets.Close()
+            Catch
+            End Try
             Return ex.Message
         End Try
         Return Nothing
@@ -1007,11 +1020,12 @@ Public Class AddToDBForm
             End If
 
             ' Linked Excel files are added to the database as documents of their own, but only
-            ' when their path was rewritten or redirected above. AddDok's result is not checked
-            ' here.
+            ' when their path was rewritten or redirected above and no row exists for it yet.
+            ' AddDok's result is not checked here.
             If FileName.ToLower.EndsWith(".xls") Or FileName.ToLower.EndsWith(".xlsx") Then
 
-                If HasReplaced Then
+                Dim XlsUpToDate As Boolean
+                If HasReplaced AndAlso Not ExitstsInDB(ReplacedPath, XlsUpToDate) Then
                     AddDok(ReplacedPath)
                 End If
             End If
