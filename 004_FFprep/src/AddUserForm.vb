@@ -75,6 +75,8 @@ Public Class AddUserForm
           End If
         End Try
       Catch ex As Exception
+        FastFinderCommons.ExceptionBoxForm.ExceptionBox("SQL.User.Add", ex)
+        e.Cancel = True
       Finally
         Me.Cursor = Cursors.Default
       End Try
