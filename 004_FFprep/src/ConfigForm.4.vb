@@ -659,7 +659,7 @@ Partial Class ConfigForm
 		If UserList.SelectedItems.Count > 0 Then
 			Dim li As ListViewItem = UserList.SelectedItems(0)
 			If CInt(li.Tag) = -1 Then
-				Dim res As MsgBoxResult = MsgBox(String.Format(trans.Late(549, "Benutzer '{0}' unwiederruflich löschen?"), li.Text), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, trans.Late(550, "Bestätigen"))
+				Dim res As MsgBoxResult = MsgBox(String.Format(trans.Late(549, "Benutzer '{0}' unwiederruflich löschen?"), li.Text), MsgBoxStyle.YesNo Or MsgBoxStyle.Question, trans.Late(550, "Bestätigen"))
 				If res <> MsgBoxResult.Yes Then Return
 
 				For Each opt As ConfigItem In [Enum].GetValues(GetType(ConfigItem))
