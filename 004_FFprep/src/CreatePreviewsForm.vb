@@ -138,7 +138,9 @@ Public Class CreatePreviewsForm
                     ' The bytes are decoded before AddPreview, so an unreadable image is recorded
                     ' as an error and is not stored.
                     bild = New Bitmap(New MemoryStream(preview, False))
+                    Dim altesBild As Image = PictureBox1.Image
                     PictureBox1.Image = bild
+                    If altesBild IsNot Nothing Then altesBild.Dispose()
                     Dlm.AddPreview(preview, FileSuccess.DokId, FileSuccess.Filename, conn)
                     PreviewsCreatedCount += 1
                 Catch ex As Exception
