@@ -67,6 +67,7 @@ Public Class ExcelViewer
             dtrExcel = cmdExcel.ExecuteReader
         Catch ex As Exception
             ExceptionBox("", ex)
+            Exit Sub
         End Try
         Try
             Do While dtrExcel.Read
