@@ -78,7 +78,9 @@ Public Class ExtendedLabel
     Protected Overrides Sub OnPaint(ByVal e As System.Windows.Forms.PaintEventArgs)
         ' The layout box is the full control size from the origin.
         Dim rect As New RectangleF(0, 0, Width, Height)
-        e.Graphics.DrawString(Text, Font, New SolidBrush(ForeColor), rect, StringFormat)
+        Using brush As New SolidBrush(ForeColor)
+            e.Graphics.DrawString(Text, Font, brush, rect, StringFormat)
+        End Using
     End Sub
 
     Protected Overrides Sub OnRightToLeftChanged(ByVal e As System.EventArgs)
