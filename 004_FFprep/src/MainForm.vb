@@ -71,7 +71,12 @@ Public Class MainForm
 	Private Sub ButtonCreateDelete_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles ButtonCreateDelete.Click
 		Dim server As New SQLDMO.SQLServer
 		server.LoginSecure = True
-		server.Connect(TextBoxServer.Text)
+		Try
+			server.Connect(TextBoxServer.Text)
+		Catch Ex As Exception
+			MsgBox(String.Format("Mit dem Server '{0}' konnte keine Verbindung aufgebaut werden. (Meldung: {1})", TextBoxServer.Text, Ex.Message), 16, "Keine Verbindung zum Server")
+			Exit Sub
+		End Try
 		Try
 			' Tag is set by UpdateCreateDeleteButtonText: True when the database is missing
 			' (create), False when it exists (remove).
@@ -336,7 +341,11 @@ Public Class MainForm
 	Private Sub UseNewServer(ByVal ServerName As String)
 		Dim bIsAdmin As Boolean
 
-		bIsAdmin = IsAdmin(ServerName)
+		Try
+			bIsAdmin = IsAdmin(ServerName)
+		Catch
+			bIsAdmin = False
+		End Try
 
 		TextBoxServer.Text = ServerName
 		Try
@@ -388,6 +397,8 @@ Public Class MainForm
 				Return True
 			Catch
 				Return False
+			Finally
+				server.Close()
 			End Try
 		Finally
 			Me.Cursor = Cursors.Default
@@ -485,10 +496,15 @@ Public Class MainForm
 			dlm_ini2 = New SqlCommand(sql, connDLM)
 			dlm_ini2.ExecuteNonQuery()
 			Try
-				' Grant failures only warn; the new table stays and False is still returned.
+				' Grant failures only warn (a refused execute grant is skipped); the new table stays
+				' and False is still returned.
 				For Each strRole As String In New String() {"DLM_SldEdgePruefer", "DLM_SldEdgeViewers", "DLM_SldEdgeUsers"}
 					sqlGrant.Databases.Item("DLM_SldEdge").Tables.Item("DLM_Blattformat").Grant(SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_SELECT, strRole)
-					sqlGrant.Databases.Item("DLM_SldEdge").Tables.Item("DLM_Blattformat").Grant(SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_EXECUTE, strRole)
+					Try
+						sqlGrant.Databases.Item("DLM_SldEdge").Tables.Item("DLM_Blattformat").Grant(SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_EXECUTE, strRole)
+					Catch
+
+					End Try
 					sqlGrant.Databases.Item("DLM_SldEdge").Tables.Item("DLM_Blattformat").Grant(SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_UPDATE, strRole)
 					sqlGrant.Databases.Item("DLM_SldEdge").Tables.Item("DLM_Blattformat").Grant(SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_DELETE Or SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_INSERT Or SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_SELECT Or SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_UPDATE, strRole)
 				Next
@@ -600,7 +616,11 @@ Public Class MainForm
 				Try
 					For Each strRole As String In New String() {"DLM_SldEdgePruefer", "DLM_SldEdgeViewers", "DLM_SldEdgeUsers"}
 						sqlGrant.Databases.Item("DLM_SldEdge").Tables.Item(TableName).Grant(SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_SELECT, strRole)
-						sqlGrant.Databases.Item("DLM_SldEdge").Tables.Item(TableName).Grant(SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_EXECUTE, strRole)
+						Try
+							sqlGrant.Databases.Item("DLM_SldEdge").Tables.Item(TableName).Grant(SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_EXECUTE, strRole)
+						Catch
+
+						End Try
 						sqlGrant.Databases.Item("DLM_SldEdge").Tables.Item(TableName).Grant(SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_UPDATE, strRole)
 						sqlGrant.Databases.Item("DLM_SldEdge").Tables.Item(TableName).Grant(SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_DELETE Or SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_INSERT Or SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_SELECT Or SQLDMO.SQLDMO_PRIVILEGE_TYPE.SQLDMOPriv_UPDATE, strRole)
 					Next
@@ -822,7 +842,7 @@ Public Class MainForm
 			Catch Ex As Exception
 				MsgBox(Ex.Message(), 16, "Fehler")
 			Finally
-				excel.Close()
+				If Not excel Is Nothing Then excel.Close()
 			End Try
 
 			If iKatGruppe = KatType.bg Then
@@ -835,6 +855,8 @@ Public Class MainForm
 
 		Catch Ex As Exception
 			Utils.ExceptionBox("Fehler beim Einlesen der Kategorien.", Ex)
+		Finally
+			connDLM.Close()
 		End Try
 
 	End Sub
@@ -951,6 +973,7 @@ Public Class MainForm
 				  "Provider=Microsoft.Jet.OLEDB.4.0;Data Source =" & FileName & _
 				  ";Extended Properties =" & Chr(34) & "Excel 8.0;HDR=YES" & Chr(34))
 		sqlConnection.Open()
+		Try
 		Dim sTable As String
 		If Table.GetType() Is GetType(String) Then
 			sTable = CType(Table, String)
@@ -961,6 +984,10 @@ Public Class MainForm
 		Dim sqlCommand As New OleDbCommand( _
 				"Select * From [" & sTable & "]", sqlConnection)
 		ExcelReader = sqlCommand.ExecuteReader(CommandBehavior.CloseConnection)
+		Catch
+			sqlConnection.Close()
+			Throw
+		End Try
 	End Function
 
 	Private Function OpenDLMConnection() As SqlClient.SqlConnection
@@ -1033,9 +1060,15 @@ Public Class MainForm
 							 "Datenbank nicht gefunden")
 						Return Nothing
 					End If
-				Catch Ex As Exception
+				Catch Ex As Exception When Not Ex Is sqlEx
 					MsgBox(String.Format("Mit dem Server '{0}' konnte keine Verbindung aufgebaut werden. Möglicherweise existiert der Server nicht, oder Sie haben keine Zugriffsrechte. (Meldung: {1})", Server, Ex.Message), 16, "Keine Verbindung zum Server")
 					Return Nothing
+				Finally
+					Try
+						srv.Close()
+					Catch
+						' egal
+					End Try
 				End Try
 				' Reached only after the database was created; the caller then gets the object
 				' whose revision probe failed.
@@ -1067,6 +1100,7 @@ Public Class MainForm
 
 				server.LoginSecure = True
 				server.Connect(dlmObj.ServerName)
+				Try
 
 				copy.DataFilePath() = strFilename
 				copy.DataFileType = SQLDMO.SQLDMO_DATAFILE_TYPE.SQLDMODataFile_Default
@@ -1083,6 +1117,9 @@ Public Class MainForm
 						Exit For
 					End If
 				Next
+				Finally
+					server.Close()
+				End Try
 			End With
 		Catch ex As Exception
 			Utils.ExceptionBox("Unerwarteter Fehler", ex)
@@ -1106,11 +1143,12 @@ Public Class MainForm
 				Dim copy As New SQLDMO.BulkCopy
 				Dim db As SQLDMO.Database
 				Dim table As SQLDMO.Table
-				Dim connDLM As SqlConnection
+				Dim connDLM As SqlConnection = Nothing
 				Dim cmdDelete As SqlCommand
 
 				server.LoginSecure = True
 				server.Connect(dlmObj.ServerName)
+				Try
 
 				copy.DataFilePath() = strFilename
 				copy.DataFileType = SQLDMO.SQLDMO_DATAFILE_TYPE.SQLDMODataFile_Default
@@ -1132,6 +1170,10 @@ Public Class MainForm
 						Exit For
 					End If
 				Next
+				Finally
+					server.Close()
+					If Not connDLM Is Nothing Then connDLM.Close()
+				End Try
 			End With
 		Catch ex As Exception
 			Utils.ExceptionBox("Unerwarteter Fehler", ex)
