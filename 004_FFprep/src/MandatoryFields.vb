@@ -54,6 +54,7 @@ Public Class MandatoryFields
     Private lastSelectedItem As MandatoryRow
     Private Config As FastFinderCommons.Configuration.ConfigClass
     Private mandatoryTable As Dictionary(Of String, MandatoryRow)
+    Private readFailed As Boolean
 
     Public Sub execute()
         Text = _trans.Late(1143, "Pflichtfelder definieren")
@@ -75,7 +76,7 @@ Public Class MandatoryFields
         getUserFields()
 
         ' The table is only changed on OK; Cancel leaves it untouched.
-        If ShowDialog() = DialogResult.OK Then
+        If ShowDialog() = DialogResult.OK AndAlso Not readFailed Then
             ' The delete must run before the insert. Every row with the prefix is removed and the
             ' visible list is written fresh, so nothing from the old state survives.
             removeMandatoryFromDB()
@@ -139,6 +140,8 @@ Public Class MandatoryFields
                 End While
 
             Catch ex As Exception
+                readFailed = True
+                ExceptionBoxForm.ExceptionBox("MandatoryFields.Read", ex)
             Finally
                 ' Runs even after a read error, so rows read so far still reach the chosen list.
                 For Each row In mandatoryTable.Values
@@ -236,6 +239,7 @@ Public Class MandatoryFields
             ' The suffixes are four characters each, so a length of 20 can only come from all five
             ' types. That case is written as one row rather than five.
             If theSEType.Length = allSETypes.Length Then
+                row.Item("Name") = Mandatory
                 writeRow(row)
 
             ElseIf theSEType.Length > 0 Then
@@ -342,6 +346,10 @@ Public Class MandatoryFields
     Private Sub cbUserFields_Click(ByVal sender As Object, ByVal e As EventArgs)
         ' The available list is rebuilt from scratch; standard fields always, user fields only
         ' while the box is checked.
+        mandatoryTable.Clear()
+        For Each row As MandatoryRow In lbm.getVisible
+            mandatoryTable(row("ToString")) = row
+        Next
         lbm.ClearAvailable()
         If cbUserFields.Checked Then
             getStandardFields()
