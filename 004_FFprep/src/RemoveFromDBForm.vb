@@ -61,9 +61,12 @@ Public Class RemoveFromDBForm
         Me.rbCleanDB.Text = trans.Late(663, "Alle Dokumente aus der Datenbank entfernen")
         Me.Text = trans.Late(664, "Dokumente aus der Datenbank entfernen")
 
+        RemoveHandler rbSelectedFiles.Click, AddressOf rbSelectedFiles_CheckedChanged
         AddHandler rbSelectedFiles.Click, AddressOf rbSelectedFiles_CheckedChanged
+        RemoveHandler rbPurifyDB.Click, AddressOf rbPurifyDB_CheckedChanged
         AddHandler rbPurifyDB.Click, AddressOf rbPurifyDB_CheckedChanged
 
+        RemoveHandler rbCleanDB.Click, AddressOf doCleanDB
         AddHandler rbCleanDB.Click, AddressOf doCleanDB
 
     End Sub
@@ -196,6 +199,7 @@ Public Class RemoveFromDBForm
     End Sub
 
     Private Sub rbPurifyDB_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs)
+        Dim QueryFailed As Boolean = False
         Me.Cursor = Cursors.WaitCursor
         Try
             ' Cleaning replaces the current selection rather than adding to it.
@@ -214,6 +218,7 @@ Public Class RemoveFromDBForm
                     End If
                 End While
             Catch ex As Exception
+                Throw
             Finally
                 dr.Close()
                 _dlm.SQLExecute("", 6, "DLM_SE", Nothing)
@@ -232,18 +237,20 @@ Public Class RemoveFromDBForm
                     End If
                 End While
             Catch ex As Exception
+                Throw
             Finally
                 dr.Close()
                 _dlm.SQLExecute("", 6, "DLM_SE", Nothing)
             End Try
         Catch ex As Exception
+            QueryFailed = True
             ExceptionBoxForm.ExceptionBox(trans.Late(669, "Fehler beim Bestimmen der zu entfernenden Dateien."), ex)
         Finally
 
             Me.Cursor = Cursors.Default
         End Try
         SelectedFilesChanged(True)
-        If SelectedFiles.Count = 0 Then
+        If SelectedFiles.Count = 0 AndAlso Not QueryFailed Then
             MsgBox(trans.Late(670, "Alle Dokumente in der Datenbank sind im Verzeichnis vorhanden."), MsgBoxStyle.Information, trans.Late(671, "Alle Dokumente vorhanden"))
         End If
     End Sub
@@ -255,7 +262,7 @@ Public Class RemoveFromDBForm
             ' The count is not known before a full delete, so the {0} placeholder is filled with
             ' an empty string.
             If MsgBox(String.Format(trans.Late(675, "Die ausgewählten {0} Dokumente wirklich aus der Datenbank entfernen?"), ""), _
-                MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, trans.Late(676, "Wirklich löschen?")) _
+                MsgBoxStyle.YesNo Or MsgBoxStyle.Critical, trans.Late(676, "Wirklich löschen?")) _
                              = MsgBoxResult.Yes Then
                 Try
                     Dim SQL As String
@@ -264,6 +271,7 @@ Public Class RemoveFromDBForm
                     SQL = "DELETE FROM " & DLM.Tables(DLM.ATab.SolidEdgeDocuments).Name
                     i = CInt(_dlm.SQLExecute(SQL, 1, "DLM_SE", Nothing))
                 Catch ex As Exception
+                    MsgBox(ex.Message, MsgBoxStyle.Critical, trans.Late(663, "Alle Dokumente aus der Datenbank entfernen"))
                 Finally
                     Me.Cursor = Cursors.Default
                     ' The success message appears only when the statement reported more than zero
@@ -301,7 +309,7 @@ Public Class RemoveFromDBForm
     Private Sub RemoveFromDBForm_PageActive(ByVal Sender As Object, ByVal Page As TabPage) Handles MyBase.PageActive
         If Page Is PageProgress Then
             'Wirklich starten?
-            If MsgBox(String.Format(trans.Late(675, "Die ausgewählten {0} Dokumente wirklich aus der Datenbank entfernen?"), SelectedFiles.Count), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical Or MsgBoxStyle.Question, trans.Late(676, "Wirklich löschen?")) = MsgBoxResult.Yes Then
+            If MsgBox(String.Format(trans.Late(675, "Die ausgewählten {0} Dokumente wirklich aus der Datenbank entfernen?"), SelectedFiles.Count), MsgBoxStyle.YesNo Or MsgBoxStyle.Critical, trans.Late(676, "Wirklich löschen?")) = MsgBoxResult.Yes Then
                 DoRemoveFiles()
                 CurrentPage(True) = PageSuccess
             Else
