@@ -95,6 +95,7 @@ Public Class SelectedFilesForm
         Dim pathUNC As String = Nothing
         Dim pathLocal As String = Nothing
         For Each watch As String In watcheds
+            If watch.Trim.Length = 0 Then Continue For
             If unc.isUNC(watch) Then
                 If pathUNC Is Nothing Then
                     pathUNC = unc.toUNC(PathToCheck)
@@ -125,6 +126,7 @@ Public Class SelectedFilesForm
         Dim pathUNC As String = Nothing
         Dim pathLocal As String = Nothing
         For Each watch As String In watcheds
+            If watch.Trim.Length = 0 Then Continue For
             If unc.isUNC(watch) Then
                 If pathUNC Is Nothing Then
                     pathUNC = unc.toUNC(PathToCheck)
@@ -158,6 +160,7 @@ Public Class SelectedFilesForm
 
         Dim ebenen As String = ""
         For Each watch As String In watcheds
+            If watch.Trim.Length = 0 Then Continue For
             If unc.isUNC(watch) Then
                 If pathUNC Is Nothing Then
                     pathUNC = unc.toUNC(PathToCheck)
@@ -210,7 +213,7 @@ Public Class SelectedFilesForm
 
             Dim fs As New FileSystemObject
             For Each drv As Drive In fs.Drives
-                If drv.ShareName IsNot Nothing Then
+                If Not String.IsNullOrEmpty(drv.ShareName) Then
                     If Filename.ToLower.StartsWith(drv.Path.ToLower) Then
                         Dim Rest As String = Filename.Substring(drv.Path.Length)
                         If Rest.StartsWith("\") Then
@@ -230,7 +233,7 @@ Public Class SelectedFilesForm
             If isUNC(Filename) Then
                 Dim fs As New FileSystemObject
                 For Each drv As Drive In fs.Drives
-                    If drv.ShareName IsNot Nothing Then
+                    If Not String.IsNullOrEmpty(drv.ShareName) Then
                         If Filename.ToLower.StartsWith(drv.ShareName.ToLower) Then
                             Dim Rest As String = Filename.Substring(drv.ShareName.Length)
                             If Rest.StartsWith("\") Then
