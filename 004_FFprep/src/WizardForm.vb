@@ -121,7 +121,7 @@ Partial Public Class WizardForm
             Return ButtonPrevious.Enabled
         End Get
         Set(ByVal Value As Boolean)
-            ButtonPrevious.Enabled = Value AndAlso CurrentPage IsNot FirstPage
+            ButtonPrevious.Enabled = Value AndAlso _SelectedTab IsNot FirstPage
         End Set
     End Property
 
