@@ -174,7 +174,9 @@ Public Class ADO_DB
                             ' The read-only flag is cleared only to write properties and restored
                             ' afterwards.
                             If Utils.isReadOnly(Dateiname) Then isReadOnly = True : Utils.resetReadOnly(Dateiname)
+                            Try
                             If SEProps.open(Dateiname, False) Then
+                                Try
                                 For i As Integer = 0 To RowChanged.ItemArray.Length - 1
                                     ' Only columns whose current value differs from the original
                                     ' are written, to the SQL parameters and, where the column
@@ -185,12 +187,15 @@ Public Class ADO_DB
                                         If pset.SEProperty IsNot Nothing Then SEProps.write(SEPropertySetNames(pset.SEProperty.SetNameId), pset.SEProperty.ID, RowChanged(i, DataRowVersion.Current))
                                     End If
                                 Next
-                                SEProps.close()
+                                Finally
+                                    SEProps.close()
+                                End Try
                             Else
                                 Success = False
                             End If
-
-                            If isReadOnly Then Utils.setReadOnly(Dateiname)
+                            Finally
+                                If isReadOnly Then Utils.setReadOnly(Dateiname)
+                            End Try
                             ' The row key, a change stamp and the user are always written, so the
                             ' database update below runs even when the file could not be opened.
                             GlobalDLM.SQLParam(Tables(0), DFN(10), RowChanged(DFN(10)))
@@ -220,6 +225,7 @@ Public Class ADO_DB
             Case ConfigItem.Sonderpfad1, ConfigItem.Sonderpfad2, ConfigItem.Sonderpfad3, ConfigItem.UserGroup, ConfigItem.Viewerberechtigung, ConfigItem.UseCustomSearchColumns
                 ' Reload runs from an event here, so failures are only logged.
                 Try
+                    LoadSelectCommand.Clear()
                     Reload()
                 Catch ex As Exception
                     Debug.WriteLine(String.Concat(CStr(Now()), ": Fehler beim automatischen Neuerstellen der Minidatenbank. Meldung: ", ex.Message))
@@ -375,9 +381,13 @@ Public Class ADO_DB
         End If
 
         Dim sqladap As SqlClient.SqlDataAdapter = CType(GlobalDLM.SQLExecute(SELECT_str, 5, "DLM_SE", Nothing), SqlClient.SqlDataAdapter)
-        Dim rows As Integer = sqladap.Fill(ds, TableName)
-        'release instance
-        GlobalDLM.SQLExecute("", 6, "DLM_SE", Nothing)
+        Dim rows As Integer
+        Try
+            rows = sqladap.Fill(ds, TableName)
+        Finally
+            'release instance
+            GlobalDLM.SQLExecute("", 6, "DLM_SE", Nothing)
+        End Try
         Debug.WriteLine(String.Concat(CStr(Now()), ": [LoadOrUpdateTable] ", TableName, " Anzahl = ", CStr(rows)))
 
         Dim dt As DataTable = ds.Tables.Item(TableName)
@@ -767,7 +777,7 @@ Public Class ADO_DB
                 ' If this instance was current before the delete, lastDBLoad moves forward with
                 ' LastDBChange so its own deletion does not raise istVeraltet on the next timer
                 ' tick.
-                If GlobalDLM.LastDBChange = lastDBLoad Then lastDBLoad = Now_
+                If GlobalDLM.LastDBChange <= lastDBLoad Then lastDBLoad = Now_
                 GlobalDLM.LastDBChange = Now_
             Catch ex As Exception
                 Utils.ExceptionBox("Welches Problem könnte es hier geben: ", ex)
