@@ -84,9 +84,23 @@ Partial Class ColumnConfigControl
 	Friend WriteOnly Property DefaultConfig As Configuration.ColumnConfig()
 		Set(ByVal value As Configuration.ColumnConfig())
 			defconfig = value
+			defItems = Nothing
+			defVisible = Nothing
+			If value Is Nothing Then Exit Property
+			' Keep the original default values so a reset can restore them after edits.
+			ReDim defItems(value.Length - 1)
+			ReDim defVisible(value.Length - 1)
+			For i As Integer = 0 To value.Length - 1
+				If value(i) IsNot Nothing Then
+					defItems(i) = New myItem(value(i))
+					defVisible(i) = value(i).Visible
+				End If
+			Next
 		End Set
 	End Property
 	Private defconfig As Configuration.ColumnConfig()
+	Private defItems As myItem()
+	Private defVisible As Boolean()
 
 #End Region
 
@@ -148,6 +162,11 @@ Partial Class ColumnConfigControl
 	End Sub
 
 	Private Sub ResetBtn_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+		If defItems IsNot Nothing Then
+			For i As Integer = 0 To defItems.Length - 1
+				If defItems(i) IsNot Nothing Then defItems(i).ToConfig().Visible = defVisible(i)
+			Next
+		End If
 		Setup = defconfig
 		RaiseEvent ConfigChanged(Me)
 	End Sub
