@@ -63,8 +63,10 @@ Friend Class ComplexFilterForm
             Me.FavPublic.Checked = Fav.Global
 
             Dim result As Boolean = RealExecute(Fav.Filter, forbiddenNames)
-            Fav.Name = Me.FavName.Text
-            Fav.Global = Me.FavPublic.Checked
+            If result Then
+                Fav.Name = Me.FavName.Text
+                Fav.Global = Me.FavPublic.Checked
+            End If
             Return result
         Finally
             Me.FavPanel.Visible = False
@@ -428,6 +430,8 @@ Friend Class ComplexFilterForm
                     Dim parentnode As FilterCombinator = CType(Sel.Parent.Tag, FilterCombinator)
                     parentnode.Filters.Insert(si, neg.Tag)
                     parentnode.Filters.Remove(Sel.Tag)
+                ElseIf (Not Sel.Parent Is Nothing) AndAlso GetType(FilterNegation).IsInstanceOfType(Sel.Parent.Tag) Then
+                    CType(Sel.Parent.Tag, FilterNegation).Filter = negator
                 End If
                 NL.Insert(si, neg)
                 ' Clearing the selection first keeps the tree from selecting another node when Sel
@@ -463,6 +467,8 @@ Friend Class ComplexFilterForm
             Dim NL As TreeNodeCollection
             Dim SelIndex As Integer
             If Sel.Parent Is Nothing Then
+                ' Several real children cannot all become the single root, so the node stays.
+                If Sel.Nodes.Cast(Of TreeNode)().Count(Function(n) Not n.Tag Is Nothing) > 1 Then Return
                 NL = Sel.TreeView.Nodes
             Else
                 NL = Sel.Parent.Nodes
@@ -479,14 +485,15 @@ Friend Class ComplexFilterForm
                     Next
                     parentnode.Filters.Remove(Sel.Tag)
                 ElseIf GetType(FilterNegation).IsInstanceOfType(Sel.Parent.Tag) Then
-                    ' Counts include placeholder nodes, so the case for a single child only
-                    ' matches a node with exactly one child node.
-                    Select Case Sel.Nodes.Count
+                    ' Only real children are counted. Without one, the NOT has no operand left and
+                    ' is removed together with the node.
+                    Dim realChildren As List(Of TreeNode) = Sel.Nodes.Cast(Of TreeNode)().Where(Function(n) Not n.Tag Is Nothing).ToList()
+                    Select Case realChildren.Count
                         Case 0
+                            FullRemoveNode(Sel)
+                            Return
                         Case 1
-                            If Not Sel.Nodes(0).Tag Is Nothing Then
-                                CType(Sel.Parent.Tag, FilterNegation).Filter = Sel.Nodes(0).Tag
-                            End If
+                            CType(Sel.Parent.Tag, FilterNegation).Filter = realChildren(0).Tag
                     End Select
                 End If
             End If
@@ -494,7 +501,7 @@ Friend Class ComplexFilterForm
 
             Dim firstchild As TreeNode = Nothing
             Dim child As TreeNode
-            For Each child In Sel.Nodes
+            For Each child In Sel.Nodes.Cast(Of TreeNode)().ToList()
                 Sel.Nodes.Remove(child)
                 If Not child.Tag Is Nothing Then
                     NL.Insert(selposition, child)
@@ -650,6 +657,7 @@ Friend Class ComplexFilterForm
     End Sub
 
 	Private Sub Button1_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Button1.Click
+		If Me.TreeView1.SelectedNode Is Nothing Then Return
 		MsgBox(CType(Me.TreeView1.SelectedNode.Tag, Filter).Description)
 	End Sub
 
