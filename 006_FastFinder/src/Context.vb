@@ -54,8 +54,11 @@ Public Class Context
                         ' A verb without a display text is shown under its verb name.
                         If KeyText Is Nothing Then KeyText = KeyName
                         DictionaryAdd(KeyText, KeyName)
+                        mk.Close()
                     Next
+                    BaseKeyShell.Close()
                 End If
+                BaseKey.Close()
             End If
             DictionaryAdd("", "-")
             ' Verbs registered under "*" apply to every file type and are listed last.
@@ -67,8 +70,10 @@ Public Class Context
                         Dim KeyText = CStr(mk.GetValue(""))
                         If KeyText Is Nothing Then KeyText = KeyName
                         DictionaryAdd(KeyText, KeyName)
+                        mk.Close()
                     End If
                 Next
+                BaseKey.Close()
             End If
         End If
     End Sub
