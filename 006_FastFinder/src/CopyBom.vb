@@ -468,10 +468,12 @@ Public Class CopyBom
                         Dim ModellFileName As New FastFinderCommons.Configuration.MyFileClass(linkedDocument.FullName, Config.AsString(FastFinderCommons.Configuration.ConfigItem.DokumentLocalBase), False)
                         If ModellFileName.IsSEExtension Then
                             src_doksrow = _ADO_DB.FindRowByLinkColumn(ModellFileName.Checksum, DLM.FieldIDs.Checksum)
+                            Me.CloseDocument(srcRevisionManagerDocument)
                             srcRevisionManagerDocument = linkedDocument
                             Me.__srcFileName = ModellFileName
                             Exit For
                         End If
+                        Me.CloseDocument(linkedDocument)
                     Catch ex As Exception
 
                     End Try
@@ -544,6 +546,7 @@ Public Class CopyBom
             ' z.B. Tür im Projekt A in der Version 1,
             ' das gleiche Teil in der Version 2 in einem anderen Projekt B.
             If Me.IsRestricted(srcDoksRow, srcFileName) Then
+                Me.CloseDocument(srcDocument)
                 Return ""
             End If
 
@@ -552,6 +555,7 @@ Public Class CopyBom
             If Me._onlyTheseFiles IsNot Nothing AndAlso Me._onlyTheseFiles.Count > 0 Then
                 If Not Me._onlyTheseFiles.ContainsKey(srcFileName.RealName.ToLower) Then
                     RaiseEvent ProgressInfo(level & srcFileName.RealName, Main.trans.Late(1063, " --> nicht markiert"))
+                    Me.CloseDocument(srcDocument)
                     Return ""
                 End If
             End If
@@ -562,13 +566,18 @@ Public Class CopyBom
             ' copied as a new revision.
             If Me._Possibility = Possibilities.reviseProject AndAlso Me._RestrictToNewerRevisionExists Then
                 Dim searchedNode As NodeData = Me.workTree.GetNodeToChange(srcFileName.FullName)
-                If searchedNode Is Nothing Then Return ""
+                If searchedNode Is Nothing Then
+                    Me.CloseDocument(srcDocument)
+                    Return ""
+                End If
                 If searchedNode.RevisionState = hasNewerRevision Then
                     Dim newname As String = searchedNode._newestRevision(DFN(DLM.FieldIDs.Dokument)).ToString
                     RaiseEvent ProgressInfo(level & searchedNode.ToString, Main.trans.Late(1177, " --> hat neuere Revision ") & newname)
+                    Me.CloseDocument(srcDocument)
                     Return newname
                 ElseIf searchedNode.RevisionState = hasNoNewRevision Then
                     RaiseEvent ProgressInfo(level & searchedNode.ToString, Main.trans.Late(1178, " --> hat keine neue Revision"))
+                    Me.CloseDocument(srcDocument)
                     Return ""
                 End If
             End If
@@ -664,6 +673,8 @@ Public Class CopyBom
                     File.Copy(srcFileName.RealName, destinationFileName.RealName)
                 Catch ex As Exception
                     RaiseEvent ProgressInfo(level & "Error: " & ex.Message, srcFileName.RealName)
+                    Me.CloseDocument(srcDocument)
+                    Return ""
                 End Try
             End If
             Try
@@ -835,13 +846,17 @@ Public Class CopyBom
         End If
 
         Dim srcRevisionManagerDocument As RevisionManager.Document = Me.revisionManagerApplication.Open(srcFileName.RealName)
-        If Me.IsRestricted(srcDoksRow, srcFileName) Then Exit Sub
+        If Me.IsRestricted(srcDoksRow, srcFileName) Then
+            Me.CloseDocument(srcRevisionManagerDocument)
+            Exit Sub
+        End If
 
         ' With NoDrafts Indeterminate and a selection set, only selected drafts are copied. An
         ' empty selection then lets no draft through.
         If Me._noDrafts = CheckState.Indeterminate And Me._onlyTheseFiles IsNot Nothing Then
             If Me._onlyTheseFiles.Count = 0 OrElse Not Me._onlyTheseFiles.ContainsKey(srcFileName.RealName.ToLower) Then
                 RaiseEvent ProgressInfo(srcFileName.RealName, Main.trans.Late(1063, " --> nicht markiert"))
+                Me.CloseDocument(srcRevisionManagerDocument)
                 Exit Sub
             End If
         End If
@@ -1223,12 +1238,13 @@ Public Class CopyBom
                         DestinationFileNameNoExtMember = Path.GetFileNameWithoutExtension(gf.GenerateAndGetFilename())
                     End If
                 Else
-                    ' Removes the old revision and one separator character before appending the
+                    ' Removes the old revision and the separator before it, before appending the
                     ' separator and the new revision. For example, "Welle-B" with revision "B" and
                     ' separator "-" becomes "Welle", then "Welle-C". A name that does not end in
-                    ' the revision only gets the suffix: "Welle" becomes "Welle-C".
+                    ' the separator and the revision only gets the suffix: "Welle" becomes "Welle-C".
                     If sOrigRevBez.Length > 0 Then
-                        If DestinationFileNameNoExtMember.EndsWith(sOrigRevBez) Then DestinationFileNameNoExtMember = DestinationFileNameNoExtMember.Substring(0, DestinationFileNameNoExtMember.Length - sOrigRevBez.Length - 1) ' Das Trennzeichen fehlt
+                        Dim sTrenn As String = Config.AsString(FastFinderCommons.Configuration.ConfigItem.SignSeparatorFileName)
+                        If DestinationFileNameNoExtMember.EndsWith(sTrenn & sOrigRevBez) Then DestinationFileNameNoExtMember = DestinationFileNameNoExtMember.Substring(0, DestinationFileNameNoExtMember.Length - sOrigRevBez.Length - sTrenn.Length) ' Das Trennzeichen fehlt
                     End If
                     DestinationFileNameNoExtMember &= Config.AsString(FastFinderCommons.Configuration.ConfigItem.SignSeparatorFileName) & NewRevision
                 End If
@@ -1384,7 +1400,7 @@ Public Class CopyBom
             GlobalDLM.SQLParam(Tables(0), DFN(DLM.FieldIDs.DocNumber), sDokuBez)
             GlobalDLM.SQLParam(Tables(0), DFN(DLM.FieldIDs.Erweiterung), sErweiterung)
             Dim r As SqlClient.SqlDataReader = GlobalDLM.SQLExecute(sSQL, 3, "DLM_SE")
-            Dim first As Boolean = False
+            Dim first As Boolean = True
             Try
                 While r.Read
                     If first Then
@@ -1516,6 +1532,13 @@ Public Class CopyBom
         ' Return: String mit Ersetzung
         Return S.Substring(0, P) & C & S.Substring(P + 1)
     End Function
+
+    Private Sub CloseDocument(ByVal doc As RevisionManager.Document)
+        Try
+            doc.Close()
+        Catch
+        End Try
+    End Sub
 
     ''' <summary>
     ''' The member part is removed from the name before deleting. A file that still exists
