@@ -219,6 +219,7 @@ Partial Public Class DocsView
             Catch ex As Exception
                 Return FastFinderCommons.Configuration.DocType.Unknown
             End Try
+            Return FastFinderCommons.Configuration.DocType.Unknown
         End Get
         Set(ByVal Value As FastFinderCommons.Configuration.DocType)
             ' Extra types are selected only when enabled in the configuration; other values are
@@ -366,14 +367,17 @@ Partial Public Class DocsView
                 ' The search view is rebuilt and the tab switched on a first search, or when this
                 ' tab's table differs from the one searched last. Switching fills that tab's grid
                 ' view and makes row 0 current.
+                Dim Fresh As Boolean = False
                 If First OrElse SearchDataView Is Nothing OrElse SearchDataView.Table IsNot Dataview.Table Then
                     PrepareSearchForDoc(testdoc)
                     SelectDoc(testdoc)
+                    Dataview = DirectCast(DataViews(testdoc), DataView)
+                    Fresh = True
                 End If
                 Dim StartIndex As Integer = 0
                 ' Continuing on the current tab starts at its current row. Other tabs and first
                 ' searches scan from row 0.
-                If Not First And testdoc = SelectedDoc Then StartIndex = grid.CurrentRowIndex
+                If Not First And testdoc = SelectedDoc Then StartIndex = Math.Max(0, grid.CurrentRowIndex)
                 Dim SearchStartIndex As Integer = 0
                 For i As Integer = StartIndex To Dataview.Count - 1
                     Dim DataRow As DataRow = Dataview.Item(i).Row
@@ -393,7 +397,8 @@ Partial Public Class DocsView
                         compindex += 1
                     Loop
                     If DataRowFound Then
-                        If First Or (testdoc = SelectedDoc And i > grid.CurrentRowIndex) Then
+                        ' A freshly loaded tab takes any hit, row 0 included.
+                        If First Or Fresh Or (testdoc = SelectedDoc And i > grid.CurrentRowIndex) Then
                             If SelectedDoc <> testdoc Then SelectedDoc = testdoc
                             Dim tempgrid As DataGrid = DirectCast(Grids(testdoc), DataGrid)
                             ' DataGrid.Select adds to the selection, so the previous highlight is
@@ -454,6 +459,12 @@ Partial Public Class DocsView
     Public Function FindAndSelect(ByVal Text As String, ByVal which As FilterTypes.FilterStringField.FieldType) As Boolean
         ' Runs non-interactively, so no continue question is asked.
         SetSearchFilter(New FilterTypes.FilterStringField(which, Text, FilterTypes.FilterStringField.CompareType.Contains), False)
+        Dim row As DataRow = SelectedRow
+        If row Is Nothing OrElse SearchDataView Is Nothing Then Return False
+        For Each rv As DataRowView In SearchDataView
+            If rv.Row Is row Then Return True
+        Next
+        Return False
     End Function
 
     Private Sub InitColumns(ByVal TableStyle As DataGridTableStyle)
@@ -765,6 +776,7 @@ Partial Public Class DocsView
                         Main.Config.AsObject(Configuration.ConfigItem.Favorites, Nothing) = fs
                     Catch ex As Exception
                         ExceptionBox("Fehler beim Speichern des Filterfavoriten.", ex)
+                        Exit Sub
                     End Try
 
                     MsgBox(String.Format("Der Filter wurde unter dem Namen '{0}' gespeichert.", res), _
