@@ -18,6 +18,7 @@ Public Class Export
     Private exe As Boolean
     Private ask As Boolean
     Private openWithApp As String
+    Private templateFailed As Boolean
 
     Private _templateFileName As String
     Public Property TemplateFileName() As String
@@ -79,11 +80,11 @@ Public Class Export
 
     ''' <summary>
     ''' Only the first bytes are checked. The first matching mark wins, and a file without one is
-    ''' treated as ASCII.
+    ''' treated as UTF-8 without a mark.
     ''' </summary>
     Private Function GetFileEncoding(ByVal srcFile As String) As System.Text.Encoding
-        ' *** Detect byte order mark if any - otherwise assume ASCII
-        Dim enc As System.Text.Encoding = System.Text.Encoding.ASCII
+        ' *** Detect byte order mark if any - otherwise assume UTF-8 without a mark
+        Dim enc As System.Text.Encoding = New System.Text.UTF8Encoding(False)
 
         Try
             Dim fs As New System.IO.FileStream(srcFile, System.IO.FileMode.Open)
@@ -94,9 +95,9 @@ Public Class Export
                 If bom(0) = &HEF And bom(1) = &HBB And bom(2) = &HBF Then
                     enc = System.Text.Encoding.UTF8
                 ElseIf bom(0) = &HFE And bom(1) = &HFF Then
-                    enc = System.Text.Encoding.Unicode
+                    enc = System.Text.Encoding.BigEndianUnicode
                 ElseIf bom(0) = 0 And bom(1) = 0 And bom(2) = &HFE And bom(3) = &HFF Then
-                    enc = System.Text.Encoding.UTF32
+                    enc = New System.Text.UTF32Encoding(True, True)
                 ElseIf bom(0) = &H2B And bom(1) = &H2F And bom(2) = &H76 Then
                     enc = System.Text.Encoding.UTF7
                 ElseIf bom(0) = &HFE And bom(1) = &HFF Then
@@ -125,6 +126,7 @@ Public Class Export
     ''' read. Nothing is read when there are no rows.
     ''' </summary>
     Private Sub GetTemplate()
+        templateFailed = False
         Dim firstRow As DataRow
         If _rows.Count > 0 Then
             firstRow = _rows(0)
@@ -138,7 +140,6 @@ Public Class Export
         foot = ""
 
         ask = True
-        exe = True
 
         out = ""
 
@@ -234,6 +235,8 @@ Public Class Export
 
         Catch ex As Exception
             If sr IsNot Nothing Then sr.Close()
+            templateFailed = True
+            Configuration.Err("GetTemplate " & _templateFileName & ex.Message)
         End Try
     End Sub
 
@@ -243,6 +246,7 @@ Public Class Export
         If _templateFileName Is Nothing Then Exit Sub
 
         GetTemplate()
+        If templateFailed Then Exit Sub
 
         ' The output uses the encoding of the template's byte order mark, replacing the one the
         ' reader reported.
@@ -297,7 +301,7 @@ Public Class Export
         If exe And openWithApp.Length = 0 Then
             ' The quotes keep a path with spaces together as one file name.
             System.Diagnostics.Process.Start("""" & _outputFileName & """")
-        Else
+        ElseIf exe Then
             Dim l As New List(Of String)
             l.Add(_outputFileName)
 
