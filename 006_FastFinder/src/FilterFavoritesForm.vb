@@ -132,9 +132,9 @@ Friend Class FilterFavoritesForm
       AllUsedNames.Remove(FF.Name)
       If FilterForm.Execute(FF, AllUsedNames) Then
         LI.Tag = FF
+        ChangedSomething = True
       End If
       UpdateItem(LI)
-      ChangedSomething = True
     End If
   End Sub
 #End Region
