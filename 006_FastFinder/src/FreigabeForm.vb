@@ -66,7 +66,9 @@ Public Class FreigabeForm
             Else
                 drawString = Title & " (" & statusNumber & ")"
             End If
-            e.Graphics.DrawString(drawString, e.Font, New SolidBrush(e.ForeColor), New RectangleF(e.Bounds.X + 16, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
+            Using textBrush As New SolidBrush(e.ForeColor)
+                e.Graphics.DrawString(drawString, e.Font, textBrush, New RectangleF(e.Bounds.X + 16, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
+            End Using
         End If
         e.DrawFocusRectangle()
     End Sub
