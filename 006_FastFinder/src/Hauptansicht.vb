@@ -109,7 +109,7 @@ Public Class Hauptansicht
                 DBPanel.Visible = True
 
                 ' A value of -1 in SessionLastDoc means no page is stored, so Parts is shown.
-                If Main.Config.AsInteger(Configuration.ConfigItem.SessionLastDoc) = -1 Then
+                If Main.Config.AsInteger(Configuration.ConfigItem.SessionLastDoc) = -1 OrElse Not IsDocExisting(Main.Config.AsInteger(Configuration.ConfigItem.SessionLastDoc)) Then
                     SelectDoc(Configuration.DocType.Parts)
                 Else
                     SelectDoc(Main.Config.AsInteger(Configuration.ConfigItem.SessionLastDoc))
@@ -219,6 +219,7 @@ Public Class Hauptansicht
             Catch E As Exception
                 Return 6
             End Try
+            Return 6
         End Get
 
         Set(ByVal Value As Configuration.DocType)
@@ -382,14 +383,17 @@ Public Class Hauptansicht
 
                 ' A new search, or a page whose table differs from the search view's table, gets a
                 ' fresh search view and becomes the selected page.
+                Dim Fresh As Boolean = False
                 If First OrElse SearchDataView Is Nothing OrElse Not SearchDataView.Table Is DV.Table Then
                     PrepareSearchForDoc(Doc)
                     SelectDoc(Doc)
+                    DV = DataViews(Doc)
+                    Fresh = True
                 End If
 
                 Dim FirstVisibleIndex As Integer = 0
                 If Not First And Doc = SelectedDoc Then
-                    FirstVisibleIndex = CurrentRowIndex(Grids(Doc))
+                    FirstVisibleIndex = Math.Max(0, CurrentRowIndex(Grids(Doc)))
                 End If
 
                 For I As Integer = FirstVisibleIndex To DV.Count - 1
@@ -407,9 +411,9 @@ Public Class Hauptansicht
                     End While
 
                     If Found Then
-                        ' And binds tighter than Or here. On a first search any hit is taken;
-                        ' otherwise only a hit below the current row of the selected page.
-                        If First Or Doc = SelectedDoc And I > CurrentRowIndex(Grids(Doc)) Then
+                        ' And binds tighter than Or here. On a first search or a freshly loaded page
+                        ' any hit is taken; otherwise only a hit below the current row of the selected page.
+                        If First Or Fresh Or Doc = SelectedDoc And I > CurrentRowIndex(Grids(Doc)) Then
                             If Not SelectedDoc = Doc Then SelectedDoc = Doc
 
                             Dim OldIndex As Integer = CurrentRowIndex(Grids(Doc))
@@ -477,6 +481,12 @@ Public Class Hauptansicht
                                                                             Text, _
                                                                             FastFinderCommons.FilterTypes.FilterStringField.CompareType.Contains), _
                        False)
+        Dim Row As DataRow = SelectedRow
+        If Row Is Nothing OrElse SearchDataView Is Nothing Then Return False
+        For Each V As DataRowView In SearchDataView
+            If V.Row Is Row Then Return True
+        Next
+        Return False
     End Function
 
     ''' <summary>
@@ -592,6 +602,7 @@ Public Class Hauptansicht
         AddHandler TheGrid.DoubleClick, AddressOf DataGrid_DoubleClick
         AddHandler TheGrid.KeyDown, AddressOf DataGrid_KeyDown
         AddHandler TheGrid.ColumnHeaderMouseClick, AddressOf DataGrid_CheckSort
+        AddHandler TheGrid.ColumnWidthChanged, AddressOf DataGrid_HeaderWidthChanged
 
         DataViews(which) = TheViewDocs
         Tabs(which) = page
@@ -709,7 +720,7 @@ Public Class Hauptansicht
 
         column.HeaderCell.SortGlyphDirection = direction
 
-        SelectedRow = M
+        If Not M Is Nothing Then SelectedRow = M
     End Sub
 
     Private Sub DataGrid_HeaderWidthChanged(ByVal sender As Object, ByVal e As System.Windows.Forms.DataGridViewColumnEventArgs)
@@ -968,6 +979,7 @@ Public Class Hauptansicht
 
                 Catch ex As System.Exception
                     ExceptionBox("Fehler beim Speichern des Filterfavoriten.", ex)
+                    Exit Sub
                 End Try
 
                 MsgBox(String.Format("Der Filter wurde unter dem Namen '{0}' gespeichert.", NewName), MsgBoxStyle.Information, "Filter gespeichert")
