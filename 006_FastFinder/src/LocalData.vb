@@ -557,6 +557,8 @@ Public Class LocalData
             Try
                 RemoveFileFromDB(Filename, which, DLM.sqlConnection)
             Catch ex As Exception
+                Utils.ExceptionBox("Dokument " & Filename & " konnte nicht aus der Datenbank entfernt werden.", ex)
+                Exit Sub
             End Try
             RemovedFromDB = True
             Try
@@ -757,7 +759,7 @@ CacheFailed:
     ''' -1 for Days or Size takes the configured value; Size is given in MB.
     ''' </summary>
     Public Function PreviewCacheState(Optional ByVal Dir As String = Nothing, Optional ByVal Days As Integer = -1, Optional ByVal Size As Integer = -1) As PreviewCacheStateType
-        If Dir Is Nothing Then Dir = Main.Config.AsString(ConfigItem.SE_Template)
+        If Dir Is Nothing Then Dir = Path.Combine(Path.Combine(Main.Config.AsString(ConfigItem.SE_Template), "FFViewer"), "Cache")
         If Days = -1 Then Days = Main.Config.AsInteger(ConfigItem.PreviewCacheDays)
         If Size = -1 Then Size = Main.Config.AsInteger(ConfigItem.PreviewCacheSize)
         ' E.g. 100 MB gives 104,857,600 bytes; values above 2047 overflow Integer.
