@@ -1316,6 +1316,7 @@ Public Class MainViewControl
             Main.Config.AsObject(ConfigItem.FilterfavoritesList) = Favs
         Catch ex As Exception
             ExceptionBox(Main.trans.late(123, "Fehler beim Speichern des Filterfavoriten."), ex)
+            Exit Sub
         End Try
         MsgBox(String.Format(Main.trans.late(124, "Der Filter wurde unter dem Namen '{0}' gespeichert."), NewName), MsgBoxStyle.Information, Main.trans.late(125, "Filter gespeichert"))
 
