@@ -675,7 +675,7 @@ Public Module MenuModul
     Public Class MenuePanel
         Private _RibbonPanel As RibbonPanel
         Private _MenuPanel As ToolStripMenuItem
-        Private _Visible As Boolean
+        Private _Visible As Boolean = True
         Public Sub New(MenuTab As ToolStripMenuItem, txt As String)
             _MenuPanel = MenuTab
             _RibbonPanel = New RibbonPanel With {.ButtonMoreVisible = False, .Text = txt}
@@ -764,8 +764,8 @@ Public Module MenuModul
         Public MenuItem As New ToolStripMenuItem
         Private ParentMenuItem As MenueItem
         Private _sc As Keys
-        Private _Enabled As Boolean
-        Private _Visible As Boolean
+        Private _Enabled As Boolean = True
+        Private _Visible As Boolean = True
         Private _Text As String
         Private _ImgIndex As Integer
         ''' <summary>
