@@ -200,8 +200,8 @@ Public Class MenueItem
     Private _RibbonItem As New RibbonButton
     Private neueZeile$ = vbCrLf
     Private _sc As Shortcut
-    Private _Enabled As Boolean
-    Private _Visible As Boolean
+    Private _Enabled As Boolean = True
+    Private _Visible As Boolean = True
     Private _Text As String
     Private _ImgIndex As Integer
 
