@@ -12,13 +12,16 @@ Friend Class MyRibbonButton
 
 	Friend Property Visible() As Boolean
 		Set(ByVal value As Boolean)
+			If value = _visible Then Return
 			_visible = value
 			If _visible Then
-				If _image IsNot Nothing Then
-					Image = _image
-					SmallImage = _smallImage
-					Text = _text
-				End If    ' _image
+				Dim blankImage As Image = Me.Image
+				Dim blankSmallImage As Image = Me.SmallImage
+				Image = _image
+				SmallImage = _smallImage
+				Text = _text
+				If blankImage IsNot Nothing Then blankImage.Dispose()
+				If blankSmallImage IsNot Nothing Then blankSmallImage.Dispose()
 			Else
 				' Saves the current images and text before replacing them with blank ones, so
 				' setting Visible to True can restore them.
