@@ -1,4 +1,5 @@
 Imports System.IO
+Imports System.Linq
 Imports FastFinderCommons
 
 Public Class Project
@@ -273,7 +274,7 @@ Public Class Project
 
                 RaiseEvent Copying(srcVBRelation, trans.late(1064, " --> wurde schon kopiert"))
                 Return listOfCopiedFiles.Item(srcVBRelation.ToLower)
-            ElseIf listOfCopiedFiles.ContainsValue(srcVBRelation.ToLower) Then
+            ElseIf listOfCopiedFiles.Values.Any(Function(v) String.Equals(v, srcVBRelation, StringComparison.OrdinalIgnoreCase)) Then
                 RaiseEvent Copying(srcVBRelation, trans.late(1064, " --> wurde schon kopiert"))
                 Return ""
             End If
@@ -432,6 +433,10 @@ Public Class Project
             Values = getDestinationValues(revisionManagerDocument, relV)
             If Not Directory.Exists(Values("DestinationPath")) Then Directory.CreateDirectory(Values("DestinationPath"))
             Dim dstFileName As String = Path.Combine(Values("DestinationPath"), Values("DestinationFileName")) & Values("Extension")
+            If dstFileName.Equals(srcVBRelation) Then
+                RaiseEvent Copying(srcVBRelation, trans.late(1065, " --> nicht kopiert (Quelle = Ziel)"))
+                Return
+            End If
             Dim oldStatus As SolidEdgeFramework.DocumentStatus = revisionManagerDocument.Status ' so egal wie der wert
 
             DeleteFile(dstFileName)
@@ -658,11 +663,12 @@ Public Class Project
                     gf.DateinamenAssiConfig = dConf
                     Filename = Path.GetFileNameWithoutExtension(gf.Filename)
                 Else
-                    ' Strips the old revision and the one separator character before it. With the
+                    ' Strips the old revision and the separator before it. With the
                     ' configured separator "_", "1234_B" with new revision "C" gives "1234_C".
                     If seRevision.Length > 0 Then
-                        Dim a As Boolean = Filename.EndsWith(seRevision)
-                        If a Then Filename = Filename.Substring(0, Filename.Length - seRevision.Length - 1)
+                        Dim sTrenn As String = Config.AsString(FastFinderCommons.Configuration.ConfigItem.old__ct)
+                        Dim a As Boolean = Filename.EndsWith(sTrenn & seRevision)
+                        If a Then Filename = Filename.Substring(0, Filename.Length - seRevision.Length - sTrenn.Length)
                     End If
                     Filename = Filename & Config.AsString(FastFinderCommons.Configuration.ConfigItem.old__ct) & sNewRevNr
                 End If
