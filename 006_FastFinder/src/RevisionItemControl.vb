@@ -90,18 +90,21 @@ Friend Class RevisionItemControl
             Dim fSize As SizeF = g.MeasureString(.Text, .Font, .Width)
             Dim h As Integer = Convert.ToInt32(fSize.Height)
             PanelRevisionText.Height = h + 4
+            g.Dispose()
         End With
         With Freigegeben
             Dim g As Graphics = .CreateGraphics
             Dim fSize As SizeF = g.MeasureString(.Text, .Font, .Width)
             Dim h As Integer = Convert.ToInt32(fSize.Height)
             PanelFreigegeben.Height = h + 4
+            g.Dispose()
         End With
         With Erstellt
             Dim g As Graphics = .CreateGraphics
             Dim fSize As SizeF = g.MeasureString(.Text, .Font, .Width)
             Dim h As Integer = Convert.ToInt32(fSize.Height)
             PanelErstellt.Height = h + 4
+            g.Dispose()
         End With
         ' Each visible row adds its height to this base, which covers the title strip and
         ' paddings. Example: 30 + Status 20 + Erstellt 20 = 70 when release and description are
@@ -119,13 +122,13 @@ Friend Class RevisionItemControl
     End Sub
 
     Private Sub Panel2_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel2.Paint
-        e.Graphics.DrawLine(New Pen(Color.Gray), 0, Panel2.Height - 1, Panel2.Width - 1, Panel2.Height - 1)
+        e.Graphics.DrawLine(Pens.Gray, 0, Panel2.Height - 1, Panel2.Width - 1, Panel2.Height - 1)
     End Sub
 
     Private Sub Panel1_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel1.Paint
         Dim n_width As Integer = Panel1.Width - 1
         Dim n_height As Integer = Panel1.Height - 1
-        e.Graphics.DrawRectangle(New Pen(Color.Gray), 0, 0, n_width, n_height)
+        e.Graphics.DrawRectangle(Pens.Gray, 0, 0, n_width, n_height)
     End Sub
 
 
