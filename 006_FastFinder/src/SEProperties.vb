@@ -2,6 +2,7 @@ Imports FastFinderCommons, SolidEdgeFileProperties
 
 Public Class SEProperties
     Private AllProperties As PropertySets = Nothing
+    Private OpenedReadOnly As Boolean
 
     Public Function open(value As String, Optional ro As Boolean = False) As Boolean
 
@@ -36,16 +37,17 @@ Public Class SEProperties
         ' The cached custom properties belong to the previously opened file. Clearing them makes
         ' GetProp rebuild the cache for this file.
         _CustomProperties = Nothing
+        OpenedReadOnly = ro
         Return True
     End Function
     ''' <summary>
-    ''' Saves before closing. Any exception is swallowed. If Save or Close throws, the object is
+    ''' Saves before closing, unless opened read-only. Any exception is shown in an error box. If Save or Close throws, the object is
     ''' kept and the next open releases it.
     ''' </summary>
     Public Sub close()
         Try
             If AllProperties IsNot Nothing Then
-                AllProperties.Save()
+                If Not OpenedReadOnly Then AllProperties.Save()
                 AllProperties.Close()
                 While Runtime.InteropServices.Marshal.IsComObject(AllProperties) AndAlso Runtime.InteropServices.Marshal.ReleaseComObject(AllProperties) > 0
                 End While
@@ -53,6 +55,7 @@ Public Class SEProperties
             End If
 
         Catch ex As Exception
+            ExceptionBox(trans.late(56, "Fehler"), ex)
         End Try
     End Sub
 
@@ -209,7 +212,11 @@ Public Class SEProperties
             Dim SE As Properties = CType(AllProperties(SetName), Properties)
             ' Deleting a property that does not exist is ignored. A missing set shows an error.
             Try
-                sproperty = CType(SE.Item(IDIndex), SolidEdgeFileProperties.Property)
+                If SetName.Equals(SEPropertySetNames(0)) Then
+                    sproperty = CType(SE.Item(IDIndex), SolidEdgeFileProperties.Property)
+                Else
+                    sproperty = CType(SE.PropertyByID(IDIndex), SolidEdgeFileProperties.Property)
+                End If
                 sproperty.Delete()
             Catch ex As Exception
             End Try
