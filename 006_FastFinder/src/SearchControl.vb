@@ -129,7 +129,7 @@ Partial Public Class SearchControl
             Case 0, ConfigItem.SearchFilter
                 ItemsPanel.SuspendLayout()
                 Try
-                    ItemsPanel.Controls.Clear()
+                    ClearItemsPanel()
                     For Each F As FastFinderCommons.FilterTypes.Filter In CType(Main.Config.AsObject(ConfigItem.SearchFilter), List(Of FastFinderCommons.FilterTypes.Filter))
                         ' Copies are added so that editing the controls leaves the filter objects
                         ' held in the config unchanged.
@@ -386,7 +386,19 @@ Partial Public Class SearchControl
 
     Private Sub RemoveField(ByVal Sender As SearchField)
         ItemsPanel.Controls.Remove(Sender)
+        If _lastSearchField Is Sender Then _lastSearchField = Nothing
+        BeginInvoke(New MethodInvoker(AddressOf Sender.Dispose))
         FavoritSelector.SelectedIndex = -1
+    End Sub
+
+    Private Sub ClearItemsPanel()
+        Dim Old(ItemsPanel.Controls.Count - 1) As Control
+        ItemsPanel.Controls.CopyTo(Old, 0)
+        ItemsPanel.Controls.Clear()
+        For Each c As Control In Old
+            If _lastSearchField Is c Then _lastSearchField = Nothing
+            c.Dispose()
+        Next
     End Sub
 
     ' ItemsPanel
@@ -484,6 +496,7 @@ Partial Public Class SearchControl
             UpdatingConfig = False
             SaveLabel.LinkVisited = True
         Catch ex As Exception
+            UpdatingConfig = False
             Utils.ExceptionBox(Main.trans.late(253, "Fehler beim Speichern der Auswahl."), ex)
         End Try
     End Sub
@@ -555,7 +568,7 @@ Partial Public Class SearchControl
                 Dim Selected As FavoritItem = CType(.SelectedItem, FavoritItem)
                 ' Selecting a favorite replaces all current fields. Copies are added so that
                 ' editing does not change the favorite's stored filters.
-                ItemsPanel.Controls.Clear()
+                ClearItemsPanel()
                 For Each f As Filter In Selected.Filters
                     AddFilter(f.Copy)
                 Next
@@ -603,6 +616,7 @@ Partial Public Class SearchControl
         If rbLiveFilter.Checked Then
             Dim filter As Filter = CompileFilter()
             If filter Is Nothing Then
+                ButtonFilter.Tag = True
                 SettingMyFilter = True
                 RaiseEvent FilterChanged(Me, filter)
                 SettingMyFilter = False
@@ -668,13 +682,13 @@ Partial Public Class SearchControl
         sfv = getFilters(Value, sfv)
         If Not sfv Is Nothing Then
             If mode = "="c Then  'delete filters and set the catched value (datagridview cell content)
-                ItemsPanel.Controls.Clear()
+                ClearItemsPanel()
                 For Each f As Filter In sfv
                     AddFilter(f)
                 Next
             ElseIf mode = "<"c Then 'old filters + caught filter
                 Dim sf As List(Of Filter) = GetCurrentSelectionAsFilters()
-                ItemsPanel.Controls.Clear()
+                ClearItemsPanel()
                 For Each f As Filter In sfv
                     AddFilter(f)
                 Next
