@@ -27,14 +27,16 @@ Public Class SearchDate
 		' p is -1 for ABSOLUTE, because InitPeriods never lists that type.
 		Dim p As Integer = InitPeriods(Filter.Period)
 		If (Filter.Period = FilterDateField.PeriodType.ABSOLUTE) Then			 'Absoluter Zeitraum'
+			Dim sd As Date = Filter.StartDate
+			Dim ed As Date = Filter.EndDate
 			rbAbsolute.Checked = True
-			StartDate.Value = Filter.StartDate
+			StartDate.Value = sd
 			' An unset end date leaves the box unticked, meaning the range has no end.
-			If Filter.EndDate = Nothing Then
+			If ed = Nothing Then
 				EndDate.Checked = False
 			Else
 				EndDate.Checked = True
-				EndDate.Value = Filter.EndDate
+				EndDate.Value = ed
 			End If
 		Else
 			rbRelative.Checked = True
@@ -154,5 +156,6 @@ Public Class SearchDate
 
 	Private Sub StartDate_ValueChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles StartDate.ValueChanged
 		CType(Filter, FilterDateField).StartDate = StartDate.Value
+		SomethingChanged()
 	End Sub
 End Class
