@@ -369,6 +369,7 @@ Partial Public Class SearchPanel
 
     Private Sub RemoveField(ByVal Sender As SearchField)
         PanelItems.Controls.Remove(Sender)
+        BeginInvoke(New MethodInvoker(AddressOf Sender.Dispose))
         FavoritSelector.SelectedIndex = -1
     End Sub
 
@@ -482,7 +483,9 @@ Partial Public Class SearchPanel
         e.Graphics.Clear(P.BackColor)
         ' Width and height minus one keep the right and bottom edges of the border inside the
         ' panel.
-        e.Graphics.DrawRectangle(New Pen(P.ForeColor), 0, 0, w - 1, h - 1)
+        Using BorderPen As New Pen(P.ForeColor)
+            e.Graphics.DrawRectangle(BorderPen, 0, 0, w - 1, h - 1)
+        End Using
     End Sub
 
     Private Sub Panel1_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel1.Resize
@@ -500,11 +503,13 @@ Partial Public Class SearchPanel
     Private Sub Panel5_Paint(ByVal sender As Object, ByVal e As System.Windows.Forms.PaintEventArgs) Handles Panel5.Paint
         Dim P As Panel = CType(sender, Panel)
         e.Graphics.Clear(P.BackColor)
-        e.Graphics.DrawLine(New Pen(ControlPaint.LightLight(P.ForeColor)), 0, P.Height - 3, P.Width - 1, P.Height - 3)
+        Using LinePen As New Pen(ControlPaint.LightLight(P.ForeColor))
+            e.Graphics.DrawLine(LinePen, 0, P.Height - 3, P.Width - 1, P.Height - 3)
+        End Using
     End Sub
 
     Private Sub Panel5_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Panel5.Resize
-        Me.Invalidate()
+        Panel5.Invalidate()
     End Sub
 
     Private Sub SaveLabel_LinkClicked(ByVal sender As Object, ByVal e As System.Windows.Forms.LinkLabelLinkClickedEventArgs) Handles SaveLabel.LinkClicked
@@ -563,6 +568,7 @@ Partial Public Class SearchPanel
             ' Marks the selection as saved. Adding or removing a field resets the mark.
             SaveLabel.LinkVisited = True
         Catch ex As Exception
+            UpdatingConfig = False
             ExceptionBox("Fehler beim Speichern der Auswahl.", ex)
         End Try
     End Sub
@@ -639,7 +645,12 @@ Partial Public Class SearchPanel
         With CType(sender, ComboBox)
             If Not .SelectedItem Is Nothing Then
                 Dim fav As FavoritItem = CType(.SelectedItem, FavoritItem)
+                Dim OldFields(PanelItems.Controls.Count - 1) As Control
+                PanelItems.Controls.CopyTo(OldFields, 0)
                 PanelItems.Controls.Clear()
+                For Each OldField As Control In OldFields
+                    OldField.Dispose()
+                Next
                 For Each Filt As Filter In fav.Filters
                     AddFilter(Filt.Copy)
                 Next
