@@ -83,7 +83,9 @@ Public Class SearchStatus
                 drawString = Title & " (" & statusNumber & ")"
             End If
             ' Text starts 16 pixels to the right to clear the 16x16 icon, giving e.g. "Title (4)".
-            e.Graphics.DrawString(drawString, e.Font, New SolidBrush(e.ForeColor), New RectangleF(e.Bounds.X + 16, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
+            Using textBrush As New SolidBrush(e.ForeColor)
+                e.Graphics.DrawString(drawString, e.Font, textBrush, New RectangleF(e.Bounds.X + 16, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
+            End Using
         End If
         e.DrawFocusRectangle()
     End Sub
@@ -91,7 +93,13 @@ Public Class SearchStatus
     Private Sub StatusValue_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles StatusValue.SelectedIndexChanged
         ' Writes the chosen entry back into the filter; entries are numbers, so they convert to
         ' Decimal.
-        CType(Filter, FilterNumberField).Value = CType(CType(sender, ComboBox).SelectedItem, Decimal)
+        ' An empty selection writes -1, the reset value.
+        If CType(sender, ComboBox).SelectedIndex < 0 Then
+            CType(Filter, FilterNumberField).Value = -1
+        Else
+            CType(Filter, FilterNumberField).Value = CType(CType(sender, ComboBox).SelectedItem, Decimal)
+        End If
+        RaiseFilterChanged()
     End Sub
 
     Friend Overrides Function CompileFilter() As FilterTypes.Filter
