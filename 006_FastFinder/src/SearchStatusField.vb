@@ -64,11 +64,18 @@ Friend Class SearchStatusField
         End If
 
         ' The 16 px offset leaves room for the icon, which matches ItemHeight.
-        e.Graphics.DrawString(Tex, e.Font, New SolidBrush(e.ForeColor), New RectangleF(e.Bounds.X + 16, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
+        Using TextBrush As New SolidBrush(e.ForeColor)
+            e.Graphics.DrawString(Tex, e.Font, TextBrush, New RectangleF(e.Bounds.X + 16, e.Bounds.Y, e.Bounds.Width, e.Bounds.Height))
+        End Using
         e.DrawFocusRectangle()
     End Sub
     Private Sub StatusValue_SelectedIndexChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles StatusValue.SelectedIndexChanged
-        CType(Me.Filter, FilterNumberField).Value = CType(CType(sender, ComboBox).SelectedItem, Double)
+        ' An empty selection writes -1, the reset value.
+        If CType(sender, ComboBox).SelectedIndex < 0 Then
+            CType(Me.Filter, FilterNumberField).Value = -1
+        Else
+            CType(Me.Filter, FilterNumberField).Value = CType(CType(sender, ComboBox).SelectedItem, Double)
+        End If
         Call Me.RaiseFilterChanged()
     End Sub
     ''' <summary>
