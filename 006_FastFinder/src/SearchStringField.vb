@@ -17,6 +17,7 @@ Partial Friend Class SearchStringField
         'This call is required by the Windows Form Designer.
         InitializeComponent()
         If TypeOf Filter.Value Is String Then StringValue.Text = Filter.Value.ToString
+        If Filter.Value Is Nothing Then StringValue.Text = ""
         UpdateCompareLabel()
         ' Cleared after the text and label are set, so loading the filter's value neither writes
         ' back nor raises FilterChanged.
