@@ -1,6 +1,7 @@
 Imports System.Data
 Imports FastFinderCommons
 Imports System.IO
+Imports System.Text.RegularExpressions
 
 Module SolidEdge
 
@@ -427,19 +428,20 @@ Module SolidEdge
             End If
 
             ' Activate precedes the keystrokes so they reach Solid Edge. Any error in this sub is
-            ' ignored without a message.
+            ' reported in an error box.
             app.Activate()
 
             Msg = "^o"
             Msg = "%(d)f"
             SendKeys.SendWait(Msg)
 
-            SendKeys.SendWait(StrFilename)
+            SendKeys.SendWait(Regex.Replace(StrFilename, "[+^%~(){}\[\]]", "{$0}"))
 
             Msg = "+{TAB}"
             SendKeys.SendWait(Msg)
 
         Catch ex As Exception
+            ExceptionBox(String.Format(trans.late(150, "Dokument {0} konnte nicht geöffnet werden."), StrFilename), ex)
         End Try
     End Sub
 
