@@ -465,6 +465,9 @@ Public Class Usage
             ' With the nodes cleared the Filter property returns Nothing, so the list is
             ' unfiltered.
             TreeView1.Nodes.Clear()
+            NumberOfFilesToRename = 0
+            RaiseEvent XableKopie(True)
+            If Not _NodesToRename Is Nothing Then _NodesToRename.Clear()
             isFilterSetByMe = True
             RaiseEvent FilterChanged(Me, Filter)
             isFilterSetByMe = False
@@ -543,6 +546,8 @@ Public Class Usage
         Try
             UpdateTree()
         Catch ex As Exception
+            TreeView1.EndUpdate()
+            DuringUpdate = False
             CreateFromDataRow = Nothing
             UpdateTree()
         Finally
@@ -579,6 +584,8 @@ Public Class Usage
         dia.FileName = IO.Path.GetFileNameWithoutExtension(NuewName)
         dia.ShowDialog()
         NewBennenung = dia.FileName
+        Dim FromAssi = dia.IsFromAssi
+        dia.Dispose()
         If Not NewBennenung Is Nothing Then
             ' Entering the original base name counts as removing the rename.
             If NewBennenung.Equals(IO.Path.GetFileNameWithoutExtension(Name)) Then NewBennenung = ""
@@ -594,7 +601,7 @@ Public Class Usage
                 e.Node.BackColor = TreeView1.ForeColor
                 e.Node.ForeColor = TreeView1.BackColor
                 CType(e.Node.Tag, NodeData).newName = NewBennenung
-                If dia.IsFromAssi Then
+                If FromAssi Then
                     ' Created on first use and reused for later reservations.
                     If SQL_SaveInstance Is Nothing Then SQL_SaveInstance = New SQL_Save(Nothing)
                     ' DoksRow here is the field dictionary built above, indexed by field id, not
@@ -609,8 +616,13 @@ Public Class Usage
                     If NumberOfFilesToRename = 0 Then RaiseEvent XableKopie(True)
                 End If
                 e.Node.Text = NodeName(CType(e.Node.Tag, NodeData).DoksRow)
-                e.Node.BackColor = TreeView1.BackColor
-                e.Node.ForeColor = TreeView1.ForeColor
+                If IO.File.Exists(FastFinderCommons.DLM.RemoveMemberName(OldRow.Item(FastFinderCommons.DLM.DFN(FastFinderCommons.DLM.FieldIDs.LocalFiletimeWoOffset)).ToString)) Then
+                    e.Node.BackColor = TreeView1.BackColor
+                    e.Node.ForeColor = TreeView1.ForeColor
+                Else
+                    e.Node.BackColor = Color.Tomato
+                    e.Node.ForeColor = SystemColors.HighlightText
+                End If
                 CType(e.Node.Tag, NodeData).newName = Nothing
             End If
             CType(e.Node.Tag, NodeData).ForeColor = e.Node.ForeColor
