@@ -328,9 +328,9 @@ Friend Class UsageFilter
         Else
             Dim Fil1 As New FilterIn(DLM.FieldIDs.Dateiname, Listen(0))
             Dim Fil2 As New FilterIn(DLM.FieldIDs.Material_Dok_Nr, Listen(1))
-            ' With part numbers, a row has to match both a listed file name and a listed part
+            ' With part numbers, a row has to match either a listed file name or a listed part
             ' number.
-            Filter = New FilterCombinator(Fil1, Fil2, CombinatorType.And_)
+            Filter = New FilterCombinator(Fil1, Fil2, CombinatorType.[OR])
         End If
 
         Root.Tag = New NodeData(Filter, DoksRow)
@@ -621,6 +621,8 @@ Friend Class UsageFilter
             .ShowDialog()
             newName = .FileName
         End With
+        Dim FromAssi As Boolean = inBox.IsFromAssi
+        inBox.Dispose()
 
         ' If the dialog returns Nothing, the node keeps its state, but it is still recorded below.
         If newName IsNot Nothing Then
@@ -646,7 +648,7 @@ Friend Class UsageFilter
                 e.Node.BackColor = TreeView1.ForeColor
                 e.Node.ForeColor = TreeView1.BackColor
                 DirectCast(e.Node.Tag, NodeData).newName = newName
-                If inBox.IsFromAssi Then
+                If FromAssi Then
                     ' One reservation object is created on first use and reused until the control
                     ' loads again.
                     If Reservation Is Nothing Then
@@ -666,8 +668,13 @@ Friend Class UsageFilter
                     End If
                 End If
                 e.Node.Text = NodeName(DirectCast(e.Node.Tag, NodeData).DoksRow)
-                e.Node.BackColor = TreeView1.BackColor
-                e.Node.ForeColor = TreeView1.ForeColor
+                If System.IO.File.Exists(row(DLM.DFN(DLM.FieldIDs.DruckDatei)).ToString) Then
+                    e.Node.BackColor = TreeView1.BackColor
+                    e.Node.ForeColor = TreeView1.ForeColor
+                Else
+                    e.Node.BackColor = System.Drawing.Color.Tomato
+                    e.Node.ForeColor = System.Drawing.SystemColors.HighlightText
+                End If
                 DirectCast(e.Node.Tag, NodeData).newName = Nothing
             End If
         End If
