@@ -82,7 +82,9 @@ Public Class UserFields
                 End Try
             End While
         Catch ex As Exception
-
+            ' A partial list must not be confirmed, so only Cancel stays available.
+            Me.btnOK.Enabled = False
+            MessageBox.Show(ex.Message, Me.Text, MessageBoxButtons.OK, MessageBoxIcon.Error)
         Finally
             result.Close()
             ' Runs after the reader is closed, also when loading failed or stopped early.
