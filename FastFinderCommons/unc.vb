@@ -19,6 +19,7 @@ Public Class unc
         Dim UNC As String = Nothing
         Dim LOC As String = Nothing
         For Each w As String In wp
+            If w.Trim.Length = 0 Then Continue For
             If isUNC(w) Then
                 ' The UNC form is built at most once and reused for every UNC entry. The local
                 ' form below is handled the same way.
@@ -42,6 +43,7 @@ Public Class unc
         Dim wps As String = Config.AsString(Configuration.ConfigItem.watchedPaths, Nothing)
         Dim wp() As String = wps.Split(";")
         For Each w As String In wp
+            If w.Trim.Length = 0 Then Continue For
             Dim un As String = Nothing
             Dim lo As String = Nothing
             If isUNC(w) Then
@@ -64,7 +66,7 @@ Public Class unc
         Dim FSO As New Scripting.FileSystemObject
         Dim l As Scripting.Drive
         For Each l In FSO.Drives
-            If l.ShareName IsNot Nothing Then
+            If Not String.IsNullOrEmpty(l.ShareName) Then
                 If Filename.ToLower.StartsWith(l.Path.ToLower) Then
                     ' For example, with Z: mapped to \\srv\data, "Z:\a\b.par" becomes
                     ' "\\srv\data\a\b.par".
@@ -86,7 +88,7 @@ Public Class unc
             Dim FSO As New Scripting.FileSystemObject
             Dim l As Scripting.Drive
             For Each l In FSO.Drives
-                If l.ShareName IsNot Nothing Then
+                If Not String.IsNullOrEmpty(l.ShareName) Then
                     ' This is the reverse of toUNC. The first drive whose share name prefixes the
                     ' file name wins.
                     If Filename.ToLower.StartsWith(l.ShareName.ToLower) Then
