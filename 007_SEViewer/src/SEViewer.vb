@@ -162,6 +162,8 @@ Partial Public Class SEViewer
                         SEpartX1.Fit()
                 End Select
             Catch ex As Exception
+                Configuration.Info("Open OCX: " & ex.Message)
+                Configuration.OpenWith(Filename, "", Nothing)
             End Try
         Catch ex As Exception
         Finally
@@ -238,17 +240,25 @@ Partial Public Class SEViewer
         ' stored for the next start.
         If WindowState = FormWindowState.Maximized Then
             With Microsoft.Win32.Registry.CurrentUser
-                .CreateSubKey("Software").CreateSubKey("BraleVo").CreateSubKey("FastFinder").SetValue("SEViewerMaximized", "YES")
+                Using Key = .CreateSubKey("Software\BraleVo\FastFinder")
+                    Key.SetValue("SEViewerMaximized", "YES")
+                End Using
             End With
         Else
             With Microsoft.Win32.Registry.CurrentUser
-                .CreateSubKey("Software").CreateSubKey("BraleVo").CreateSubKey("FastFinder").SetValue("SEViewerWidth", Me.Width & "")
+                Using Key = .CreateSubKey("Software\BraleVo\FastFinder")
+                    Key.SetValue("SEViewerWidth", Me.Width & "")
+                End Using
             End With
             With Microsoft.Win32.Registry.CurrentUser
-                .CreateSubKey("Software").CreateSubKey("BraleVo").CreateSubKey("FastFinder").SetValue("SEViewerHeight", Me.Height & "")
+                Using Key = .CreateSubKey("Software\BraleVo\FastFinder")
+                    Key.SetValue("SEViewerHeight", Me.Height & "")
+                End Using
             End With
             With Microsoft.Win32.Registry.CurrentUser
-                .CreateSubKey("Software").CreateSubKey("BraleVo").CreateSubKey("FastFinder").SetValue("SEViewerMaximized", "")
+                Using Key = .CreateSubKey("Software\BraleVo\FastFinder")
+                    Key.SetValue("SEViewerMaximized", "")
+                End Using
             End With
         End If
     End Sub
