@@ -179,6 +179,7 @@ Friend Class AddinEventsHandler
         End Select
         KatForm.Document = doc
         KatForm.ShowDialog()
+        KatForm.Dispose()
     End Sub
 
     ''' <summary>
