@@ -93,7 +93,7 @@ Public Class CreateDatabaseForm
         If Page Is PageDBFile Then 'Verzeichnis
             Dim DBFolder As String = TextBoxDBFolder.Text
             If Not Directory.Exists(DBFolder) Then
-                If MsgBox(trans.Late(630, "Der Ordner existiert nicht. Soll der Ordner erstellt werden?"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical, trans.Late(631, "Ordner existiert nicht")) = MsgBoxResult.Yes Then
+                If MsgBox(trans.Late(630, "Der Ordner existiert nicht. Soll der Ordner erstellt werden?"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, trans.Late(631, "Ordner existiert nicht")) = MsgBoxResult.Yes Then
                     Try
                         Directory.CreateDirectory(DBFolder)
                     Catch ex As Exception
@@ -108,7 +108,7 @@ Public Class CreateDatabaseForm
             End If
 
             If File.Exists(Path.Combine(DBFolder, "DLM_SE_dat.mdf")) OrElse File.Exists(Path.Combine(DBFolder, "DLM_SE_log.ldf")) Then
-                If MsgBox(String.Format(trans.Late(633, "Mindestens eine der Datenbankdateien {0} und {1} existieren in dem angegebenen Ordner bereits. Sollen die Dateien unwiederruflich gelöscht werden?"), "DLM_SE_dat.mdf", "DLM_SE_log.ldf"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo Or MsgBoxStyle.Critical, trans.Late(186, "Löschen bestätigen")) = MsgBoxResult.Yes Then
+                If MsgBox(String.Format(trans.Late(633, "Mindestens eine der Datenbankdateien {0} und {1} existieren in dem angegebenen Ordner bereits. Sollen die Dateien unwiederruflich gelöscht werden?"), "DLM_SE_dat.mdf", "DLM_SE_log.ldf"), MsgBoxStyle.Question Or MsgBoxStyle.YesNo, trans.Late(186, "Löschen bestätigen")) = MsgBoxResult.Yes Then
                     Try
                         Utils.DeleteFile(Path.Combine(DBFolder, "DLM_SE_dat.mdf"))
                         Utils.DeleteFile(Path.Combine(DBFolder, "DLM_SE_log.ldf"))
