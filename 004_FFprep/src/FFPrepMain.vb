@@ -1401,9 +1401,11 @@ Partial Public Class FFPrepMain
                 If table.Rows.Count > 0 Then
                     Tablename = CStr(table.Rows(0)!TABLE_NAME)
                 Else
+                    Verbdg.Close()
                     Return Nothing
                 End If
             Catch ex As Exception
+                Verbdg.Close()
                 Return Nothing
             End Try
         End If
@@ -1422,6 +1424,7 @@ Partial Public Class FFPrepMain
             mydatareader = mycommand.ExecuteReader(CommandBehavior.CloseConnection)
 
         Catch ex As Exception
+            Verbdg.Close()
             Return Nothing
         End Try
         Return mydatareader
