@@ -234,8 +234,8 @@ Public Class SEProperties
         End Try
     End Sub
     ''' <summary>
-    ''' Looks the property up with Item for every set. A missing property is ignored, a missing set
-    ''' is reported.
+    ''' Looks the property up by name in the set at index 0 and by ID in any other set. A missing
+    ''' property is ignored, a missing set is reported.
     ''' </summary>
     Private Sub DelProp(ByVal SetName As String, ByVal IDIndex As Object)
 
@@ -243,7 +243,11 @@ Public Class SEProperties
             Dim currentProperities As SolidEdgeFileProperties.Properties = AllProperties.Item(SetName)
             Dim currentProperty As SolidEdgeFileProperties.Property
             Try
-                currentProperty = currentProperities.Item(IDIndex)
+                If SetName.Equals(FastFinderCommons.DLM.SEPropertySetNames(0)) Then
+                    currentProperty = currentProperities.Item(IDIndex)
+                Else
+                    currentProperty = currentProperities.PropertyByID(IDIndex)
+                End If
                 currentProperty.Delete()
             Catch ex As Exception
             End Try
