@@ -287,15 +287,22 @@ Module FFSyncMain
                 Return True
         End Select
 
-        ' This is a substring test on the filter text. Example: "doc" also matches a filter that
-        ' lists only "docx". "cfg" is always excluded, and the Solid Edge extensions are always
-        ' included, whatever the filters say.
-        If (config.AsBoolean(ConfigItem.FastFinderImagesActive) And config.AsString(ConfigItem.FastFinderImagesFilter).ToLower.Contains(typ)) _
-            Or (config.AsBoolean(ConfigItem.FastFinderDocumentsActive) And config.AsString(ConfigItem.FastFinderDocumentsFilter).ToLower.Contains(typ)) _
-            Or (config.AsBoolean(ConfigItem.FastFinderOtherDocumentsActive) And config.AsString(ConfigItem.FastFinderOtherDocumentsFilter).ToLower.Contains(typ)) Then
+        ' The extension must equal a whole entry of the filter text, so "doc" does not match a
+        ' filter that lists only "docx". "cfg" is always excluded, and the Solid Edge extensions
+        ' are always included, whatever the filters say.
+        If (config.AsBoolean(ConfigItem.FastFinderImagesActive) And ListHasExtension(config.AsString(ConfigItem.FastFinderImagesFilter), typ)) _
+            Or (config.AsBoolean(ConfigItem.FastFinderDocumentsActive) And ListHasExtension(config.AsString(ConfigItem.FastFinderDocumentsFilter), typ)) _
+            Or (config.AsBoolean(ConfigItem.FastFinderOtherDocumentsActive) And ListHasExtension(config.AsString(ConfigItem.FastFinderOtherDocumentsFilter), typ)) Then
             Return True
         End If
 
+        Return False
+    End Function
+
+    Private Function ListHasExtension(List As String, Extension As String) As Boolean
+        For Each Item As String In System.Text.RegularExpressions.Regex.Split(List.ToLower, "[^\p{L}\p{N}_-]+")
+            If Item.Length > 0 AndAlso Item = Extension Then Return True
+        Next
         Return False
     End Function
 
@@ -953,6 +960,7 @@ Module FFSyncMain
         Dim uncPath As String = Nothing
         Dim localPath As String = Nothing
         For Each item As String In watchFolder
+            If item.Trim.Length = 0 Then Continue For
             If unc.isUNC(item) Then
                 If uncPath Is Nothing Then
                     uncPath = unc.toUNC(PathToCheck)
@@ -988,6 +996,7 @@ Module FFSyncMain
         Dim uncPath As String = Nothing
         Dim localPath As String = Nothing
         For Each item As String In watchFolder
+            If item.Trim.Length = 0 Then Continue For
             If unc.isUNC(item) Then
                 If uncPath Is Nothing Then
                     uncPath = unc.toUNC(PathToCheck)
@@ -1024,6 +1033,7 @@ Module FFSyncMain
         ' of the path and local entries against the drive form. Each form is computed at most
         ' once.
         For Each item As String In watchFolder
+            If item.Trim.Length = 0 Then Continue For
             If unc.isUNC(item) Then
                 If uncPath Is Nothing Then
                     uncPath = unc.toUNC(PathToCheck)
@@ -1087,6 +1097,7 @@ Module FFSyncMain
             Dim uncPath As String = Nothing
             Dim localPath As String = Nothing
             For Each item As String In watchFolder
+                If item.Trim.Length = 0 Then Continue For
                 uncPath = Nothing
                 localPath = Nothing
                 If isUNC(item) Then
@@ -1115,7 +1126,7 @@ Module FFSyncMain
                 ' The first drive whose path prefixes the name is replaced by its share name, and
                 ' one separator is kept. Example: drive S: with share \\srv\data turns S:\x\y.par
                 ' into \\srv\data\x\y.par.
-                If Not Drive.ShareName Is Nothing AndAlso Filename.ToLower.StartsWith(Drive.Path.ToLower) Then
+                If Not String.IsNullOrEmpty(Drive.ShareName) AndAlso Filename.ToLower.StartsWith(Drive.Path.ToLower) Then
                     Dim rest As String = Filename.Substring(Drive.Path.Length)
                     If rest.StartsWith("\") Then
                         Return Drive.ShareName & rest
@@ -1133,7 +1144,7 @@ Module FFSyncMain
                 For Each Drive As Scripting.Drive In foo.Drives
                     ' This is the reverse of toUNC: a share prefix is replaced by the drive path.
                     ' A UNC name with no matching drive is returned unchanged.
-                    If Not Drive.ShareName Is Nothing AndAlso Filename.ToLower.StartsWith(Drive.ShareName.ToLower) Then
+                    If Not String.IsNullOrEmpty(Drive.ShareName) AndAlso Filename.ToLower.StartsWith(Drive.ShareName.ToLower) Then
                         Dim rest As String = Filename.Substring(Drive.ShareName.Length)
                         If rest.StartsWith("\") Then
                             Return Drive.Path & rest
