@@ -155,6 +155,25 @@ Public Class FFedgeTests
         Assert.All(Dates(d.FullName), Sub(v) Assert.IsType(Of Date)(v))
     End Sub
 
+    ''' <summary>A part saved in work gets its reviewer; saved again in review it keeps the reviewer and the weight in its file.</summary>
+    <Fact>
+    Public Sub SavingInReviewKeepsTheReviewerAndTheWeight()
+        Connect()
+        Dim d As SolidEdgeDocument = NewFile("SolidEdge.PartDocument", "welle.par")
+        Dim shown = FFprepTests.Answering(Sub()
+                                  d.Status = DocumentStatus.igStatusInWork
+                                  d.Save()
+                                  d.Properties.Item("Custom").Item("DLM_Gewicht").Value = 2.5
+                                  d.Status = DocumentStatus.igStatusInReview
+                                  d.Save()
+                                  d.Close()
+                                  Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
+                              End Sub)
+        Assert.Empty(shown)
+        Assert.Equal(Db.UserName, Scalar("SELECT " & DLM.DFN(DLM.FieldIDs.prüfer) & " FROM DLM_Dokumente WHERE PathAndName = @PathAndName", DLM.Tables(0), "PathAndName", New MyFileClass(d.FullName, Root, False).FullName))
+        Assert.Equal(2.5, CDbl(d.Properties.Item("Custom").Item("DLM_Gewicht").Value))
+    End Sub
+
     ''' <summary>A released (read-only) part is revised: "Revision" saves welle-B.par as welle-C.par, available again.</summary>
     <Fact>
     Public Sub ReleasedPartIsRevisedUnderTheNextRevision()

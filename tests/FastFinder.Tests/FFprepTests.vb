@@ -380,6 +380,8 @@ Public Class FFprepTests
         Dim outside As String = Path.Combine(Path.GetTempPath(), "ff-out-" & Guid.NewGuid.ToString("N"), "fremd.par")
         CadFile(app, "SolidEdge.PartDocument", outside)
         File.WriteAllText(Path.Combine(Root, "notiz.txt"), "x")
+        ' "tx" is only a part of the listed "txt": not added
+        File.WriteAllText(Path.Combine(Root, "alt.tx"), "x")
         Dim gone As String() = {Path.Combine(Root, "a.par"), Path.Combine(Root, "b.par")}
         For Each f As String In gone
             CadFile(app, "SolidEdge.PartDocument", f)

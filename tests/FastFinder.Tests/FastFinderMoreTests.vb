@@ -76,12 +76,12 @@ Public Class FastFinderMoreTests
     <Fact>
     Public Sub ExportWritesTheTemplateWithTheRowsValues()
         Dim out As String = Path.Combine(FastFinderTests.Root, "export.txt")
-        File.WriteAllText(Path.Combine(FastFinderTests.Root, "liste.tpl"), String.Join(vbCrLf, "out=" & out, "ask=no", "openwith=/bin/true", "<-settings>", "Liste", "<-head>", "<name>;<Dateiname>", "<-body>", "Ende", "<-foot>", ""))
+        File.WriteAllText(Path.Combine(FastFinderTests.Root, "liste.tpl"), String.Join(vbCrLf, "out=" & out, "ask=no", "openwith=/bin/true", "<-settings>", "Stückliste", "<-head>", "<name>;<Dateiname>", "<-body>", "Ende", "<-foot>", ""))
         FastFinderTests.Setting(ConfigItem.cExportTemplatePath, FastFinderTests.Root & Path.DirectorySeparatorChar)
         Viewer = FastFinderTests.StartViewer()
         FastFinderTests.Call(FastFinderTests.M(Viewer, "MainView"), "SelectRow", FastFinderTests.Row("lager.par"))
         FFprepTests.Answering(Sub() FastFinderTests.Command(Viewer, "Export"), FFprepTests.Press("OK"))
-        Assert.Equal("Liste" & vbCrLf & "lager;lager.par" & vbCrLf & "Ende" & vbCrLf, File.ReadAllText(out))
+        Assert.Equal("Stückliste" & vbCrLf & "lager;lager.par" & vbCrLf & "Ende" & vbCrLf, File.ReadAllText(out))
     End Sub
 
     ''' <summary>Selecting a subfolder in the folder tree filters the list to its documents, also after a reload; the watched folder's node (without subfolders) to the others.</summary>
@@ -183,6 +183,10 @@ Public Class FastFinderMoreTests
         Dim names = Function(g As FFViewer.DokGruppenTypes) CType(FastFinderTests.Call(FastFinderTests.MainMember("_ADO_DB"), "get_DokTable", g), DataTable).Rows.Cast(Of DataRow).Select(Function(r) r(DLM.DFN(DLM.FieldIDs.Dateiname)).ToString)
         Assert.Equal({"schraube.par"}, names(FFViewer.DokGruppenTypes.Special1))
         Assert.DoesNotContain("schraube.par", names(FFViewer.DokGruppenTypes.Parts))
+        ' another special path set in the running program lists its folder instead
+        CType(FastFinderTests.MainMember("Config"), ConfigClass).AsString(ConfigItem.ST1Path) = Path.GetDirectoryName(parts(1))
+        Assert.Equal({"platte.par"}, names(FFViewer.DokGruppenTypes.Special1))
+        CType(FastFinderTests.MainMember("Config"), ConfigClass).AsString(ConfigItem.ST1Path) = norm
         Dim view As Object = FastFinderTests.M(Viewer, "MainView")
         FastFinderTests.Call(view, "SelectRow", FastFinderTests.Row(Path.Combine("normal", "platte.par")))
         Assert.Equal(FFViewer.DokGruppenTypes.Parts, FastFinderTests.M(view, "CurrentDokGruppe"))

@@ -221,6 +221,16 @@ Public Class FastFinderTests
         Assert.Equal(1, parts.Count)
     End Sub
 
+    ''' <summary>A search for an absolute period keeps its stored dates when its field is built: no part was saved in 2001.</summary>
+    <Fact>
+    Public Sub AbsolutePeriodKeepsItsDates()
+        Viewer = StartViewer()
+        Dim search As Object = M(Viewer, "Search")
+        [Call](search, "ChangeSearchControls", "="c, New FilterDateField(DLM.FieldIDs.LastSaveTime, FilterDateField.PeriodType.ABSOLUTE) With {.StartDate = #1/1/2001#, .EndDate = #12/31/2001#})
+        CType(M(search, "ButtonFilter"), Button).PerformClick()
+        Assert.Equal(0, CType(Grid(Viewer, FFViewer.DokGruppenTypes.Parts).DataSource, DataView).Count)
+    End Sub
+
     ''' <summary>Job 4: a property changed in the list is saved into the file and into the database; the assembly using the part stays as it was.</summary>
     <Fact>
     Public Sub ChangedPropertyIsSavedToFileAndDatabase()
