@@ -1,5 +1,5 @@
 ' Stand-in for Solid Edge (not the CAD system): the viewer controls' interop. SEPARTXLib declares the part viewer's
-' dispatch and event interfaces that 002_AxSEPARTXLib's AxSEpartX wraps; AxSEDRAFTXLib.AxSEDraftX wraps the draft viewer
+' dispatch and event interfaces that AxSEPARTXLib's AxSEpartX wraps; AxSEDRAFTXLib.AxSEDraftX wraps the draft viewer
 ' the same way. Both are ActiveX controls: where ActiveX cannot be created (Mono), AxHost fails and the callers take
 ' their fallback.
 Imports System.ComponentModel

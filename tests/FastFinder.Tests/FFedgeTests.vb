@@ -203,7 +203,7 @@ Public Class FFedgeTests
     <Fact>
     Public Sub ProgramButtonsStartTheProgramsBesideTheAddIn()
         Dim built As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "FFedge", "bin", "Debug", "net48")
-        If Not Directory.Exists(built) Then built = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "003_FFedge", "src", "bin", "Debug", "net48")
+        If Not Directory.Exists(built) Then built = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "..", "..", "..", "..", "..", "FFedge", "src", "bin", "Debug", "net48")
         Assert.True(File.Exists(Path.Combine(built, "FFedge.dll")), built)
         Assert.True(File.Exists(Path.Combine(built, "FastFinder.exe")) AndAlso File.Exists(Path.Combine(built, "FFprep.exe")))
         Connect()
