@@ -156,7 +156,7 @@ Public Class FFprepTests
 #End Region
 
     ''' <summary>
-    ''' Job 3: the wizard creates the database with every table of DLM.Tables, the first row of the
+    ''' The wizard creates the database with every table of DLM.Tables, the first row of the
     ''' last-change table, the unique index on the checksum and the roles.
     ''' </summary>
     <Fact>
@@ -176,7 +176,7 @@ Public Class FFprepTests
     End Sub
 
     ''' <summary>
-    ''' Job 1: the start opens the log file, shows the server of the setting, asks for a language
+    ''' The start opens the log file, shows the server of the setting, asks for a language
     ''' among the language files beside the program (none chosen yet) and enables the buttons by
     ''' their rules: sysadmin with a database may remove, configure and do the special tasks; the
     ''' tasks on documents wait for a watched folder.
@@ -203,7 +203,7 @@ Public Class FFprepTests
         End Try
     End Sub
 
-    ''' <summary>Job 2: "Wechseln" asks for the server name; the window then works with that server.</summary>
+    ''' <summary>"Wechseln" asks for the server name; the window then works with that server.</summary>
     <Fact>
     Public Sub ChangeServerAsksForTheNameAndUsesIt()
         CreateDatabase(Fx.ServerName)
@@ -216,7 +216,7 @@ Public Class FFprepTests
         main.Close()
     End Sub
 
-    ''' <summary>Job 11: closing writes the server shown back to the setting the next start reads.</summary>
+    ''' <summary>Closing writes the server shown back to the setting the next start reads.</summary>
     <Fact>
     Public Sub CloseWritesTheServerBackToTheSetting()
         Dim main = StartMain()
@@ -226,7 +226,7 @@ Public Class FFprepTests
         Assert.Equal(Fx.ServerName.Replace("localhost", "127.0.0.1"), SQLServerNameOfRegistry)
     End Sub
 
-    ''' <summary>Job 4: "Entfernen" asks, drops the database and ends the program there, without asking for a language when none is set.</summary>
+    ''' <summary>"Entfernen" asks, drops the database and ends the program there, without asking for a language when none is set.</summary>
     <Fact>
     Public Sub RemoveDatabaseAsksDropsItAndEnds()
         CreateDatabase(Fx.ServerName)
@@ -257,7 +257,7 @@ Public Class FFprepTests
     End Function
 
     ''' <summary>
-    ''' Job 5: the settings window binds its controls to the settings and writes changes back, its
+    ''' The settings window binds its controls to the settings and writes changes back, its
     ''' permission rows each showing their status; then the licence check asks for a licence file
     ''' and, with none, refuses the window.
     ''' </summary>
@@ -284,7 +284,7 @@ Public Class FFprepTests
     End Sub
 
     ''' <summary>
-    ''' Job 5, users (behind the licence check): a user added (his login by AddUserForm) and made
+    ''' Users (behind the licence check): a user added (his login by AddUserForm) and made
     ''' Prüfer has, after OK, his database user in the Prüfer role; removed, after OK, he has
     ''' neither database user nor login.
     ''' </summary>
@@ -364,7 +364,7 @@ Public Class FFprepTests
     End Function
 
     ''' <summary>
-    ''' Job 6: a folder with its subfolders under the watched folder and a file from outside, copied
+    ''' A folder with its subfolders under the watched folder and a file from outside, copied
     ''' in: each CAD file's row, its user properties and its links come through the stand-ins; a
     ''' file of a type the settings allow is added too. The hint names the watched folder. Two files
     ''' gone while adding fail; their error list, closed, keeps them; one discarded there, the
@@ -422,7 +422,7 @@ Public Class FFprepTests
     End Sub
 
     ''' <summary>
-    ''' Job 7: removing documents: the rows whose file is gone (clean-up), then the files of a
+    ''' Removing documents: the rows whose file is gone (clean-up), then the files of a
     ''' folder, then all the rest.
     ''' </summary>
     <Fact>
@@ -461,7 +461,7 @@ Public Class FFprepTests
     End Sub
 
     ''' <summary>
-    ''' Job 8: sheet formats are read from an Excel file and title-block properties written to one
+    ''' Sheet formats are read from an Excel file and title-block properties written to one
     ''' through OleDb; without the Windows provider each ends in the program's own error message
     ''' (the import has emptied the sheet formats before, as it does). The category import (its
     ''' menu's "Bauteile") shows its one error, no second one of closing the reader.
@@ -488,7 +488,7 @@ Public Class FFprepTests
     End Sub
 
     ''' <summary>
-    ''' Job 9: "Lizenzdatei einlesen" reads the chosen file, a licence in Licence's form whose
+    ''' "Lizenzdatei einlesen" reads the chosen file, a licence in Licence's form whose
     ''' signature does not verify (no key exists here), so nothing is stored, and "Lizenzprüfung"
     ''' reports no valid licence.
     ''' </summary>
@@ -510,7 +510,7 @@ Public Class FFprepTests
     End Sub
 
     ''' <summary>
-    ''' Job 10: the mandatory fields window offers the documents' fields; a field chosen for some
+    ''' The mandatory fields window offers the documents' fields; a field chosen for some
     ''' document types is stored as one row per type.
     ''' </summary>
     <Fact>

@@ -4,7 +4,7 @@ Imports FastFinderCommons.Configuration
 Imports Xunit
 
 ''' <summary>
-''' The rest of jobs 1, 6 and 9 of the main program, started as in FastFinderTests (behind the
+''' More jobs of the main program, started as in FastFinderTests (behind the
 ''' licence check, on the SQL Server stand-in with the documents of FastFinderTests.Prepare): the
 ''' documents open in the CAD program, the rename in the parts list, Print4SE, the copy into the
 ''' source folder, the new revision, the file's context menu and the column setup.

@@ -6,7 +6,7 @@ Imports FastFinderCommons.Configuration
 Imports Xunit
 
 ''' <summary>
-''' More of job 9 of the main program, started as in FastFinderTests (behind the licence check, on
+''' More jobs of the main program, started as in FastFinderTests (behind the licence check, on
 ''' the SQL Server stand-in with the documents of FastFinderTests.Prepare): the e-mail to the
 ''' checker, the export through a template, the folder and category filter trees and the favourites dialog.
 ''' </summary>

@@ -142,7 +142,7 @@ Public Class FastFinderTests
 #End Region
 
     ''' <summary>
-    ''' Job 1: the main window lists the documents of each group in its tab, sorts by a clicked
+    ''' The main window lists the documents of each group in its tab, sorts by a clicked
     ''' column and keeps a changed column width in the user's settings.
     ''' </summary>
     <Fact>
@@ -173,7 +173,7 @@ Public Class FastFinderTests
         Assert.Equal(222, CType(cfg.AsObject(ConfigItem.DocColumns), ColumnConfig()).First(Function(c) c.MappingName = column).Width)
     End Sub
 
-    ''' <summary>Job 2: the search panel's search selects the document found; search next reports that there is no other.</summary>
+    ''' <summary>The search panel's search selects the document found; search next reports that there is no other.</summary>
     <Fact>
     Public Sub SearchSelectsTheDocumentAndSearchNextFindsNoOther()
         Viewer = StartViewer()
@@ -193,7 +193,7 @@ Public Class FastFinderTests
     End Sub
 
     ''' <summary>
-    ''' Job 3: the search panel's criteria filter the list; saved as a favourite they are offered by
+    ''' The search panel's criteria filter the list; saved as a favourite they are offered by
     ''' the main window's favourites, which filter the list again after the filter was removed.
     ''' </summary>
     <Fact>
@@ -231,7 +231,7 @@ Public Class FastFinderTests
         Assert.Equal(0, CType(Grid(Viewer, FFViewer.DokGruppenTypes.Parts).DataSource, DataView).Count)
     End Sub
 
-    ''' <summary>Job 4: a property changed in the list is saved into the file and into the database; the assembly using the part stays as it was.</summary>
+    ''' <summary>A property changed in the list is saved into the file and into the database; the assembly using the part stays as it was.</summary>
     <Fact>
     Public Sub ChangedPropertyIsSavedToFileAndDatabase()
         Dim ChangeOfAssembly As String = "SELECT " & DLM.DFN(DLM.FieldIDs.Changed) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5"
@@ -250,7 +250,7 @@ Public Class FastFinderTests
         props.close()
     End Sub
 
-    ''' <summary>Job 4b: a custom property chosen as search field ("Benutzerdefiniert") filters the list in the same session.</summary>
+    ''' <summary>A custom property chosen as search field ("Benutzerdefiniert") filters the list in the same session.</summary>
     <Fact>
     Public Sub ChosenCustomPropertyFiltersTheList()
         Dim d As New DLM(SQLServerNameOfRegistry)
@@ -281,7 +281,7 @@ Public Class FastFinderTests
     End Sub
 
     ''' <summary>
-    ''' Job 5: an available document opens in the CAD program without a message; a document in work
+    ''' An available document opens in the CAD program without a message; a document in work
     ''' by another user is refused with its message.
     ''' </summary>
     <Fact>
@@ -308,7 +308,7 @@ Public Class FastFinderTests
     End Sub
 
     ''' <summary>
-    ''' Job 6: the parts list of the assembly shows its parts, and selecting it filters the list to
+    ''' The parts list of the assembly shows its parts, and selecting it filters the list to
     ''' them; the structure view shows the same parts below the assembly.
     ''' </summary>
     <Fact>
@@ -328,7 +328,7 @@ Public Class FastFinderTests
     End Sub
 
     ''' <summary>
-    ''' Job 7: copying the assembly to another folder copies it and its parts, points the copy's
+    ''' Copying the assembly to another folder copies it and its parts, points the copy's
     ''' links at the copied parts and writes rows for the copies.
     ''' </summary>
     <Fact>
@@ -352,7 +352,7 @@ Public Class FastFinderTests
         Assert.Equal(1, Db("SELECT COUNT(*) FROM DLM_Dokumente WHERE PNMD5 = @PNMD5", "PNMD5", DLM.Checksum(copy)))
     End Sub
 
-    ''' <summary>Job 8: the revisions pane lists both revisions of the part; "Wechseln zu" selects the other one.</summary>
+    ''' <summary>The revisions pane lists both revisions of the part; "Wechseln zu" selects the other one.</summary>
     <Fact>
     Public Sub RevisionsPaneSwitchesToTheOtherRevision()
         Setting(ConfigItem.RevisionChange, 1)
@@ -368,7 +368,7 @@ Public Class FastFinderTests
     End Sub
 
     ''' <summary>
-    ''' Job 9: a released document gets the status in its file and row; deleting a document removes
+    ''' A released document gets the status in its file and row; deleting a document removes
     ''' its row and its file and logs the deletion for the other instances.
     ''' </summary>
     <Fact>
@@ -387,7 +387,7 @@ Public Class FastFinderTests
         Assert.NotNull(d.SQLExecute("SELECT Date FROM DLM_Geloescht WHERE PNMD5 = @PNMD5", 2))
     End Sub
 
-    ''' <summary>Job 10: a document that another program adds to the database appears in the list by the database watch.</summary>
+    ''' <summary>A document that another program adds to the database appears in the list by the database watch.</summary>
     <Fact>
     Public Sub DatabaseWatchLoadsDocumentsAddedByOthers()
         Setting(ConfigItem.CheckUpdateDBIntervallActivated, True)
@@ -406,7 +406,7 @@ Public Class FastFinderTests
         Assert.Equal(count + 1, parts.Table.Rows.Count)
     End Sub
 
-    ''' <summary>Job 11: started as the program starts (Sub g), FastFinder without a licence stops with its message.</summary>
+    ''' <summary>Started as the program starts (Sub g), FastFinder without a licence stops with its message.</summary>
     <Fact>
     Public Sub StartWithoutLicenceStopsWithItsMessage()
         Dim g As MethodInfo = MainModule.GetMethod("g", BindingFlags.NonPublic Or BindingFlags.Public Or BindingFlags.Static)
