@@ -102,17 +102,17 @@ Friend Class FileForm
             ' exact-name branch.
             If (myExtension.Equals(".dft", StringComparison.OrdinalIgnoreCase)) And (Config.AsBoolean(ConfigItem.doFilenameCheckExcludeExtension, Nothing) = False) Then
                 ' Drawings are matched by their full file name.
-                GlobalDLM.SQLParam(DLM.Tables(0), DLM.DFN(7), Path.GetFileName(MyPathAndName))
-                whereClause = String.Format(" WHERE {0} = @{0}", DLM.DFN(7))
+                GlobalDLM.SQLParam(DLM.Tables(0), DLM.DFN(DLM.FieldIDs.Dateiname), Path.GetFileName(MyPathAndName))
+                whereClause = String.Format(" WHERE {0} = @{0}", DLM.DFN(DLM.FieldIDs.Dateiname))
             Else
                 ' Everything else is matched by base name with any extension. For example,
                 ' "bracket.par" searches for "bracket.%", which also finds "bracket.dft" and
                 ' "bracket.asm".
-                GlobalDLM.SQLParam(DLM.Tables(0), DLM.DFN(7), Path.GetFileNameWithoutExtension(MyPathAndName) & ".%")
-                whereClause = String.Format(" WHERE {0} LIKE @{0}", DLM.DFN(7))
+                GlobalDLM.SQLParam(DLM.Tables(0), DLM.DFN(DLM.FieldIDs.Dateiname), Path.GetFileNameWithoutExtension(MyPathAndName) & ".%")
+                whereClause = String.Format(" WHERE {0} LIKE @{0}", DLM.DFN(DLM.FieldIDs.Dateiname))
             End If
 
-            Dim selText As String = "SELECT " & DLM.DFN(7) & " FROM " & Tables(0).Name
+            Dim selText As String = "SELECT " & DLM.DFN(DLM.FieldIDs.Dateiname) & " FROM " & Tables(0).Name
             Dim exists As Object = GlobalDLM.SQLExecute(selText & whereClause, 2, "DLM_SE", Nothing)
             ' Any non-Nothing result counts as a duplicate and is shown in the message.
             If exists IsNot Nothing Then

@@ -235,15 +235,15 @@ Public Class CreateDatabaseForm
     Private Sub CreateIndexes()
         ' The name IDate is reused on several tables. SQL Server scopes index names per table, so
         ' this does not clash.
-        CreateIndex("IDate", DLM.Tables(0).Name, DLM.DFN(24), "") 'Datum
+        CreateIndex("IDate", DLM.Tables(0).Name, DLM.DFN(DLM.FieldIDs.Changed), "") 'Datum
         CreateIndex("IDate", DLM.Tables(5).Name, "Date", "") 'Datum
-        CreateIndex("IErw", DLM.Tables(0).Name, DLM.DFN(8), "")
+        CreateIndex("IErw", DLM.Tables(0).Name, DLM.DFN(DLM.FieldIDs.Erweiterung), "")
         ' UNIQUE makes inserting a duplicate value in this column fail.
-        CreateIndex("IPNMD5", DLM.Tables(0).Name, DLM.DFN(10), "UNIQUE") 'PNMD5
-        CreateIndex("IDate", DLM.Tables(1).Name, DLM.DFN(24), "") 'Datum
-        CreateIndex("IDate", DLM.Tables(2).Name, DLM.DFN(24), "") 'Datum
-        CreateIndex("IDate", DLM.Tables(4).Name, DLM.DFN(24), "") 'Datum
-        CreateIndex("IDate", DLM.Tables(3).Name, DLM.DFN(24), "") 'Datum
+        CreateIndex("IPNMD5", DLM.Tables(0).Name, DLM.DFN(DLM.FieldIDs.Checksum), "UNIQUE") 'PNMD5
+        CreateIndex("IDate", DLM.Tables(1).Name, DLM.DFN(DLM.FieldIDs.Changed), "") 'Datum
+        CreateIndex("IDate", DLM.Tables(2).Name, DLM.DFN(DLM.FieldIDs.Changed), "") 'Datum
+        CreateIndex("IDate", DLM.Tables(4).Name, DLM.DFN(DLM.FieldIDs.Changed), "") 'Datum
+        CreateIndex("IDate", DLM.Tables(3).Name, DLM.DFN(DLM.FieldIDs.Changed), "") 'Datum
     End Sub
 
     Private Sub CreateIndex(ByVal index_name As String, ByVal table_name As String, ByVal column_name As String, Optional ByVal unique As String = "")

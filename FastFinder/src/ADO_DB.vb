@@ -91,7 +91,7 @@ Public Class ADO_DB
     End Sub
 
     ''' <summary>
-    ''' PAN is matched as a prefix of PNMD5. Only rows whose DFN(24) stamp is not later than the
+    ''' PAN is matched as a prefix of PNMD5. Only rows whose DFN(DLM.FieldIDs.Changed) stamp is not later than the
     ''' deletion are removed, so a document added again after being deleted stays. The search stops
     ''' at the first table that has any match.
     ''' </summary>
@@ -101,7 +101,7 @@ Public Class ADO_DB
                 Dim FilterString As String = "PNMD5 LIKE '" & PAN & "%'"
                 Dim found As DataRow() = ds.Tables(DokGruppe.ToString).Select(FilterString)
                 For Each Dok As DataRow In found
-                    Dim Datum As Date = DLM.getDate(Dok(DFN(24)), DateTime.MinValue)
+                    Dim Datum As Date = DLM.getDate(Dok(DFN(DLM.FieldIDs.Changed)), DateTime.MinValue)
                     If Datum <= wurdGeloeschtAmUm Then Dok.Delete()
                 Next
                 If found.Length > 0 Then Exit For
@@ -169,7 +169,7 @@ Public Class ADO_DB
 
                         ' Only the edited rows: GetChanges also holds the unchanged parent rows of the relations.
                         For Each RowChanged As DataRow In TableChanged.Select(Nothing, Nothing, DataViewRowState.ModifiedCurrent)
-                            Dim Dateiname As String = DLM.RemoveMemberName(RowChanged(DFN(9)).ToString)
+                            Dim Dateiname As String = DLM.RemoveMemberName(RowChanged(DFN(DLM.FieldIDs.DocPathAndName)).ToString)
                             Dim isReadOnly As Boolean = False
                             ' The read-only flag is cleared only to write properties and restored
                             ' afterwards.
@@ -198,11 +198,11 @@ Public Class ADO_DB
                             End Try
                             ' The row key, a change stamp and the user are always written, so the
                             ' database update below runs even when the file could not be opened.
-                            GlobalDLM.SQLParam(Tables(0), DFN(10), RowChanged(DFN(10)))
-                            GlobalDLM.SQLParam(Tables(0), DFN(24), Now())
-                            GlobalDLM.SQLParam(Tables(0), DFN(25), User)
+                            GlobalDLM.SQLParam(Tables(0), DFN(DLM.FieldIDs.Checksum), RowChanged(DFN(DLM.FieldIDs.Checksum)))
+                            GlobalDLM.SQLParam(Tables(0), DFN(DLM.FieldIDs.Changed), Now())
+                            GlobalDLM.SQLParam(Tables(0), DFN(DLM.FieldIDs.Changer), User)
 
-                            GlobalDLM.SQLExecute(String.Concat(GlobalDLM.CreateUpdateCommandFromSQLParams(Tables(0)), String.Format(" WHERE {0} = @{0}", DFN(10))), 1, "DLM_SE", Nothing)
+                            GlobalDLM.SQLExecute(String.Concat(GlobalDLM.CreateUpdateCommandFromSQLParams(Tables(0)), String.Format(" WHERE {0} = @{0}", DFN(DLM.FieldIDs.Checksum))), 1, "DLM_SE", Nothing)
                         Next
                     Case Else
                 End Select
@@ -269,17 +269,17 @@ Public Class ADO_DB
         ' Tables(1).Name & "2".
         If Not ds.Relations.Contains(String.Concat(Tables(1).Name, CStr(CInt(DokGruppe)))) Then
             Dim link As DataTable = GetOrLoadTable(Tables(1).Name)
-            ds.Relations.Add(String.Concat(Tables(1).Name, CStr(CInt(DokGruppe))), tDokTable.Columns(DFN(1)), link.Columns(DFN(1)))
+            ds.Relations.Add(String.Concat(Tables(1).Name, CStr(CInt(DokGruppe))), tDokTable.Columns(DFN(DLM.FieldIDs.DokID)), link.Columns(DFN(DLM.FieldIDs.DokID)))
             ' Custom search columns are filled when this relation is first created (and by
             ' Reload), since they read the child rows through it.
             FillCustomSearchColumns(tDokTable, DokGruppe)
         End If
 
-        Dim column As DataColumn = tDokTable.Columns(DFN(1))
+        Dim column As DataColumn = tDokTable.Columns(DFN(DLM.FieldIDs.DokID))
         Dim RelationName As String
 
         ' Assemblies and special groups link to related table 0, Drafts and special groups to 1,
-        ' Parts and special groups to 2, each by DFN(1).
+        ' Parts and special groups to 2, each by DFN(DLM.FieldIDs.DokID).
         Select Case DokGruppe
             Case FFViewer.DokGruppenTypes.Assemblies, _
                  FFViewer.DokGruppenTypes.Special1, _
@@ -287,7 +287,7 @@ Public Class ADO_DB
                  FFViewer.DokGruppenTypes.Special3
                 RelationName = String.Concat(DLM.RelationName(0), CStr(CInt(DokGruppe)))
                 If Not ds.Relations.Contains(RelationName) Then
-                    ds.Relations.Add(RelationName, column, GetOrLoadTable(DLM.RelationName(0)).Columns(DFN(1)))
+                    ds.Relations.Add(RelationName, column, GetOrLoadTable(DLM.RelationName(0)).Columns(DFN(DLM.FieldIDs.DokID)))
                 End If
         End Select
 
@@ -298,7 +298,7 @@ Public Class ADO_DB
                  FFViewer.DokGruppenTypes.Special3
                 RelationName = String.Concat(DLM.RelationName(1), CStr(CInt(DokGruppe)))
                 If Not ds.Relations.Contains(RelationName) Then
-                    ds.Relations.Add(RelationName, column, GetOrLoadTable(DLM.RelationName(1)).Columns(DFN(1)))
+                    ds.Relations.Add(RelationName, column, GetOrLoadTable(DLM.RelationName(1)).Columns(DFN(DLM.FieldIDs.DokID)))
                 End If
         End Select
 
@@ -309,30 +309,30 @@ Public Class ADO_DB
                 FFViewer.DokGruppenTypes.Special3
                 RelationName = String.Concat(DLM.RelationName(2), CStr(CInt(DokGruppe)))
                 If Not ds.Relations.Contains(RelationName) Then
-                    ds.Relations.Add(RelationName, column, GetOrLoadTable(DLM.RelationName(2)).Columns(DFN(1)))
+                    ds.Relations.Add(RelationName, column, GetOrLoadTable(DLM.RelationName(2)).Columns(DFN(DLM.FieldIDs.DokID)))
                 End If
         End Select
 
-        ' Relations 3 to 5 run the other way: the related table's DFN(10) is parent and the
-        ' document table's DFN(10) is child.
+        ' Relations 3 to 5 run the other way: the related table's DFN(DLM.FieldIDs.Checksum) is parent and the
+        ' document table's DFN(DLM.FieldIDs.Checksum) is child.
         Select Case DokGruppe
             Case FFViewer.DokGruppenTypes.Assemblies, FFViewer.DokGruppenTypes.Parts, _
                 FFViewer.DokGruppenTypes.Drafts, _
                 FFViewer.DokGruppenTypes.Special1, _
                 FFViewer.DokGruppenTypes.Special2, _
                 FFViewer.DokGruppenTypes.Special3
-                Dim column2 As DataColumn = tDokTable.Columns(DFN(10))
+                Dim column2 As DataColumn = tDokTable.Columns(DFN(DLM.FieldIDs.Checksum))
                 RelationName = String.Concat(DLM.RelationName(3), CStr(CInt(DokGruppe)))
                 If Not ds.Relations.Contains(RelationName) Then
-                    ds.Relations.Add(RelationName, GetOrLoadTable(DLM.RelationName(0)).Columns.Item(DFN(10)), column2)
+                    ds.Relations.Add(RelationName, GetOrLoadTable(DLM.RelationName(0)).Columns.Item(DFN(DLM.FieldIDs.Checksum)), column2)
                 End If
                 RelationName = String.Concat(DLM.RelationName(4), CStr(CInt(DokGruppe)))
                 If Not ds.Relations.Contains(RelationName) Then
-                    ds.Relations.Add(RelationName, GetOrLoadTable(DLM.RelationName(1)).Columns.Item(DFN(10)), column2)
+                    ds.Relations.Add(RelationName, GetOrLoadTable(DLM.RelationName(1)).Columns.Item(DFN(DLM.FieldIDs.Checksum)), column2)
                 End If
                 RelationName = String.Concat(DLM.RelationName(5), CStr(CInt(DokGruppe)))
                 If Not ds.Relations.Contains(RelationName) Then
-                    ds.Relations.Add(RelationName, GetOrLoadTable(DLM.RelationName(2)).Columns.Item(DFN(10)), column2)
+                    ds.Relations.Add(RelationName, GetOrLoadTable(DLM.RelationName(2)).Columns.Item(DFN(DLM.FieldIDs.Checksum)), column2)
                 End If
 
         End Select
@@ -401,7 +401,7 @@ Public Class ADO_DB
                         Next
                         ' Only rows stamped after the last load get their derived status columns
                         ' and custom search columns recomputed.
-                        update_Filter = String.Concat(DFN(24), " > '", CStr(lastDBLoad), "'")
+                        update_Filter = String.Concat(DFN(DLM.FieldIDs.Changed), " > '", CStr(lastDBLoad), "'")
 
                         For Each rowchanged As DataRow In dt.Select(update_Filter)
                             UpdateRow(rowchanged)
@@ -419,11 +419,11 @@ Public Class ADO_DB
                     ' Primary keys are set only on a full load; later update fills (forUpdate)
                     ' rely on them to merge changed rows into existing ones by key instead of
                     ' appending duplicates.
-                    dt.PrimaryKey = New DataColumn() {dt.Columns(DFN(10))}
+                    dt.PrimaryKey = New DataColumn() {dt.Columns(DFN(DLM.FieldIDs.Checksum))}
                 Case Tables(1).Name
-                    dt.PrimaryKey = New DataColumn() {dt.Columns(DFN(1)), dt.Columns("Name")}
+                    dt.PrimaryKey = New DataColumn() {dt.Columns(DFN(DLM.FieldIDs.DokID)), dt.Columns("Name")}
                 Case Else
-                    dt.PrimaryKey = New DataColumn() {dt.Columns(DFN(1)), dt.Columns(DFN(10))}
+                    dt.PrimaryKey = New DataColumn() {dt.Columns(DFN(DLM.FieldIDs.DokID)), dt.Columns(DFN(DLM.FieldIDs.Checksum))}
             End Select
             Debug.WriteLine(String.Concat(CStr(Now()), ": End UpdateRows after Load of ", TableName))
         End If
@@ -437,15 +437,15 @@ Public Class ADO_DB
         If Not Integer.TryParse(Status, Status_int) Then Status_int = 0
         Row.Item(DFN(4)) = Status_int
 
-        ' Rules: DFN(11) empty and DFN(12) null gives 7; DFN(11) "ig" or "-1" takes DFN(12);
-        ' otherwise DFN(11) is parsed. Any failed conversion gives 0. Example: DFN(11) "3" gives
-        ' 3; "ig" with DFN(12) 5 gives 5.
-        Dim SuchName As String = Row(DFN(11)).ToString
+        ' Rules: DFN(DLM.FieldIDs.DLMStatus) empty and DFN(DLM.FieldIDs.Status) null gives 7; DFN(DLM.FieldIDs.DLMStatus) "ig" or "-1" takes DFN(DLM.FieldIDs.Status);
+        ' otherwise DFN(DLM.FieldIDs.DLMStatus) is parsed. Any failed conversion gives 0. Example: DFN(DLM.FieldIDs.DLMStatus) "3" gives
+        ' 3; "ig" with DFN(DLM.FieldIDs.Status) 5 gives 5.
+        Dim SuchName As String = Row(DFN(DLM.FieldIDs.DLMStatus)).ToString
         Dim DMS_int As Integer = 7
         If SuchName.Length > 0 Then
             If SuchName.ToLower = "ig" Or SuchName.ToLower = "-1" Then
                 Try
-                    DMS_int = CInt(Row(DFN(12)))
+                    DMS_int = CInt(Row(DFN(DLM.FieldIDs.Status)))
                 Catch ex As Exception
                     Debug.WriteLine(String.Concat(CStr(Now()), ": Error DLMStatus: ", SuchName, " ", ex.Message))
                     DMS_int = 0
@@ -459,9 +459,9 @@ Public Class ADO_DB
                 End Try
             End If
         Else
-            If Not Row(DFN(12)) Is DBNull.Value Then
+            If Not Row(DFN(DLM.FieldIDs.Status)) Is DBNull.Value Then
                 Try
-                    DMS_int = CInt(Row(DFN(12)))
+                    DMS_int = CInt(Row(DFN(DLM.FieldIDs.Status)))
                 Catch ex As Exception
                     Debug.WriteLine(String.Concat(CStr(Now()), ": Error DLMStatus: ", SuchName, " ", ex.Message))
                     DMS_int = 0
@@ -480,27 +480,27 @@ Public Class ADO_DB
             Case FFViewer.DokGruppenTypes.Parts.ToString, FFViewer.DokGruppenTypes.Assemblies.ToString, FFViewer.DokGruppenTypes.Drafts.ToString
                 ' AdditionalFields adds two constant zero columns that UpdateRow fills after
                 ' loading.
-                SELECT_str = String.Concat("Select * ", AdditionalFields(), " FROM ", Tables(0).Name, " WHERE ", DoksDefinition(Name), ExcludeSpecialFolders(), StatusRestriction(), DateTimeRestriction(0, forUpdate), " ORDER BY ", DFN(2), " ASC, ", DFN(4), " DESC, ", DFN(3), " DESC")
+                SELECT_str = String.Concat("Select * ", AdditionalFields(), " FROM ", Tables(0).Name, " WHERE ", DoksDefinition(Name), ExcludeSpecialFolders(), StatusRestriction(), DateTimeRestriction(0, forUpdate), " ORDER BY ", DFN(DLM.FieldIDs.DokBez), " ASC, ", DFN(4), " DESC, ", DFN(DLM.FieldIDs.Revision), " DESC")
             Case FFViewer.DokGruppenTypes.Special1.ToString
                 ' Each special group is active under the same flag that makes
                 ' ExcludeSpecialFolders drop its folder from Parts, Assemblies and Drafts, so such
                 ' a document is listed only in the special group.
                 If Config.AsBoolean(ConfigItem.ExcludeGroups, Nothing) Then
-                    SELECT_str = String.Concat("Select * ", AdditionalFields(), " FROM ", Tables(0).Name, " WHERE LOWER(", DFN(9), ") LIKE '", DoksDefinition(Name), "%' ", StatusRestriction(), DateTimeRestriction(0, forUpdate), " ORDER BY ", DFN(2), " ASC, ", DFN(4), " DESC, ", DFN(3), " DESC")
+                    SELECT_str = String.Concat("Select * ", AdditionalFields(), " FROM ", Tables(0).Name, " WHERE LOWER(", DFN(DLM.FieldIDs.DocPathAndName), ") LIKE '", DoksDefinition(Name), "%' ", StatusRestriction(), DateTimeRestriction(0, forUpdate), " ORDER BY ", DFN(DLM.FieldIDs.DokBez), " ASC, ", DFN(4), " DESC, ", DFN(DLM.FieldIDs.Revision), " DESC")
                 Else
-                    SELECT_str = String.Concat("Select * ", AdditionalFields(), " FROM ", Tables(0).Name, " WHERE ", DFN(9), "=' '")
+                    SELECT_str = String.Concat("Select * ", AdditionalFields(), " FROM ", Tables(0).Name, " WHERE ", DFN(DLM.FieldIDs.DocPathAndName), "=' '")
                 End If
             Case FFViewer.DokGruppenTypes.Special2.ToString
                 If Config.AsBoolean(ConfigItem.Sonderpfad1SD, Nothing) Then
-                    SELECT_str = String.Concat("Select * ", AdditionalFields(), " FROM ", Tables(0).Name, " WHERE LOWER(", DFN(9), ") LIKE '", DoksDefinition(Name), "%' ", StatusRestriction(), DateTimeRestriction(0, forUpdate), " ORDER BY ", DFN(2), " ASC, ", DFN(4), " DESC, ", DFN(3), " DESC")
+                    SELECT_str = String.Concat("Select * ", AdditionalFields(), " FROM ", Tables(0).Name, " WHERE LOWER(", DFN(DLM.FieldIDs.DocPathAndName), ") LIKE '", DoksDefinition(Name), "%' ", StatusRestriction(), DateTimeRestriction(0, forUpdate), " ORDER BY ", DFN(DLM.FieldIDs.DokBez), " ASC, ", DFN(4), " DESC, ", DFN(DLM.FieldIDs.Revision), " DESC")
                 Else
-                    SELECT_str = String.Concat("Select * ", AdditionalFields(), " FROM ", Tables(0).Name, " WHERE ", DFN(9), "=' '")
+                    SELECT_str = String.Concat("Select * ", AdditionalFields(), " FROM ", Tables(0).Name, " WHERE ", DFN(DLM.FieldIDs.DocPathAndName), "=' '")
                 End If
             Case FFViewer.DokGruppenTypes.Special3.ToString
                 If Config.AsBoolean(ConfigItem.Sonderpfad2SD, Nothing) Then
-                    SELECT_str = String.Concat("Select * ", AdditionalFields(), " FROM ", Tables(0).Name, " WHERE LOWER(", DFN(9), ") LIKE '", DoksDefinition(Name), "%' ", StatusRestriction(), DateTimeRestriction(0, forUpdate), " ORDER BY ", DFN(2), " ASC, ", DFN(4), " DESC, ", DFN(3), " DESC")
+                    SELECT_str = String.Concat("Select * ", AdditionalFields(), " FROM ", Tables(0).Name, " WHERE LOWER(", DFN(DLM.FieldIDs.DocPathAndName), ") LIKE '", DoksDefinition(Name), "%' ", StatusRestriction(), DateTimeRestriction(0, forUpdate), " ORDER BY ", DFN(DLM.FieldIDs.DokBez), " ASC, ", DFN(4), " DESC, ", DFN(DLM.FieldIDs.Revision), " DESC")
                 Else
-                    SELECT_str = String.Concat("Select * ", AdditionalFields(), " FROM ", Tables(0).Name, " WHERE ", DFN(9), "=' '")
+                    SELECT_str = String.Concat("Select * ", AdditionalFields(), " FROM ", Tables(0).Name, " WHERE ", DFN(DLM.FieldIDs.DocPathAndName), "=' '")
                 End If
             Case Else
                 ' Any other name must match an entry in Tables; an unknown name returns an empty
@@ -533,11 +533,11 @@ Public Class ADO_DB
         Dim put As String = ""
         Select Case Name
             Case FFViewer.DokGruppenTypes.Parts.ToString
-                put = String.Concat("(", DFN(8), " = '.par' OR ", DFN(8), " = '.psm' OR ", DFN(8), " = '.xls')")
+                put = String.Concat("(", DFN(DLM.FieldIDs.Erweiterung), " = '.par' OR ", DFN(DLM.FieldIDs.Erweiterung), " = '.psm' OR ", DFN(DLM.FieldIDs.Erweiterung), " = '.xls')")
             Case FFViewer.DokGruppenTypes.Assemblies.ToString
-                put = String.Concat("(", DFN(8), " = '.asm' OR ", DFN(8), " = '.pwd')")
+                put = String.Concat("(", DFN(DLM.FieldIDs.Erweiterung), " = '.asm' OR ", DFN(DLM.FieldIDs.Erweiterung), " = '.pwd')")
             Case FFViewer.DokGruppenTypes.Drafts.ToString
-                put = String.Concat(DFN(8), " = '.dft'")
+                put = String.Concat(DFN(DLM.FieldIDs.Erweiterung), " = '.dft'")
             Case FFViewer.DokGruppenTypes.Special1.ToString
                 ' Special paths are lowercased, quotes are doubled to keep the SQL literal intact,
                 ' and the directory separator is appended for a prefix match. Example: "C:\Norm" gives
@@ -553,9 +553,9 @@ Public Class ADO_DB
 
     Private Function ExcludeSpecialFolders() As String
         Dim put = ""
-        If Config.AsBoolean(ConfigItem.ExcludeGroups, Nothing) Then put = String.Concat(put, " AND NOT LOWER(", DFN(9), ") LIKE '", Config.AsString(ConfigItem.Sonderpfad1, Nothing).ToLower.Replace("'", "''"), IO.Path.DirectorySeparatorChar, "%'")
-        If Config.AsBoolean(ConfigItem.Sonderpfad1SD, Nothing) Then put = String.Concat(put, " AND NOT LOWER(", DFN(9), ") LIKE '", Config.AsString(ConfigItem.Sonderpfad2, Nothing).ToLower.Replace("'", "''"), IO.Path.DirectorySeparatorChar, "%'")
-        If Config.AsBoolean(ConfigItem.Sonderpfad2SD, Nothing) Then put = String.Concat(put, " AND NOT LOWER(", DFN(9), ") LIKE '", Config.AsString(ConfigItem.Sonderpfad3, Nothing).ToLower.Replace("'", "''"), IO.Path.DirectorySeparatorChar, "%'")
+        If Config.AsBoolean(ConfigItem.ExcludeGroups, Nothing) Then put = String.Concat(put, " AND NOT LOWER(", DFN(DLM.FieldIDs.DocPathAndName), ") LIKE '", Config.AsString(ConfigItem.Sonderpfad1, Nothing).ToLower.Replace("'", "''"), IO.Path.DirectorySeparatorChar, "%'")
+        If Config.AsBoolean(ConfigItem.Sonderpfad1SD, Nothing) Then put = String.Concat(put, " AND NOT LOWER(", DFN(DLM.FieldIDs.DocPathAndName), ") LIKE '", Config.AsString(ConfigItem.Sonderpfad2, Nothing).ToLower.Replace("'", "''"), IO.Path.DirectorySeparatorChar, "%'")
+        If Config.AsBoolean(ConfigItem.Sonderpfad2SD, Nothing) Then put = String.Concat(put, " AND NOT LOWER(", DFN(DLM.FieldIDs.DocPathAndName), ") LIKE '", Config.AsString(ConfigItem.Sonderpfad3, Nothing).ToLower.Replace("'", "''"), IO.Path.DirectorySeparatorChar, "%'")
         Return put
     End Function
 
@@ -573,17 +573,17 @@ Public Class ADO_DB
                     If Not viewpermis.MayViewStatus(i) Then Continue For
                     If Not isfirst Then put &= " OR "
                     isfirst = False
-                    put = String.Concat(put, DFN(12), " = ", i.ToString)
+                    put = String.Concat(put, DFN(DLM.FieldIDs.Status), " = ", i.ToString)
                     put &= " OR "
-                    put = String.Concat(put, DFN(11), " = ", i.ToString)
+                    put = String.Concat(put, DFN(DLM.FieldIDs.DLMStatus), " = ", i.ToString)
                 Next i
                 If isfirst Then
-                    put = String.Concat(DFN(12), " = 9 ")
+                    put = String.Concat(DFN(DLM.FieldIDs.Status), " = 9 ")
                 Else
                     put &= " ) "
                 End If
             Catch ex As Exception
-                put = String.Concat(DFN(12), " = 9 ")
+                put = String.Concat(DFN(DLM.FieldIDs.Status), " = 9 ")
                 Debug.WriteLine(String.Concat(CStr(Now()), ": ViewerPermissions hat Meldung: ", ex.Message))
             End Try
             Return String.Concat(" AND ", put)
@@ -596,10 +596,10 @@ Public Class ADO_DB
         If forUpdate Then
             Dim put = ""
             If withAnd Then put = " AND"
-            put &= String.Format(" {0} > @{0}", DFN(24))
+            put &= String.Format(" {0} > @{0}", DFN(DLM.FieldIDs.Changed))
             ' The parameter is bound to lastDBLoad when the text is built, so the command must run
             ' before lastDBLoad or this table's parameters change again.
-            GlobalDLM.SQLParam(Tables(TableID), DFN(24), lastDBLoad)
+            GlobalDLM.SQLParam(Tables(TableID), DFN(DLM.FieldIDs.Changed), lastDBLoad)
             Return put
         Else
             Return ""
@@ -651,8 +651,8 @@ Public Class ADO_DB
     End Sub
 
     Friend Sub RemoveFileFromSQL_DB(ByVal Filename As String)
-        GlobalDLM.SQLParam(Tables(0), DFN(10), Checksum(Filename))
-        Dim deletedCount As Object = GlobalDLM.SQLExecute(String.Concat("DELETE FROM ", Tables(0).Name, String.Format(" WHERE {0} = @{0}", DFN(10))), 1, "DLM_SE", Nothing)
+        GlobalDLM.SQLParam(Tables(0), DFN(DLM.FieldIDs.Checksum), Checksum(Filename))
+        Dim deletedCount As Object = GlobalDLM.SQLExecute(String.Concat("DELETE FROM ", Tables(0).Name, String.Format(" WHERE {0} = @{0}", DFN(DLM.FieldIDs.Checksum))), 1, "DLM_SE", Nothing)
         ' A missing document row is reported to the caller, which shows the message.
         If CInt(deletedCount) = 0 Then Throw New Exception(trans.late(183, "Dokument ist nicht in der Datenbank enthalten."))
 
@@ -739,8 +739,8 @@ Public Class ADO_DB
     End Function
 
     Friend Function Delete(ByVal Row As DataRow, ByVal ask As Integer) As Boolean
-        Dim pfad = Row(DFN(9)).ToString
-        Dim LoeschBerechtigung As DeletePermission = LoeschErlaubnis(Row(DFN(14)).ToString, CInt(Row(DFN(5))))
+        Dim pfad = Row(DFN(DLM.FieldIDs.DocPathAndName)).ToString
+        Dim LoeschBerechtigung As DeletePermission = LoeschErlaubnis(Row(DFN(DLM.FieldIDs.Autor)).ToString, CInt(Row(DFN(5))))
         Dim Deleted_File As Boolean = False
         Dim Deleted_Row As Boolean = False
 
@@ -815,8 +815,8 @@ Public Class ADO_DB
     Private Class RevisionComparer : Implements IComparer
 
         Friend Function Compare(ByVal RowX As Object, ByVal RowY As Object) As Integer
-            Dim RowVnr As String = CType(RowX, DataRow)(DFN(3)).ToString
-            Dim RowVnr2 As String = CType(RowY, DataRow)(DFN(3)).ToString
+            Dim RowVnr As String = CType(RowX, DataRow)(DFN(DLM.FieldIDs.Revision)).ToString
+            Dim RowVnr2 As String = CType(RowY, DataRow)(DFN(DLM.FieldIDs.Revision)).ToString
             Dim Vnr, Vnr2 As Integer
             ' Numbers compare numerically when both parse, e.g. 9 before 10; otherwise as strings.
             If Integer.TryParse(RowVnr, Vnr) And Integer.TryParse(RowVnr2, Vnr2) Then
@@ -833,15 +833,15 @@ Public Class ADO_DB
 
 
     Friend Function GetRevisions(ByVal DoksRow As DataRow) As DataRow()
-        Dim DokName As String = DoksRow.Item(DFN(2)).ToString
-        Dim DokExt As String = DoksRow.Item(DFN(8)).ToString
+        Dim DokName As String = DoksRow.Item(DFN(DLM.FieldIDs.DokBez)).ToString
+        Dim DokExt As String = DoksRow.Item(DFN(DLM.FieldIDs.Erweiterung)).ToString
         ' Names of one character or less after trimming, or "dummy", return no revisions.
         If DokName.Trim.Length > 1 And Not DokName.Equals("dummy") Then
             ' Revisions are rows in the same table with the same name and extension, quotes
             ' doubled, sorted by revision ascending.
-            Dim filter As String = DFN(2) & " = '" & DokName.Replace("'", "''") & "'"
+            Dim filter As String = DFN(DLM.FieldIDs.DokBez) & " = '" & DokName.Replace("'", "''") & "'"
             filter &= " AND "
-            filter &= DFN(8) & " = '" & DokExt.Replace("'", "''") & "'"
+            filter &= DFN(DLM.FieldIDs.Erweiterung) & " = '" & DokExt.Replace("'", "''") & "'"
             Dim revisions As DataRow() = DoksRow.Table.Select(filter)
             If revisions.Length > 1 Then Array.Sort(revisions, New RevisionComparer)
             Return revisions
