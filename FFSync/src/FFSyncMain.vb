@@ -1121,8 +1121,8 @@ Module FFSyncMain
 
         Public Shared Function toUNC(ByVal Filename As String) As String
             If isUNC(Filename) Then Return Filename
-            Dim foo As New Scripting.FileSystemObject
-            For Each Drive As Scripting.Drive In foo.Drives
+            Dim fso As New Scripting.FileSystemObject
+            For Each Drive As Scripting.Drive In fso.Drives
                 ' The first drive whose path prefixes the name is replaced by its share name, and
                 ' one separator is kept. Example: drive S: with share \\srv\data turns S:\x\y.par
                 ' into \\srv\data\x\y.par.
@@ -1140,8 +1140,8 @@ Module FFSyncMain
 
         Public Shared Function toLocal(ByVal Filename As String) As String
             If isUNC(Filename) Then
-                Dim foo As New Scripting.FileSystemObject
-                For Each Drive As Scripting.Drive In foo.Drives
+                Dim fso As New Scripting.FileSystemObject
+                For Each Drive As Scripting.Drive In fso.Drives
                     ' This is the reverse of toUNC: a share prefix is replaced by the drive path.
                     ' A UNC name with no matching drive is returned unchanged.
                     If Not String.IsNullOrEmpty(Drive.ShareName) AndAlso Filename.ToLower.StartsWith(Drive.ShareName.ToLower) Then

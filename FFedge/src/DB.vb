@@ -203,12 +203,12 @@ Module DB
                     Next
                     GlobalDLM.SQLParam(Tables(1), _
                                                "Type", prop.Value.ID)
-                    Dim xxx = GlobalDLM.CreateInsertCommandText(Tables(1))
+                    Dim insertCommand = GlobalDLM.CreateInsertCommandText(Tables(1))
                     GlobalDLM.SQLParam(Tables(1), _
                                     DFN(FieldIDs.Changed), Now)
 
 
-                    GlobalDLM.SQLExecute(xxx, 1, "DLM_SE")
+                    GlobalDLM.SQLExecute(insertCommand, 1, "DLM_SE")
 
 
                 Next
@@ -330,9 +330,9 @@ Module DB
         GlobalDLM.SQLParam(Tables(0), _
                            DFN(FieldIDs.DocAuthor), GlobalDLM.UserName)
 
-        Dim xxx = GlobalDLM.CreateInsertCommandFromSQLParams(Tables(0))
+        Dim insertCommand = GlobalDLM.CreateInsertCommandFromSQLParams(Tables(0))
 
-        GlobalDLM.SQLExecute(xxx, 1, "DLM_SE")
+        GlobalDLM.SQLExecute(insertCommand, 1, "DLM_SE")
 
     End Sub
 

@@ -50,11 +50,11 @@ Friend Class E_Mail
 
         TBAn.Text = EMailAnAlias & " (" & EMailAn & ")"
 
-        Dim doco As MyFileClass = Doc.FileName
-        TBBetreff.Text = Aktion & " " & Path.GetFileName(doco.RealName)
+        Dim docFile As MyFileClass = Doc.FileName
+        TBBetreff.Text = Aktion & " " & Path.GetFileName(docFile.RealName)
 
         EMailBody.Text = DB.trans.Late(862, "Hallo ") & EMailAnAlias & neueZeile & neueZeile
-        EMailBody.Text &= DB.trans.Late(863, "Hier ist ") & doco.RealName & " " & Aktion & neueZeile & neueZeile & neueZeile
+        EMailBody.Text &= DB.trans.Late(863, "Hier ist ") & docFile.RealName & " " & Aktion & neueZeile & neueZeile & neueZeile
         EMailBody.Text &= DB.trans.Late(864, "mit freundlichen") & DB.trans.Late(865, " Grüssen") & neueZeile
         EMailBody.Text &= Environment.UserName & neueZeile
         ' Backs up two characters from the closing line so the caret lands in the blank lines
@@ -81,9 +81,9 @@ Friend Class E_Mail
     Private Function GetMailAddyFromOtherUser(username As String) As String
         If DB.IsDataAvailable(False) Then
             Dim uconf As New ConfigClass
-            Dim vev As String = DB.GlobalDLM.DomainName & username
+            Dim userKey As String = DB.GlobalDLM.DomainName & username
             uconf.Load()
-            Dim mail As String = uconf.AsString(ConfigItem._EMailAddress, vev)
+            Dim mail As String = uconf.AsString(ConfigItem._EMailAddress, userKey)
 
             If mail.Length > 0 Then
                 Return mail

@@ -31,19 +31,19 @@ Public Class Hintergrund
         ' template setting, falling back to the documents template path.
         _NewTemplate = DB.Config.AsString(Configuration.ConfigItem.DokuDateienTemplate, Nothing)
         If _NewTemplate.Length = 0 Then
-            Dim xxx As Object = Nothing
-            _SEApp.GetGlobalParameter(SolidEdgeFramework.ApplicationGlobalConstants.seApplicationGlobalPartTextTemplate, xxx)
-            If CStr(xxx).Length = 0 Then
+            Dim templateFolder As Object = Nothing
+            _SEApp.GetGlobalParameter(SolidEdgeFramework.ApplicationGlobalConstants.seApplicationGlobalPartTextTemplate, templateFolder)
+            If CStr(templateFolder).Length = 0 Then
                 _NewTemplate = _SEApp.Documents.TemplatePath & "\Normal.dft"
             Else
-                _NewTemplate = CStr(xxx) & "\Normal.dft"
+                _NewTemplate = CStr(templateFolder) & "\Normal.dft"
             End If
             ' Without Normal.dft, the prompt is given a *.dft pattern in the same folder instead.
             If Not File.Exists(_NewTemplate) Then
-                If CStr(xxx).Length = 0 Then
+                If CStr(templateFolder).Length = 0 Then
                     _NewTemplate = _SEApp.Documents.TemplatePath & "\*.dft"
                 Else
-                    _NewTemplate = CStr(xxx) & "\*.dft"
+                    _NewTemplate = CStr(templateFolder) & "\*.dft"
                 End If
             End If
         End If

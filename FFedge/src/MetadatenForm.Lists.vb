@@ -248,21 +248,21 @@ Partial Class MetadatenForm
     Private Sub bBenDefRemove_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles bBenDefRemove.Click
         ' Copied first because removing items from the list view changes SelectedItems while it is
         ' being walked.
-        Dim ala As New ArrayList(Me.LVBenDef.SelectedItems)
-        Dim antep As Integer = -1
-        For Each lvi As ListViewItem In ala
-            antep = lvi.Index
+        Dim selectedItems As New ArrayList(Me.LVBenDef.SelectedItems)
+        Dim lastRemovedIndex As Integer = -1
+        For Each lvi As ListViewItem In selectedItems
+            lastRemovedIndex = lvi.Index
             lvi.Remove()
         Next
         ' Selects the item now at the index of the last removed one, or the nearest earlier one.
         ' Example: five items, remove index 4, item 3 gets selected; if the list is empty nothing
         ' is selected.
-        While antep <> -1
-            If antep < LVBenDef.Items.Count Then
-                LVBenDef.Items(antep).Selected = True
+        While lastRemovedIndex <> -1
+            If lastRemovedIndex < LVBenDef.Items.Count Then
+                LVBenDef.Items(lastRemovedIndex).Selected = True
                 Exit While
             End If
-            antep -= 1
+            lastRemovedIndex -= 1
         End While
         BenDefChanged = True
         OfferNewCustomProperty()

@@ -1033,36 +1033,36 @@ Public Class AddToDBForm
             ' Occurrences are summed per path, and the FOP value of the first occurrence is kept.
             ' A member link also counts toward its bare assembly path. For example, a.asm!m1 seen
             ' twice with 2 and 3 occurrences gives a.asm!m1 = 5 and a.asm = 5.
-            Dim EntryNoMember(1) As Integer
+            Dim PathEntry(1) As Integer
             If Collection.ContainsKey(ReplacedPath) Then
-                EntryNoMember = Collection(ReplacedPath)
+                PathEntry = Collection(ReplacedPath)
                 Collection.Remove(ReplacedPath)
-                EntryNoMember(0) = EntryNoMember(0) + document.Occurrences
-                If EntryNoMember(1) <> FOP Then
+                PathEntry(0) = PathEntry(0) + document.Occurrences
+                If PathEntry(1) <> FOP Then
                     Dbg("Info", ReplacedPath & " different FOP - Information")
                 End If
-                Collection.Add(ReplacedPath, EntryNoMember)
+                Collection.Add(ReplacedPath, PathEntry)
             Else
-                EntryNoMember(0) = document.Occurrences
-                EntryNoMember(1) = FOP
-                Collection.Add(ReplacedPath, EntryNoMember)
+                PathEntry(0) = document.Occurrences
+                PathEntry(1) = FOP
+                Collection.Add(ReplacedPath, PathEntry)
             End If
 
             If FastFinderCommons.DLM.isMember(ReplacedPath) Then
                 ReplacedPath = FastFinderCommons.DLM.RemoveMemberName(ReplacedPath)
-                Dim EntryMember(1) As Integer
+                Dim BarePathEntry(1) As Integer
                 If Collection.ContainsKey(ReplacedPath) Then
-                    EntryMember = Collection(ReplacedPath)
+                    BarePathEntry = Collection(ReplacedPath)
                     Collection.Remove(ReplacedPath)
-                    EntryMember(0) = EntryMember(0) + document.Occurrences
-                    If EntryMember(1) <> FOP Then
+                    BarePathEntry(0) = BarePathEntry(0) + document.Occurrences
+                    If BarePathEntry(1) <> FOP Then
                         Dbg("Info", ReplacedPath & " different FOP - Information")
                     End If
-                    Collection.Add(ReplacedPath, EntryMember)
+                    Collection.Add(ReplacedPath, BarePathEntry)
                 Else
-                    EntryMember(0) = document.Occurrences
-                    EntryMember(1) = FOP
-                    Collection.Add(ReplacedPath, EntryMember)
+                    BarePathEntry(0) = document.Occurrences
+                    BarePathEntry(1) = FOP
+                    Collection.Add(ReplacedPath, BarePathEntry)
                 End If
             End If
         Next

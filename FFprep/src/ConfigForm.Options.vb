@@ -282,26 +282,26 @@ Partial Public Class ConfigForm
     Private Sub rbLfdNr_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbLfdNr.Click
 
         ' The dialog is seeded with a fresh naming config of type CurrentLfdNumber.
-        Dim aEB As New DNbyLfdeNrSetup(TempConfig, _dlm, Nothing)
-        Dim nDW As New DateinamenAssiConfigClass(TempConfig)
-        nDW.TypeValue = DateinamenAssiConfigClass.Types.CurrentLfdNumber
-        aEB.DateinamenAssiConfig = nDW
+        Dim setupDialog As New DNbyLfdeNrSetup(TempConfig, _dlm, Nothing)
+        Dim namingConfig As New DateinamenAssiConfigClass(TempConfig)
+        namingConfig.TypeValue = DateinamenAssiConfigClass.Types.CurrentLfdNumber
+        setupDialog.DateinamenAssiConfig = namingConfig
 
-        If aEB.ShowDialog = Windows.Forms.DialogResult.OK Then
-            nDW = aEB.DateinamenAssiConfig
+        If setupDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
+            namingConfig = setupDialog.DateinamenAssiConfig
         End If
 
     End Sub
 
     Private Sub rbProperties_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles rbProperties.Click
 
-        Dim Properties As New DNbyPropertiesSetup(TempConfig, _dlm, Nothing)
-        Dim test As New DateinamenAssiConfigClass(TempConfig)
-        test.TypeValue = DateinamenAssiConfigClass.Types.Properties
-        Properties.DateinamenAssiConfig = test
+        Dim setupDialog As New DNbyPropertiesSetup(TempConfig, _dlm, Nothing)
+        Dim namingConfig As New DateinamenAssiConfigClass(TempConfig)
+        namingConfig.TypeValue = DateinamenAssiConfigClass.Types.Properties
+        setupDialog.DateinamenAssiConfig = namingConfig
 
-        If Properties.ShowDialog = Windows.Forms.DialogResult.OK Then
-            test = Properties.DateinamenAssiConfig
+        If setupDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
+            namingConfig = setupDialog.DateinamenAssiConfig
             ' After OK the group visibility is refreshed, since the dialog may have changed the
             ' naming settings.
             ZeigeLfdNr()

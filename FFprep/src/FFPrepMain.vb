@@ -209,13 +209,13 @@ Partial Public Class FFPrepMain
                         Err("Saving config for DBVersion. Server: " & SQLServerNameOfRegistry & " " & ex.ToString)
                     End Try
                 Else
-                    Dim ternServer As String = Nothing
+                    Dim serverHost As String = Nothing
                     Try
                         ' Only the part before the first slash is shown in the message.
-                        ternServer = TextBoxServer.Text.Split("/"c)(0)
+                        serverHost = TextBoxServer.Text.Split("/"c)(0)
                     Catch ex As Exception
                     End Try
-                    ExceptionBoxForm.ExceptionBox(String.Format(trans.Late(994, "Um die Datenbank erstellen zu können, müssen Sie dieses Programm auf dem Rechner {0} starten"), ternServer), Nothing)
+                    ExceptionBoxForm.ExceptionBox(String.Format(trans.Late(994, "Um die Datenbank erstellen zu können, müssen Sie dieses Programm auf dem Rechner {0} starten"), serverHost), Nothing)
                 End If
             Catch ex As Exception
                 ExceptionBoxForm.ExceptionBox(trans.Late(411, "Unerwarteter Fehler beim Erstellen der Datenbank."), ex)
@@ -1243,7 +1243,7 @@ Partial Public Class FFPrepMain
             Dim iA, iB, iC, iD, iE As Integer
             Dim iHW As Integer
             Dim strHW() As String
-            Dim strB285 As String = ""
+            Dim strBezeichnung As String = ""
 
             Try
                 While (.Read)
@@ -1252,8 +1252,8 @@ Partial Public Class FFPrepMain
                     iC = CType(.Item(DLM.KategorieColumn(DLM.Kategorie.C)), Integer)
                     iD = CType(.Item(DLM.KategorieColumn(DLM.Kategorie.D)), Integer)
                     iE = CType(.Item(DLM.KategorieColumn(DLM.Kategorie.E)), Integer)
-                    strB285 = .Item("Bezeichnung").ToString
-                    If Not (strB285 Is Nothing) Then
+                    strBezeichnung = .Item("Bezeichnung").ToString
+                    If Not (strBezeichnung Is Nothing) Then
                         ' Max-Übereinstimmung ermitteln wegen Aliasnamen
                         iKat = New Integer() {-1, -1, -1, -1, -1}
                         iKat(0) = iA
@@ -1265,7 +1265,7 @@ Partial Public Class FFPrepMain
                         ' Letzten vorbelegten Wert für Aliase nehmen
                         For iHW = 4 To 0 Step -1
                             If iKat(iHW) > -1 Then
-                                strHW(iHW) = strB285
+                                strHW(iHW) = strBezeichnung
                                 Exit For
                             End If
                         Next
@@ -1746,7 +1746,7 @@ Partial Public Class FFPrepMain
     End Sub
 
     Private Sub btnPflichtfelderDefinieren_Click(sender As Object, e As EventArgs)
-        Dim camacanda As New MandatoryFields(trans, theDLM)
-        camacanda.execute()
+        Dim mandatoryFieldsForm As New MandatoryFields(trans, theDLM)
+        mandatoryFieldsForm.execute()
     End Sub
 End Class
