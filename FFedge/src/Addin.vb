@@ -852,7 +852,7 @@ Public Class Addin
                         mywert = Doc.getCustomProperty(F_Dokumentbezeichnung, "")
                         Feldname = F_Dokumentbezeichnung & trans.Late(742, " (Benutzerdefiniert)")
                     Else
-                        Dim cf As FFDocument.SEPropType = CType(Doc(Config.DoKColumnByName(F_Dokumentbezeichnung).DBFieldID), FFDocument.SEPropType)
+                        Dim cf As FFDocument.SEPropType = Doc(Config.DoKColumnByName(F_Dokumentbezeichnung).DBFieldID)
                         ' An entry that maps to no known field counts as missing, and entering
                         ' data in the dialog cannot satisfy it.
                         If cf.FieldID = FastFinderCommons.DLM.FieldIDs.unknown Then

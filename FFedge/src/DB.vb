@@ -111,7 +111,7 @@ Module DB
                             GlobalDLM.SQLParam(Tables(0), DFN(FieldIDs.FileChecksum), MemberFile.Checksum)
                             Dim OldID As Guid = GlobalDLM.SQLExecute("SELECT " & DFN(FieldIDs.DocID) & " FROM " & Tables(0).Name & _
                                                   String.Format(" WHERE {0} = @{0}", DFN(FieldIDs.FileChecksum)), 2, "DLM_SE")
-                            If Not (OldID = Nothing Or OldID.ToString = "00000000-0000-0000-0000-000000000000") Then
+                            If OldID <> Guid.Empty Then
                                 MemberID = OldID
                             End If
                         End If
@@ -347,7 +347,7 @@ Module DB
         Dim SetName As Boolean = False
         ' For .asm files the General set is never searched. SetName stays False, and the value
         ' falls through as DBNull to the type conversion below.
-        If SetNameText.Equals(SEPropertySetNames(SEPropertySetIDs.General)) And DirectCast(doc.FileName, Configuration.MyFileClass).Extension.Equals(".asm") Then
+        If SetNameText.Equals(SEPropertySetNames(SEPropertySetIDs.General)) And doc.FileName.Extension.Equals(".asm") Then
         Else
             For Each set1 As SolidEdgeFramework.Properties In props
                 Dim a As String
@@ -1413,9 +1413,6 @@ Module DB
                         FirstLine = True
                     End If
                 End While
-            Catch ex As Exception
-                Throw
-
             Finally
                 reader.Close()
                 GlobalDLM.SQLExecute("", 6, "DLM_SE")

@@ -185,7 +185,7 @@ Partial Friend Class FFDocument
                     ' Properties of type tillegalOLEDatum are skipped. Any error on one
                     ' property is logged, only that property is dropped, and the loop carries
                     ' on.
-                    If CInt(x.Type) = CustomProperty.tillegalOLEDatum Then
+                    If x.Type = CustomProperty.tillegalOLEDatum Then
                         ' ungültiges Datum übergehen.
                     Else
                         returnValue.Add(x)
@@ -655,7 +655,7 @@ Partial Friend Class FFDocument
                             ' recreated only when the value is not the default: dates other
                             ' than MinValue, numbers other than 0, or True. A default value
                             ' therefore leaves the property absent.
-                            If CInt(prop.Type) <> CustomProperty.tDate Then
+                            If prop.Type <> CustomProperty.tDate Then
                                 Try
                                     If setNameId = FastFinderCommons.DLM.SEPropertySetNameIds.Custom Then
                                         unSet(setName, CStr(id))
@@ -674,7 +674,7 @@ Partial Friend Class FFDocument
                             Catch ex As Exception
                                 doubleValue = 0.0
                             End Try
-                            If CInt(prop.Type) <> CustomProperty.tNumber AndAlso CInt(prop.Type) <> CustomProperty.tNumber1 Then
+                            If prop.Type <> CustomProperty.tNumber AndAlso prop.Type <> CustomProperty.tNumber1 Then
                                 Try
                                     If setNameId = FastFinderCommons.DLM.SEPropertySetNameIds.Custom Then
                                         unSet(setName, CStr(id))
@@ -695,7 +695,7 @@ Partial Friend Class FFDocument
                             End Try
                             ' Int columns are also checked against tNumber, so an integer
                             ' field stored as that number type is not rewritten.
-                            If CInt(prop.Type) <> CustomProperty.tNumber Then
+                            If prop.Type <> CustomProperty.tNumber Then
                                 Try
                                     If setNameId = FastFinderCommons.DLM.SEPropertySetNameIds.Custom Then
                                         unSet(setName, CStr(id))
@@ -714,7 +714,7 @@ Partial Friend Class FFDocument
                             Catch ex As Exception
                                 boolValue = False
                             End Try
-                            If CInt(prop.Type) <> CustomProperty.tBoolean Then
+                            If prop.Type <> CustomProperty.tBoolean Then
                                 Try
                                     If setNameId = FastFinderCommons.DLM.SEPropertySetNameIds.Custom Then
                                         unSet(setName, CStr(id))

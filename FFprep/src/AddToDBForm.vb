@@ -1003,7 +1003,7 @@ Public Class AddToDBForm
                 End If
             Next
             Dim FOP As Integer
-            Dim Resulto As Integer = document.IsDocumentFOP(FOP)
+            document.IsDocumentFOP(FOP)
 
             'bei dft ohne ableitung gibt document zb Teapot.par zurück. Das ist nicht richtig
             Dim ReplacedPathNoMember As String = FastFinderCommons.DLM.RemoveMemberName(ReplacedPath)

@@ -524,7 +524,7 @@ Partial Public Class ConfigForm
     ''' <param name="CI">Configuration object</param>
     Private Sub AssignNumericalUpDown(ByVal NumericUpDown As NumericUpDown, ByVal CI As ConfigItem)
         ' NUPDTextLength keeps its designer range, so a stored value outside it throws here.
-        NumericUpDown.Value = CInt(TempConfig.AsInteger(CI, ""))
+        NumericUpDown.Value = TempConfig.AsInteger(CI, "")
         NumericUpDown.Tag = CI
         AddHandler NumericUpDown.ValueChanged, AddressOf NumericalUpDown_Changed
     End Sub

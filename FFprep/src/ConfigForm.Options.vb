@@ -114,10 +114,7 @@ Partial Public Class ConfigForm
                                 Dim NowLokal As String = trans.Language
                                 trans.Language = TempConfig.AsString(ConfigItem.GUI_SPRACHE, benutzer)
                                 ' holt sich die konfigurierte sprache, würde nach auführen von load für jeden benutzer infrage. langsam, wäre aber am "exaktesten"
-                                Dim FLI As Integer = 10
-                                ' The initial 10 is always overwritten by the lookup.
-                                FLI = FastFinderCommons.DLM.tID(ftID)
-                                Spalte.UserFriendlyName = trans.Late(FLI, "can not happen")
+                                Spalte.UserFriendlyName = trans.Late(FastFinderCommons.DLM.tID(ftID), "can not happen")
                                 trans.Language = NowLokal
                                 ' die Sprache war ja vor dem Versuch eine Übersetzung zu finden (schneller) bestimmt worden
                             End If
@@ -287,9 +284,7 @@ Partial Public Class ConfigForm
         namingConfig.TypeValue = DateinamenAssiConfigClass.Types.CurrentLfdNumber
         setupDialog.DateinamenAssiConfig = namingConfig
 
-        If setupDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
-            namingConfig = setupDialog.DateinamenAssiConfig
-        End If
+        setupDialog.ShowDialog()
 
     End Sub
 
@@ -301,7 +296,6 @@ Partial Public Class ConfigForm
         setupDialog.DateinamenAssiConfig = namingConfig
 
         If setupDialog.ShowDialog = Windows.Forms.DialogResult.OK Then
-            namingConfig = setupDialog.DateinamenAssiConfig
             ' After OK the group visibility is refreshed, since the dialog may have changed the
             ' naming settings.
             ZeigeLfdNr()

@@ -436,8 +436,8 @@ Partial Public Class FFPrepMain
                 Dim strBlattformat As String = ""
                 Try : strBlattformat = CType(mydatareader.GetValue(1), String) : Catch : End Try
                 theDLM.SQLParam(DLM.Tables(11), "Blattformat", strBlattformat)
-                theDLM.SQLParam(DLM.Tables(11), "VersatzX", CType(mydatareader.GetDouble(2), Double))
-                theDLM.SQLParam(DLM.Tables(11), "VersatzY", CType(mydatareader.GetDouble(3), Double))
+                theDLM.SQLParam(DLM.Tables(11), "VersatzX", mydatareader.GetDouble(2))
+                theDLM.SQLParam(DLM.Tables(11), "VersatzY", mydatareader.GetDouble(3))
                 ' Only the first 63 characters are kept.
                 theDLM.SQLParam(DLM.Tables(11), "Schriftkopftabelle", Strings.Left(CType(mydatareader.GetValue(4), String), 63))
                 Dim strSQLBlattformat As String = theDLM.CreateInsertCommandText(DLM.Tables(11))

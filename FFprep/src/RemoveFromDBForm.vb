@@ -217,8 +217,6 @@ Public Class RemoveFromDBForm
                         End If
                     End If
                 End While
-            Catch ex As Exception
-                Throw
             Finally
                 dr.Close()
                 _dlm.SQLExecute("", 6, "DLM_SE", Nothing)
@@ -236,8 +234,6 @@ Public Class RemoveFromDBForm
                         End If
                     End If
                 End While
-            Catch ex As Exception
-                Throw
             Finally
                 dr.Close()
                 _dlm.SQLExecute("", 6, "DLM_SE", Nothing)
@@ -402,7 +398,7 @@ Public Class RemoveFromDBForm
         ' path (member name stripped) is deleted, not just one entry. Single quotes are doubled so
         ' the value stays inside the SQL literal.
         Dim sql As String = "DELETE FROM " & DLM.Tables(DLM.ATab.SolidEdgeDocuments).Name _
-                              & " WHERE " & DLM.DFN(DLM.ACol.Checksum) & " LIKE '" & CStr(DLM.Checksum(DLM.RemoveMemberName(PathAndName))).Replace("'", "''") & "%'"
+                              & " WHERE " & DLM.DFN(DLM.ACol.Checksum) & " LIKE '" & DLM.Checksum(DLM.RemoveMemberName(PathAndName)).Replace("'", "''") & "%'"
         Try
             _dlm.SQLExecute(sql, 1, "DLM_SE", Nothing)
         Catch ex As Exception
