@@ -145,13 +145,13 @@ Module DB
             GlobalDLM.SQLParam(Tables(0), DFN(FieldIDs.SavedVersion), Doc.SEDocument.CreatedVersion.Split(".")(0))
             GlobalDLM.SQLParam(Tables(0), DFN(FieldIDs.IntVersion), SEVersion)
 
-            ' This stays Nothing except for a part document with family members, which gets 2.
+            ' This stays FopStatusUnknown (0) except for a part document with family members, which gets FOPMasterDocument (2).
             ' Sync part documents are not checked.
-            Dim FOPStatus As RevisionManager.DocFOPStatus = Nothing
+            Dim FOPStatus As RevisionManager.DocFOPStatus = RevisionManager.DocFOPStatus.FopStatusUnknown
             If Doc.SEDocument.Type = SolidEdgeFramework.DocumentTypeConstants.igPartDocument Then
                 Dim PartDoc As SolidEdgePart.PartDocument = Doc.SEDocument
                 If PartDoc.FamilyMembers.Count > 0 Then
-                    FOPStatus = 2
+                    FOPStatus = RevisionManager.DocFOPStatus.FOPMasterDocument
                 End If
             End If
             GlobalDLM.SQLParam(Tables(0), DFN(FieldIDs.FOPStatus), FOPStatus)

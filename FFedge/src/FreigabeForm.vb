@@ -61,13 +61,13 @@ Friend Class FreigabeForm
             Select Case value
                 ' Status 0 and unlisted values select index 0, which holds "3" when "0" was not
                 ' added.
-                Case 0
+                Case DocumentStatus.igStatusAvailable
                     ComboBox1.SelectedIndex = 0
-                Case 3
+                Case DocumentStatus.igStatusReleased
                     ComboBox1.SelectedIndex = 1 - offset
-                Case 4
+                Case DocumentStatus.igStatusBaselined
                     ComboBox1.SelectedIndex = 2 - offset
-                Case 5
+                Case DocumentStatus.igStatusObsolete
                     ComboBox1.SelectedIndex = 3 - offset
                 Case Else
                     ComboBox1.SelectedIndex = 0
