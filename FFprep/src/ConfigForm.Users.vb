@@ -440,7 +440,6 @@ Partial Class ConfigForm
 		SetAnwenderPermissions()
 	End Sub
 
-	'&FF-14
 	Private Sub CBAnwMayKat_CheckedChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles CBAnwMayKat.CheckedChanged
 		' Clearing KatALL before saving keeps the rule that KatALL implies MayKat. KatALL's own
 		' handler fires and saves as well.
@@ -472,7 +471,6 @@ Partial Class ConfigForm
 		End If
 		SetAnwenderPermissions()
 	End Sub
-	'&FF-14
 
 	Private Sub SetPrueferPermissions()
 		' Same guard and own-entry rule as SetAnwenderPermissions.
