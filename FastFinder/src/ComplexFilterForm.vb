@@ -617,22 +617,21 @@ Friend Class ComplexFilterForm
                 If GetType(FilterCombinator).IsInstanceOfType(Sel.Parent.Tag) Then
                     Dim parentnode As FilterCombinator = CType(Sel.Parent.Tag, FilterCombinator)
 
-                    Dim lacelindex As Integer = parentnode.Filters.IndexOf(Sel.Tag)
+                    Dim filterIndex As Integer = parentnode.Filters.IndexOf(Sel.Tag)
                     parentnode.Filters.Remove(Sel.Tag)
-                    parentnode.Filters.Insert(lacelindex, firstfilter)
+                    parentnode.Filters.Insert(filterIndex, firstfilter)
                 ElseIf GetType(FilterNegation).IsInstanceOfType(Sel.Parent.Tag) Then
                     Dim parentnode As FilterNegation = CType(Sel.Parent.Tag, FilterNegation)
                     parentnode.Filter = firstfilter
                 End If
             End If
 
-            Dim lacel As Integer = subnodes.IndexOf(Sel)
+            Dim nodeIndex As Integer = subnodes.IndexOf(Sel)
 
-            Dim OldParent As TreeNode = Sel
             Me.TreeView1.SelectedNode = Nothing
 
             subnodes.Remove(Sel)
-            subnodes.Insert(lacel, newnode)
+            subnodes.Insert(nodeIndex, newnode)
             newnode.Nodes.Insert(0, Sel)
 
             Me.TreeView1.SelectedNode = Sel

@@ -199,19 +199,19 @@ Friend Class KategorieFilter
 
     Private Sub RememberOldSelection()
 
-        Dim oldold As String = OldSelection
+        Dim previousSelection As String = OldSelection
 
         If TreeView1.SelectedNode IsNot Nothing Then
             OldSelection = TreeView1.SelectedNode.Text
-            Dim ac As TreeNode = TreeView1.SelectedNode.Parent
-            Do While ac IsNot Nothing
-                OldSelection = ac.Text & "\" & OldSelection
-                ac = ac.Parent
+            Dim ancestor As TreeNode = TreeView1.SelectedNode.Parent
+            Do While ancestor IsNot Nothing
+                OldSelection = ancestor.Text & "\" & OldSelection
+                ancestor = ancestor.Parent
             Loop
         End If
 
         ' A selected root keeps the earlier path instead of replacing it.
-        If OldSelection = Root.Text Then OldSelection = oldold
+        If OldSelection = Root.Text Then OldSelection = previousSelection
     End Sub
 
     Private Sub RebuildOldSelection()

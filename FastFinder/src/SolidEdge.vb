@@ -78,7 +78,7 @@ Module SolidEdge
             End While
 
             ' Both the application and its active window are checked, since either may be in state
-            ' 1. Each is set to 0, the value Open1 writes as FormWindowState.Normal.
+            ' 1. Each is set to 0, the value OpenWithSendKeys writes as FormWindowState.Normal.
             state = app.WindowState
             If state = 1 Then
                 app.WindowState = 0
@@ -415,7 +415,7 @@ Module SolidEdge
     ''' <summary>
     ''' Öffnet Dokument mit Sendkeys
     ''' </summary>
-    Friend Sub Open1(ByVal Row As DataRow)
+    Friend Sub OpenWithSendKeys(ByVal Row As DataRow)
         Dim app As Object = Configuration.StartSE()
         Dim StrFilename As String = Row(DLM.DFN(DLM.Documents.DocumentName)).ToString
         Dim state As Integer
