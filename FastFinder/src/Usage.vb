@@ -296,9 +296,8 @@ Public Class Usage
 
     Private Function FillNode(ByVal Root As TreeNode, ByVal DoksRow As DataRow) As List(Of String)
         Dim keys As List(Of String)
-        ' The LocalFiletimeWoOffset field is used as the local file path here and at 672. A
-        ' missing file paints the node tomato before the colours are saved in NodeData.
-        If IO.File.Exists(FastFinderCommons.DLM.RemoveMemberName(DoksRow.Item(FastFinderCommons.DLM.DFN(FastFinderCommons.DLM.FieldIDs.LocalFiletimeWoOffset)).ToString)) Then
+        ' A missing file paints the node tomato before the colours are saved in NodeData.
+        If IO.File.Exists(FastFinderCommons.DLM.RemoveMemberName(DoksRow.Item(FastFinderCommons.DLM.DFN(FastFinderCommons.DLM.FieldIDs.FullPath)).ToString)) Then
         Else
             Root.BackColor = Color.Tomato
             Root.ForeColor = SystemColors.HighlightText
@@ -326,7 +325,7 @@ Public Class Usage
 
     Private Function FillNodeWithRevisions(ByVal Root As TreeNode, ByVal DoksRow As DataRow) As List(Of String)()
         Dim keys(1) As List(Of String)
-        If IO.File.Exists(FastFinderCommons.DLM.RemoveMemberName(DoksRow.Item(FastFinderCommons.DLM.DFN(FastFinderCommons.DLM.FieldIDs.LocalFiletimeWoOffset)).ToString)) Then
+        If IO.File.Exists(FastFinderCommons.DLM.RemoveMemberName(DoksRow.Item(FastFinderCommons.DLM.DFN(FastFinderCommons.DLM.FieldIDs.FullPath)).ToString)) Then
         Else
             Root.BackColor = Color.Tomato
             Root.ForeColor = SystemColors.HighlightText
@@ -606,7 +605,7 @@ Public Class Usage
                     If SQL_SaveInstance Is Nothing Then SQL_SaveInstance = New SQL_Save(Nothing)
                     ' DoksRow here is the field dictionary built above, indexed by field id, not
                     ' the DataRow.
-                    Dim fn = IO.Path.GetDirectoryName(DoksRow(FastFinderCommons.DLM.FieldIDs.LocalFiletimeWoOffset)) & IO.Path.DirectorySeparatorChar & NewBennenung & IO.Path.GetExtension(Name)
+                    Dim fn = IO.Path.GetDirectoryName(DoksRow(FastFinderCommons.DLM.FieldIDs.FullPath)) & IO.Path.DirectorySeparatorChar & NewBennenung & IO.Path.GetExtension(Name)
                     SQL_SaveInstance.SaveReservationToDB(New FastFinderCommons.Configuration.MyFileClass(fn, Main.Config.AsString(FastFinderCommons.Configuration.ConfigItem.md5_ChksAlgorithm, Nothing), False))
                 End If
             Else
@@ -616,7 +615,7 @@ Public Class Usage
                     If NumberOfFilesToRename = 0 Then RaiseEvent XableKopie(True)
                 End If
                 e.Node.Text = NodeName(CType(e.Node.Tag, NodeData).DoksRow)
-                If IO.File.Exists(FastFinderCommons.DLM.RemoveMemberName(OldRow.Item(FastFinderCommons.DLM.DFN(FastFinderCommons.DLM.FieldIDs.LocalFiletimeWoOffset)).ToString)) Then
+                If IO.File.Exists(FastFinderCommons.DLM.RemoveMemberName(OldRow.Item(FastFinderCommons.DLM.DFN(FastFinderCommons.DLM.FieldIDs.FullPath)).ToString)) Then
                     e.Node.BackColor = TreeView1.BackColor
                     e.Node.ForeColor = TreeView1.ForeColor
                 Else

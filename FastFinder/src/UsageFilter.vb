@@ -263,10 +263,10 @@ Friend Class UsageFilter
         Return row(DLM.DFN(DLM.FieldIDs.KnotenName)).ToString
     End Function
     Private Function FillNode(ByVal Root As TreeNode, ByVal DoksRow As DataRow) As List(Of String)
-        Dim Dateiname As String = DoksRow(DLM.DFN(DLM.FieldIDs.DruckDatei)).ToString
+        Dim Dateiname As String = DoksRow(DLM.DFN(DLM.FieldIDs.FullPath)).ToString
         If System.IO.File.Exists(Dateiname) Then
         Else
-            ' The print file is missing on disk, so the node is highlighted.
+            ' The file is missing on disk, so the node is highlighted.
             Root.BackColor = System.Drawing.Color.Tomato
             Root.ForeColor = System.Drawing.SystemColors.HighlightText
         End If
@@ -294,7 +294,7 @@ Friend Class UsageFilter
     ''' </summary>
     ''' <returns>1. Liste Knotennamen, 2. Liste der TeileNr</returns>
     Private Function FillNodeWithRevisions(ByVal Root As TreeNode, ByVal DoksRow As DataRow) As List(Of String)()
-        Dim Dateiname As String = DoksRow(DLM.DFN(DLM.FieldIDs.DruckDatei)).ToString
+        Dim Dateiname As String = DoksRow(DLM.DFN(DLM.FieldIDs.FullPath)).ToString
         If System.IO.File.Exists(Dateiname) Then
         Else
             Root.BackColor = System.Drawing.Color.Tomato
@@ -387,7 +387,7 @@ Friend Class UsageFilter
         Dim Dateiname As String
         Try
             DokArt = row(DLM.DFN(DLM.FieldIDs.DokumentArt)).ToString
-            Dateiname = row(DLM.DFN(DLM.FieldIDs.DruckDatei)).ToString
+            Dateiname = row(DLM.DFN(DLM.FieldIDs.FullPath)).ToString
         Catch ex As Exception
             Return DokGruppenTypes.Parts
         End Try
@@ -654,10 +654,10 @@ Friend Class UsageFilter
                     If Reservation Is Nothing Then
                         Reservation = New SQL_Save(Nothing)
                     End If
-                    ' Example: DruckDatei "C:\p\a.pdf", original name "a.asm" and new name "b"
-                    ' give "C:\p\b.asm", so the folder comes from DruckDatei and the extension
+                    ' Example: FullPath "C:\p\a.pdf", original name "a.asm" and new name "b"
+                    ' give "C:\p\b.asm", so the folder comes from FullPath and the extension
                     ' from the original name.
-                    Dim newFilename As String = Path.GetDirectoryName(alleDoks(DLM.FieldIDs.DruckDatei)) + "\" + newName + System.IO.Path.GetExtension(OrigName)
+                    Dim newFilename As String = Path.GetDirectoryName(alleDoks(DLM.FieldIDs.FullPath)) + "\" + newName + System.IO.Path.GetExtension(OrigName)
                     Reservation.SaveReservationToDB(newFilename)
                 End If
             Else
@@ -668,7 +668,7 @@ Friend Class UsageFilter
                     End If
                 End If
                 e.Node.Text = NodeName(DirectCast(e.Node.Tag, NodeData).DoksRow)
-                If System.IO.File.Exists(row(DLM.DFN(DLM.FieldIDs.DruckDatei)).ToString) Then
+                If System.IO.File.Exists(row(DLM.DFN(DLM.FieldIDs.FullPath)).ToString) Then
                     e.Node.BackColor = TreeView1.BackColor
                     e.Node.ForeColor = TreeView1.ForeColor
                 Else
