@@ -1147,7 +1147,7 @@ Public Class MainViewControl
                             FC = CType(_CurrentFilter, FilterCombinator)
 
                             FI = CType(FC.Filters(0), FilterIn)
-                            R = CType(FI.Filters, Generic.List(Of String))
+                            R = FI.Filters
                             isSetVerbauteRevision = True
                             isVerbauteRevision = R.Contains(CurrentFileName)
                         End If
@@ -1206,8 +1206,8 @@ Public Class MainViewControl
                 rowView = CType(Row(0).DataBoundItem, DataRowView)
                 Dim myRow As DataRow = rowView.Row
                 Dim Value As Object = myRow(currentGrid.Columns(e.ColumnIndex).DataPropertyName)
-                e.Value = String.Format(CType(T, DataGridViewColumn).DefaultCellStyle.FormatProvider, _
-                   CType(T, DataGridViewColumn).DefaultCellStyle.Format, Value)
+                e.Value = String.Format(T.DefaultCellStyle.FormatProvider, _
+                   T.DefaultCellStyle.Format, Value)
             End If
         End If
 

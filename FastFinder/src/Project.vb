@@ -270,7 +270,7 @@ Public Class Project
 
             If listOfCopiedFiles.ContainsKey(srcVBRelation.ToLower) Then
                 ' Already copied: only the link is pointed to the earlier copy.
-                Dim jj As Integer = revisionManagerDocument.Replace(listOfCopiedFiles.Item(srcVBRelation.ToLower))
+                revisionManagerDocument.Replace(listOfCopiedFiles.Item(srcVBRelation.ToLower))
 
                 RaiseEvent Copying(srcVBRelation, trans.late(1064, " --> wurde schon kopiert"))
                 Return listOfCopiedFiles.Item(srcVBRelation.ToLower)

@@ -392,10 +392,9 @@ Public Class SEProperties
                 End If
             Case SqlDbType.DateTime
                 If IsDate(val) Then
-                    Dim xx As Date = val
                     ' A date before 1753 is outside the SQL Server datetime range and is stored as
                     ' DBNull.
-                    If xx.Year < 1753 Then val = Nothing
+                    If CDate(val).Year < 1753 Then val = Nothing
                 Else
                     val = Nothing
                 End If

@@ -357,7 +357,7 @@ Partial Public Class SearchPanel
     Private Sub FieldSelector_SelectedValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles FieldSelector.SelectedValueChanged
         With CType(sender, ComboBox)
             If Not .SelectedItem Is Nothing Then
-                AddFilter(CType(CType(.SelectedItem, FilterField), Filter).Copy)
+                AddFilter(CType(.SelectedItem, FilterField).Copy)
                 ' Resetting to -1 raises SelectedValueChanged again with no SelectedItem, which
                 ' the check above turns into a no-op. It also lets the same field be picked again.
                 .SelectedIndex = -1
