@@ -369,7 +369,7 @@ Module SolidEdge
 
             ' Status 1 blocks opening when StatusBez names another user, unless
             ' ErlaubeMehrfachEditieren is 2 or 3. An empty StatusBez never blocks.
-            If StatusNr = 1 Then
+            If StatusNr = SolidEdgeConstants.DocumentStatus.igStatusInWork Then
                 If StatusBez.Length > 0 Then
                     Select Case Config.AsInteger(Configuration.ConfigItem.ErlaubeMehrfachEditieren)
                         Case 2, 3
@@ -383,7 +383,7 @@ Module SolidEdge
                             End If
                     End Select
                 End If
-            ElseIf StatusNr = 2 Then
+            ElseIf StatusNr = SolidEdgeConstants.DocumentStatus.igStatusInReview Then
                 ' Status 2 checks the checkout user, without the marker, instead of StatusBez. An
                 ' empty or unreadable checkout user never blocks.
                 If strWho.Length > 0 Then
