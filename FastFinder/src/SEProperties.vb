@@ -289,10 +289,10 @@ Public Class SEProperties
                                                 Case 2
                                                     Dim i2 As Integer = oProp.Value
                                                     sFileProperty.Value = i2
-                                                Case 3
+                                                Case DLM.cBenTypeIDs.Int
                                                     Dim d As Double = oProp.Value
                                                     sFileProperty.Value = d
-                                                Case 64
+                                                Case DLM.cBenTypeIDs.DateTime
                                                     Dim dt As Date
                                                     If IsDate(oProp.Value) Then
                                                         dt = oProp.Value
@@ -305,10 +305,10 @@ Public Class SEProperties
                                                         dt = Nothing
                                                     End If
                                                     sFileProperty.Value = dt
-                                                Case 11
+                                                Case DLM.cBenTypeIDs.Bool
                                                     Dim b As Boolean = oProp.Value
                                                     sFileProperty.Value = b
-                                                Case 31
+                                                Case DLM.cBenTypeIDs.String
                                                     Dim s As String = oProp.Value.ToString
                                                     sFileProperty.Value = s
                                             End Select
