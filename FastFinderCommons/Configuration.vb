@@ -106,6 +106,17 @@ Partial Public Module Configuration
         Return Array.IndexOf({".par", ".psm", ".pwd", ".asm", ".dft"}, ext) >= 0
     End Function
 
+    ''' <summary>
+    ''' True when Extension (without the dot) equals a whole entry of a configured extension list
+    ''' such as "doc; txt": "doc" does not match a list that holds only "docx".
+    ''' </summary>
+    Public Function ListHasExtension(List As String, Extension As String) As Boolean
+        For Each Item As String In System.Text.RegularExpressions.Regex.Split(List.ToLower, "[^\p{L}\p{N}_-]+")
+            If Item.Length > 0 AndAlso Item = Extension Then Return True
+        Next
+        Return False
+    End Function
+
     ''' <summary>The running Solid Edge, started when none runs.</summary>
     Public Function StartSE() As Object
         Dim app As Object

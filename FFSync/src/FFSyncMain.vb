@@ -299,13 +299,6 @@ Module FFSyncMain
         Return False
     End Function
 
-    Private Function ListHasExtension(List As String, Extension As String) As Boolean
-        For Each Item As String In System.Text.RegularExpressions.Regex.Split(List.ToLower, "[^\p{L}\p{N}_-]+")
-            If Item.Length > 0 AndAlso Item = Extension Then Return True
-        Next
-        Return False
-    End Function
-
     Private SEVersion As Integer = 0
 
     Private CustomProperties As Generic.Dictionary(Of String, SEFileProperty) = Nothing

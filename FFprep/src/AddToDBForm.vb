@@ -304,13 +304,6 @@ Public Class AddToDBForm
         Return False
     End Function
 
-    Private Shared Function ListHasExtension(List As String, Extension As String) As Boolean
-        For Each Item As String In System.Text.RegularExpressions.Regex.Split(List.ToLower, "[^\p{L}\p{N}_-]+")
-            If Item.Length > 0 AndAlso Item = Extension Then Return True
-        Next
-        Return False
-    End Function
-
     Private Sub AddFolderToSelection(Path As String, IncludeSubFolders As Boolean, TargetPathForImport As String, ImportMethod As IMethod)
         ' A folder path over 248 characters is skipped along with all of its subfolders.
         If Path.Length > 248 Then
