@@ -1396,22 +1396,17 @@ Module DB
             GlobalDLM.SQLParam(DLM.Tables(0), DLM.DFN(FieldIDs.DokBez), sDokuBez)
             GlobalDLM.SQLParam(DLM.Tables(0), DLM.DFN(FieldIDs.DocExtension), sTyp)
             reader = GlobalDLM.SQLExecute(sSQL, 3, "DLM_SE")
-            Dim FirstLine As Boolean = True
             Try
                 While reader.Read()
-                    If FirstLine = True Then
-                        Dim g1 As String = DLM.getString(reader(DLM.DFN(FieldIDs.DocRevision)), "")
-                        ' A missing revision date becomes Date.MinValue before it is
-                        ' formatted.
-                        Dim dauer As Date = DLM.getDate(reader(DLM.DFN(FieldIDs.RevDate)), Date.MinValue)
-                        Dim g2 As String = (New FFDocument.SEPropType(dauer, Config.DokColumnByFieldID(FieldIDs.RevDate))).asString
-                        Dim g3 As String = DLM.getString(reader(DLM.DFN(FieldIDs.RevArtikelNummer)), "")
-                        Dim g4 As String = DLM.getString(reader(DLM.DFN(FieldIDs.RevTitel)), "")
+                    Dim g1 As String = DLM.getString(reader(DLM.DFN(FieldIDs.DocRevision)), "")
+                    ' A missing revision date becomes Date.MinValue before it is
+                    ' formatted.
+                    Dim dauer As Date = DLM.getDate(reader(DLM.DFN(FieldIDs.RevDate)), Date.MinValue)
+                    Dim g2 As String = (New FFDocument.SEPropType(dauer, Config.DokColumnByFieldID(FieldIDs.RevDate))).asString
+                    Dim g3 As String = DLM.getString(reader(DLM.DFN(FieldIDs.RevArtikelNummer)), "")
+                    Dim g4 As String = DLM.getString(reader(DLM.DFN(FieldIDs.RevTitel)), "")
 
-                        Felder.Add(New String() {g1, g2, g3, g4})
-                    Else
-                        FirstLine = True
-                    End If
+                    Felder.Add(New String() {g1, g2, g3, g4})
                 End While
             Finally
                 reader.Close()

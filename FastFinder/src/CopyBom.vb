@@ -1400,20 +1400,15 @@ Public Class CopyBom
             GlobalDLM.SQLParam(Tables(0), DFN(DLM.FieldIDs.DocNumber), sDokuBez)
             GlobalDLM.SQLParam(Tables(0), DFN(DLM.FieldIDs.Erweiterung), sErweiterung)
             Dim r As SqlClient.SqlDataReader = GlobalDLM.SQLExecute(sSQL, 3, "DLM_SE")
-            Dim first As Boolean = True
             Try
                 While r.Read
-                    If first Then
-                        Dim sRevision As String = DLM.getString(r.Item(DFN(DLM.FieldIDs.Revision)), "")
-                        Dim dDateCreated As Date = DLM.getDate(r.Item(DFN(DLM.FieldIDs.ChangeDate)), Nothing)
-                        Dim sDateCreated As String = dDateCreated.ToString
-                        Dim sChangedBy As String = DLM.getString(r.Item(DFN(DLM.FieldIDs.ChangedBy)), "")
-                        Dim sChanges As String = DLM.getString(r.Item(DFN(DLM.FieldIDs.Changes)), "")
+                    Dim sRevision As String = DLM.getString(r.Item(DFN(DLM.FieldIDs.Revision)), "")
+                    Dim dDateCreated As Date = DLM.getDate(r.Item(DFN(DLM.FieldIDs.ChangeDate)), Nothing)
+                    Dim sDateCreated As String = dDateCreated.ToString
+                    Dim sChangedBy As String = DLM.getString(r.Item(DFN(DLM.FieldIDs.ChangedBy)), "")
+                    Dim sChanges As String = DLM.getString(r.Item(DFN(DLM.FieldIDs.Changes)), "")
 
-                        FF_Revision_CV.Add(New String() {sRevision, sDateCreated, sChangedBy, sChanges})
-                    Else
-                        first = True
-                    End If
+                    FF_Revision_CV.Add(New String() {sRevision, sDateCreated, sChangedBy, sChanges})
                 End While
             Catch ex As Exception
             Finally
