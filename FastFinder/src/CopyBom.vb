@@ -1242,11 +1242,11 @@ Public Class CopyBom
                     ' separator and the new revision. For example, "Welle-B" with revision "B" and
                     ' separator "-" becomes "Welle", then "Welle-C". A name that does not end in
                     ' the separator and the revision only gets the suffix: "Welle" becomes "Welle-C".
+                    Dim sTrenn As String = Config.AsString(FastFinderCommons.Configuration.ConfigItem.SignSeparatorFileName)
                     If sOrigRevBez.Length > 0 Then
-                        Dim sTrenn As String = Config.AsString(FastFinderCommons.Configuration.ConfigItem.SignSeparatorFileName)
                         If DestinationFileNameNoExtMember.EndsWith(sTrenn & sOrigRevBez) Then DestinationFileNameNoExtMember = DestinationFileNameNoExtMember.Substring(0, DestinationFileNameNoExtMember.Length - sOrigRevBez.Length - sTrenn.Length) ' Das Trennzeichen fehlt
                     End If
-                    DestinationFileNameNoExtMember &= Config.AsString(FastFinderCommons.Configuration.ConfigItem.SignSeparatorFileName) & NewRevision
+                    DestinationFileNameNoExtMember &= sTrenn & NewRevision
                 End If
             Case Possibilities.newProject
                 ' wenn nur ausgewählte Dateien kopieren, dann wurden die Dateinamen schon geändert. Target = gleiche Properties => gleiche Dateiname, Dateiname existiert schon => abbruch

@@ -665,12 +665,11 @@ Public Class Project
                 Else
                     ' Strips the old revision and the separator before it. With the
                     ' configured separator "_", "1234_B" with new revision "C" gives "1234_C".
+                    Dim sTrenn As String = Config.AsString(FastFinderCommons.Configuration.ConfigItem.old__ct)
                     If seRevision.Length > 0 Then
-                        Dim sTrenn As String = Config.AsString(FastFinderCommons.Configuration.ConfigItem.old__ct)
-                        Dim a As Boolean = Filename.EndsWith(sTrenn & seRevision)
-                        If a Then Filename = Filename.Substring(0, Filename.Length - seRevision.Length - sTrenn.Length)
+                        If Filename.EndsWith(sTrenn & seRevision) Then Filename = Filename.Substring(0, Filename.Length - seRevision.Length - sTrenn.Length)
                     End If
-                    Filename = Filename & Config.AsString(FastFinderCommons.Configuration.ConfigItem.old__ct) & sNewRevNr
+                    Filename = Filename & sTrenn & sNewRevNr
                 End If
 
             Case Possibilities.newProject
