@@ -100,8 +100,6 @@ Public Class Export
                     enc = New System.Text.UTF32Encoding(True, True)
                 ElseIf bom(0) = &H2B And bom(1) = &H2F And bom(2) = &H76 Then
                     enc = System.Text.Encoding.UTF7
-                ElseIf bom(0) = &HFE And bom(1) = &HFF Then
-                    enc = System.Text.Encoding.GetEncoding(1201)
                 ElseIf bom(0) = &HFF And bom(1) = &HFE Then
                     enc = System.Text.Encoding.GetEncoding(1200)
                 End If
