@@ -466,9 +466,11 @@ Friend Class ComplexFilterForm
         Try
             Dim NL As TreeNodeCollection
             Dim SelIndex As Integer
+            ' Placeholder nodes carry no filter; only the real children count below.
+            Dim realChildren As List(Of TreeNode) = Sel.Nodes.Cast(Of TreeNode)().Where(Function(n) Not n.Tag Is Nothing).ToList()
             If Sel.Parent Is Nothing Then
                 ' Several real children cannot all become the single root, so the node stays.
-                If Sel.Nodes.Cast(Of TreeNode)().Count(Function(n) Not n.Tag Is Nothing) > 1 Then Return
+                If realChildren.Count > 1 Then Return
                 NL = Sel.TreeView.Nodes
             Else
                 NL = Sel.Parent.Nodes
@@ -485,9 +487,8 @@ Friend Class ComplexFilterForm
                     Next
                     parentnode.Filters.Remove(Sel.Tag)
                 ElseIf GetType(FilterNegation).IsInstanceOfType(Sel.Parent.Tag) Then
-                    ' Only real children are counted. Without one, the NOT has no operand left and
-                    ' is removed together with the node.
-                    Dim realChildren As List(Of TreeNode) = Sel.Nodes.Cast(Of TreeNode)().Where(Function(n) Not n.Tag Is Nothing).ToList()
+                    ' Without a real child, the NOT has no operand left and is removed together with
+                    ' the node.
                     Select Case realChildren.Count
                         Case 0
                             FullRemoveNode(Sel)
