@@ -238,29 +238,15 @@ Partial Public Class SEViewer
 
         ' Only the flag is written while maximized, so the last normal width and height stay
         ' stored for the next start.
-        If WindowState = FormWindowState.Maximized Then
-            With Microsoft.Win32.Registry.CurrentUser
-                Using Key = .CreateSubKey("Software\BraleVo\FastFinder")
-                    Key.SetValue("SEViewerMaximized", "YES")
-                End Using
-            End With
-        Else
-            With Microsoft.Win32.Registry.CurrentUser
-                Using Key = .CreateSubKey("Software\BraleVo\FastFinder")
-                    Key.SetValue("SEViewerWidth", Me.Width & "")
-                End Using
-            End With
-            With Microsoft.Win32.Registry.CurrentUser
-                Using Key = .CreateSubKey("Software\BraleVo\FastFinder")
-                    Key.SetValue("SEViewerHeight", Me.Height & "")
-                End Using
-            End With
-            With Microsoft.Win32.Registry.CurrentUser
-                Using Key = .CreateSubKey("Software\BraleVo\FastFinder")
-                    Key.SetValue("SEViewerMaximized", "")
-                End Using
-            End With
-        End If
+        Using Key = Microsoft.Win32.Registry.CurrentUser.CreateSubKey("Software\BraleVo\FastFinder")
+            If WindowState = FormWindowState.Maximized Then
+                Key.SetValue("SEViewerMaximized", "YES")
+            Else
+                Key.SetValue("SEViewerWidth", Me.Width & "")
+                Key.SetValue("SEViewerHeight", Me.Height & "")
+                Key.SetValue("SEViewerMaximized", "")
+            End If
+        End Using
     End Sub
 
     Private Sub SEViewer_Shown(sender As Object, e As EventArgs) Handles MyBase.Shown
