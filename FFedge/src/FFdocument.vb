@@ -1299,15 +1299,15 @@ Partial Friend Class FFDocument
         Dim valueDLM_Gewicht As New CustomProperty(getPropertyObject("Custom", "DLM_Gewicht", True))
         ' A missing DLM_Gewicht wraps as type -1. Any type other than tNumber causes a delete
         ' and re-create, so the property ends up numeric. A numeric property is rewritten only
-        ' when its value changed.
+        ' when its value changed. The weight is computed before the delete, whose fallback read
+        ' would otherwise find nothing.
+        Dim g As Double = Me.getGewichtNormiert
         If valueDLM_Gewicht.Type <> CustomProperty.tNumber Then
-            Dim g As Double = Me.getGewichtNormiert
             unSet("Custom", "DLM_Gewicht")
             setPropertyByName("Custom", "DLM_Gewicht", g)
         Else
-            Dim h As Double = Me.getGewichtNormiert
-            If Not CDbl(valueDLM_Gewicht.Value) = h Then
-                setPropertyByName("Custom", "DLM_Gewicht", getGewichtNormiert)
+            If Not CDbl(valueDLM_Gewicht.Value) = g Then
+                setPropertyByName("Custom", "DLM_Gewicht", g)
             End If
         End If
     End Sub
