@@ -409,9 +409,6 @@ Partial Public Class FFPrepMain
     ''' </summary>
     Private Sub ReadBlattformatExcel(ByVal strfilename As String)
 
-        ' Alle Daten löschen
-        theDLM.SQLExecute("DELETE FROM " & DLM.Tables(11).Name, 1, "DLM_SE")
-
         ' Excel-Datei öffnen
         Dim mydatareader As OleDbDataReader
         Try
@@ -420,6 +417,9 @@ Partial Public Class FFPrepMain
             ExceptionBoxForm.ExceptionBox(trans.Late(434, "Die Blattformate können nicht eingelesen werden."), ex)
             Exit Sub
         End Try
+
+        ' Alle Daten löschen, erst wenn die Datei gelesen werden kann
+        If mydatareader IsNot Nothing Then theDLM.SQLExecute("DELETE FROM " & DLM.Tables(11).Name, 1, "DLM_SE")
 
         ' Datenbank kopieren und Datum-Datenbank neu einlesen
         Dim intZeileFehler As Integer = 0
@@ -605,9 +605,6 @@ Partial Public Class FFPrepMain
     ''' </summary>
     Private Sub ReadSchriftkopfXExcel(ByVal Filename As String)
 
-        ' Alle Daten löschen
-        theDLM.SQLExecute("DELETE FROM " & DLM.Tables(12).Name, 1, "DLM_SE")
-
         ' Excel-Datei öffnen
         Dim mydatareader As OleDbDataReader
         Try
@@ -616,6 +613,9 @@ Partial Public Class FFPrepMain
             MsgBox(ex.Message & Configuration.neueZeile & trans.Late(441, "Die Eigenschaften Vorlagen können nicht eingelesen werden."), MsgBoxStyle.Critical, trans.Late(15, "Fehler"))
             Exit Sub
         End Try
+
+        ' Alle Daten löschen, erst wenn die Datei gelesen werden kann
+        If mydatareader IsNot Nothing Then theDLM.SQLExecute("DELETE FROM " & DLM.Tables(12).Name, 1, "DLM_SE")
 
         ' Datenbank kopieren und Datum-Datenbank neu einlesen
         Dim j As Integer
@@ -994,13 +994,13 @@ Partial Public Class FFPrepMain
 
         Cursor = Cursors.WaitCursor
         Try
-            ' Nur die Bedingung für diesen Kategorientyp löschen
-            DeleteAllKat(iKatGruppe)
-
             Dim mydatareader As OleDbDataReader = Nothing
             Try
                 ' Excel-Datei öffnen
                 mydatareader = XLSReadOpen(strfilename)
+                ' Nur die Bedingung für diesen Kategorientyp löschen, erst wenn die Datei
+                ' gelesen werden kann
+                If mydatareader IsNot Nothing Then DeleteAllKat(iKatGruppe)
                 ' Counters start at -1, so the first entry of each level becomes 0. A -1 marks a
                 ' level the entry does not reach.
                 Dim intKat() As Integer = {-1, -1, -1, -1, -1}

@@ -462,9 +462,10 @@ Public Class FFprepTests
 
     ''' <summary>
     ''' Sheet formats are read from an Excel file and title-block properties written to one
-    ''' through OleDb; without the Windows provider each ends in the program's own error message
-    ''' (the import has emptied the sheet formats before, as it does). The category import (its
-    ''' menu's "Bauteile") shows its one error, no second one of closing the reader.
+    ''' through OleDb; without the Windows provider each ends in the program's own error message,
+    ''' and the sheet formats, title-block properties and categories stay as they were. The
+    ''' category import (its menu's "Bauteile") shows its one error, no second one of closing the
+    ''' reader.
     ''' </summary>
     <Fact>
     Public Sub ExcelImportAndExportEndInTheirErrorMessages()
@@ -472,16 +473,22 @@ Public Class FFprepTests
         Dim d As DLM = Db()
         d.SQLParam(DLM.Tables(11), "Template", "A4.dft")
         d.SQLExecute(d.CreateInsertCommandText(DLM.Tables(11)), 1)
+        For Each table As Integer In {9, 12}
+            d.SQLParam(DLM.Tables(table), If(table = 9, "Bezeichnung", "Name"), "Welle")
+            d.SQLExecute(d.CreateInsertCommandText(DLM.Tables(table)), 1)
+        Next
         File.WriteAllText(Path.Combine(Root, "Blattformat.xls"), "")
         Dim main = StartMain()
         Dim import = Answering(Sub() Member(main, "btnBlattformate").PerformClick(), Press("Open", Path.Combine(Root, "Blattformat.xls")), Press("OK"))
+        Dim properties = Answering(Sub() Member(main, "btnEigenschaften").PerformClick(), Press("Open", Path.Combine(Root, "Blattformat.xls")), Press("OK"))
         Dim export = Answering(Sub() Member(main, "btnEigenschaftenExport").PerformClick(), Press("Save", Path.Combine(Root, "Properties.xls")), Press("OK"))
         File.WriteAllText(Path.Combine(Root, "Kategorien_Bauteile.xls"), "")
         ' what the menu item "Bauteile" of "Kategorisierung einlesen..." calls (Mono's pop-up menu waits for a click)
         Dim categories = Answering(Sub() [Call](main, "einlesenKategorisierung", KatType.KatTypeBauteil), Press("Open", Path.Combine(Root, "Kategorien_Bauteile.xls")), Press("Yes"), Press("OK"))
         main.Close()
         Assert.Equal("Fehler: Die Blattformate können nicht eingelesen werden.", import(1))
-        Assert.Equal(0, CInt(Db.SQLExecute("SELECT count(*) FROM " & DLM.Tables(11).Name, 2)))
+        Assert.EndsWith("Die Eigenschaften Vorlagen können nicht eingelesen werden.", properties(1))
+        Assert.Equal({1, 1, 1}, {11, 12, 9}.Select(Function(t) CInt(Db.SQLExecute("SELECT count(*) FROM " & DLM.Tables(t).Name, 2))))
         Assert.Equal("Fehler: Unerwarteter Ausnahemfehler beim Schreiben der Eigenschaften.", export(1))
         Assert.Single(categories.Where(Function(x) x.StartsWith("Fehler: ")))
         Assert.StartsWith("Fehler: ", categories.Last)
