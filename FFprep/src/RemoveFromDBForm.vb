@@ -185,9 +185,9 @@ Public Class RemoveFromDBForm
         Dim fis As IO.FileInfo() = di.GetFiles
         Dim fi As IO.FileInfo
         For Each fi In fis
-            ' An unreadable folder throws out of the whole recursion; files already added stay
-            ' selected.
-            AddToSelection(Path & "\" & fi.Name)
+            ' Only Solid Edge files, as the folder dialog says. An unreadable folder throws out of
+            ' the whole recursion; files already added stay selected.
+            If IsSEExtension(fi.Name) Then AddToSelection(Path & "\" & fi.Name)
         Next
         If IncludeSubFolders Then
             Dim dirs() As String = IO.Directory.GetDirectories(Path)

@@ -422,7 +422,7 @@ Public Class FFprepTests
     End Sub
 
     ''' <summary>
-    ''' Removing documents: the rows whose file is gone (clean-up), then the files of a
+    ''' Removing documents: the rows whose file is gone (clean-up), then the CAD files of a
     ''' folder, then all the rest.
     ''' </summary>
     <Fact>
@@ -438,7 +438,8 @@ Public Class FFprepTests
             d.SQLParam(DLM.Tables(DLM.ATab.SolidEdgeDocuments), DLM.DFN(DLM.ACol.Checksum), DLM.Checksum(p))
             d.SQLExecute(d.CreateInsertCommandText(DLM.Tables(DLM.ATab.SolidEdgeDocuments)), 1)
         Next
-        Dim left As New List(Of Integer)
+        File.WriteAllText(Path.Combine(Root, "notiz.txt"), "x")
+        Dim left As New List(Of Integer), selected As String = Nothing
         Dim count As Action = Sub() left.Add(CInt(Db.SQLExecute("SELECT count(*) FROM " & DLM.Tables(DLM.ATab.SolidEdgeDocuments).Name, 2)))
         Dim main = StartMain()
         Dim shown = Answering(Sub() Member(main, "btnRemoveFromDB").PerformClick(),
@@ -448,6 +449,7 @@ Public Class FFprepTests
                                   count()
                                   Member(w, "ButtonPrevious").PerformClick()
                                   Member(w, "MI_SelectFolder").PerformClick()
+                                  selected = Member(w, "LabelSelectedFilesCount").Text
                                   Member(w, "ButtonNext").PerformClick()
                                   count()
                                   Member(w, "ButtonPrevious").PerformClick()
@@ -456,6 +458,7 @@ Public Class FFprepTests
                                   Member(w, "ButtonCancel").PerformClick()
                               End Sub, Press("Yes"), Press("OK"), Press("Yes"), Press("Yes"), Press("OK"))
         main.Close()
+        Assert.Equal("1", selected)
         Assert.Equal({2, 1, 0}, left)
         Assert.Equal("Alle Dokumente aus der Datenbank entfernen: 1 Dateien erfolgreich entfernt", shown.Last)
     End Sub
