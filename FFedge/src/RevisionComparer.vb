@@ -15,7 +15,8 @@ Imports FastFinderCommons
 
 ''' <summary>
 ''' Orders revisions by their RevBez label. When both labels parse as integers they compare as
-''' numbers, so 9 precedes 10. Otherwise they compare as text, where "10" precedes "9".
+''' numbers, so 9 precedes 10. Otherwise they compare as text, where "10" precedes "9". Equal
+''' labels are ordered by file name without extension.
 ''' </summary>
 Class RevisionComparer
     Implements IComparer(Of DB.Revision)
@@ -31,9 +32,7 @@ Class RevisionComparer
         End If
         If i = 0 Then
             i = System.IO.Path.GetFileNameWithoutExtension(sX.Filename).ToLower.CompareTo(System.IO.Path.GetFileNameWithoutExtension(sY.Filename).ToLower)
-            If i = 0 Then Return 0 Else Return 1
-        Else
-            Return i
         End If
+        Return i
     End Function
 End Class

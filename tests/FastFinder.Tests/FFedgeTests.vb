@@ -262,4 +262,36 @@ Public Class FFedgeTests
         Assert.All(Dates(part.FullName), Sub(v) Assert.InRange(CDate(v), start, Now))
     End Sub
 
+    ''' <summary>
+    ''' "Verwendungen austauschen" offers the revisions of a used part, ordered by revision and
+    ''' equal revisions by file name, and proposes the last one.
+    ''' </summary>
+    <Fact>
+    Public Sub UsedPartIsOfferedItsRevisions()
+        Connect()
+        Dim names As String() = {"welle-a.par", "welle-b1.par", "welle-b2.par"}
+        For Each name As String In names
+            Dim d As SolidEdgeDocument = App.Documents.Add("SolidEdge.PartDocument")
+            d.Properties.Item("ProjectInformation").PropertyByID(2).Value = "WELLE"
+            d.Properties.Item("ProjectInformation").PropertyByID(3).Value = If(name = names(0), "A", "B")
+            d.SaveAs(Path.Combine(Root, name))
+            d.Close()
+        Next
+        Dim offered As List(Of String) = Nothing, proposed As String = Nothing
+        FFprepTests.Answering(Sub()
+                                  Dim asm As Object = NewFile("SolidEdge.AssemblyDocument", "baugruppe.asm")
+                                  asm.Occurrences.AddByFilename(Path.Combine(Root, names(0)))
+                                  AddIn.DoCommand(10) ' Verwendungen austauschen
+                                  Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
+                              End Sub,
+                              Sub(w)
+                                  Dim row As Object = CType(FFprepTests.Member(w, "Panel1"), Panel).Controls(0)
+                                  offered = CType(FFprepTests.Member(row, "ComboBox1"), ComboBox).Items.Cast(Of Object).Select(Function(r) Path.GetFileName(CStr(r.Filename))).ToList
+                                  proposed = Path.GetFileName(CStr(row.SelectedRevision.Filename))
+                                  w.DialogResult = DialogResult.Cancel
+                              End Sub)
+        Assert.Equal(names, offered)
+        Assert.Equal(names(2), proposed)
+    End Sub
+
 End Class
