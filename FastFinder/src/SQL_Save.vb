@@ -95,7 +95,7 @@ Public Class SQL_Save
 
                         Else
                             If DLM.FieldIDs.Sachnummer = Field.FieldID Then
-                                GlobalDLM.SQLParam(DLM.Tables(0), DLM.DFN(DLM.FieldIDs.Dateiname), Path.GetFileNameWithoutExtension(FN))
+                                GlobalDLM.SQLParam(DLM.Tables(0), seField.Name, Path.GetFileNameWithoutExtension(FN))
                             Else
                                 ' Files that are not Solid Edge files have no properties, so each
                                 ' field gets a default for its SQL type: "" for text, 0 for

@@ -231,7 +231,10 @@ Public Class FastFinderTests
         Assert.Equal(0, CType(Grid(Viewer, FFViewer.DokGruppenTypes.Parts).DataSource, DataView).Count)
     End Sub
 
-    ''' <summary>A property changed in the list is saved into the file and into the database; the assembly using the part stays as it was.</summary>
+    ''' <summary>
+    ''' A property changed in the list is saved into the file and into the database; the assembly
+    ''' using the part stays as it was. A file without CAD properties is saved under its name.
+    ''' </summary>
     <Fact>
     Public Sub ChangedPropertyIsSavedToFileAndDatabase()
         Dim ChangeOfAssembly As String = "SELECT " & DLM.DFN(DLM.FieldIDs.Changed) & " FROM DLM_Dokumente WHERE PNMD5 = @PNMD5"
@@ -248,6 +251,12 @@ Public Class FastFinderTests
         props.open(Files(0), True)
         Assert.Equal("Antriebswelle", props.read(DLM.FieldIDs.Titel, Nothing))
         props.close()
+        ' a file without CAD properties, saved as CopyBom saves a copied reference, keeps its name
+        ' and takes its name as its designation
+        Dim note As String = Path.Combine(Root, "notiz.txt")
+        File.WriteAllText(note, "x")
+        [Call](New FastFinder.SQL_Save(New RevisionManager.Application), "SaveNotSEFileInfosToDB", New MyFileClass(note, Root, False))
+        Assert.Equal("notiz", Db("SELECT " & DLM.DFN(DLM.FieldIDs.DokBez) & " FROM DLM_Dokumente WHERE Dateiname = @Dateiname", "Dateiname", "notiz.txt"))
     End Sub
 
     ''' <summary>A custom property chosen as search field ("Benutzerdefiniert") filters the list in the same session.</summary>
