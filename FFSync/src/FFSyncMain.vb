@@ -658,7 +658,12 @@ Module FFSyncMain
                 End If
             Case SqlDbType.Float
                 If Not serverSideValue Is Nothing Then
-                    serverSideValue = CDbl(serverSideValue)
+                    Try
+                        ' A value that CDbl cannot convert is stored as NULL.
+                        serverSideValue = CDbl(serverSideValue)
+                    Catch ex As Exception
+                        serverSideValue = Nothing
+                    End Try
                 End If
             Case SqlDbType.Bit
                 ' A missing or unconvertible flag is stored as False.

@@ -446,7 +446,8 @@ Public Class SEProperties
 
         ' Conversion to the field's column type. NVarChar never yields DBNull because Nothing
         ' becomes "". Bit falls back to False. Int falls back to 0 when conversion fails. A
-        ' missing Int, Float or DateTime value ends as DBNull.
+        ' missing Int, Float or DateTime value ends as DBNull, as does a Float that does not
+        ' convert.
         With df
             Select Case df.SqlDBType
                 Case SqlDbType.NVarChar
@@ -477,7 +478,11 @@ Public Class SEProperties
                     End If
                 Case SqlDbType.Float
                     If Not IsNothing(value) Then
-                        value = CDbl(value)
+                        Try
+                            value = CDbl(value)
+                        Catch ex As Exception
+                            value = Nothing
+                        End Try
                     End If
                 Case SqlDbType.Bit
                     If IsNothing(value) Then

@@ -375,8 +375,8 @@ Public Class SEProperties
             End If
         End If
         ' A missing value becomes "" for NVarChar and False for Bit. For Int and Float it stays
-        ' Nothing, which becomes DBNull. CType throws on values that cannot be converted, and that
-        ' exception reaches the caller.
+        ' Nothing, which becomes DBNull. A value that cannot be converted becomes 0 for Int and
+        ' DBNull for Float.
         Select Case CType(df, DLM.FieldSpec).SqlDBType
             Case SqlDbType.NVarChar
                 If Not TypeOf (val) Is String Then
@@ -388,7 +388,11 @@ Public Class SEProperties
                 End If
             Case SqlDbType.Int
                 If Not val Is Nothing Then
-                    val = CType(val, Integer)
+                    Try
+                        val = CType(val, Integer)
+                    Catch ex As Exception
+                        val = 0
+                    End Try
                 End If
             Case SqlDbType.DateTime
                 If IsDate(val) Then
@@ -400,7 +404,11 @@ Public Class SEProperties
                 End If
             Case SqlDbType.Float
                 If Not val Is Nothing Then
-                    val = CType(val, Double)
+                    Try
+                        val = CType(val, Double)
+                    Catch ex As Exception
+                        val = Nothing
+                    End Try
                 End If
             Case SqlDbType.Bit
                 If val Is Nothing Then

@@ -17,8 +17,8 @@ Public Class FFSyncTests
     ''' <summary>
     ''' The database as FFprep's CreateDatabaseForm makes it (tables of DLM.Tables), no documents;
     ''' the watched folder, other documents "pdf;txt" and custom property "Farbe" as Custom01 for
-    ''' all users; a part (title, custom properties), an assembly using it twice, a draft of the
-    ''' assembly, and three other files.
+    ''' all users; a part (title, custom properties, a text in the number field "hwa"), an
+    ''' assembly using it twice, a draft of the assembly, and three other files.
     ''' </summary>
     Public Sub New(f As SqlServerFixture)
         SQLServerNameOfRegistry = f.ServerName
@@ -38,6 +38,7 @@ Public Class FFSyncTests
         part.Properties("SummaryInformation").PropertyByID(2).Value = "Welle"
         part.Properties("Custom").Add("Farbe", "rot")
         part.Properties("Custom").Add("Laenge", 120.5)
+        part.Properties("Custom").Add("hwa", "breit")
         part.SaveAs(Path.Combine(Folder, "Proj", "Sub", "welle.par"))
         part.Close()
         Dim asm As SolidEdgeAssembly.AssemblyDocument = app.Documents.Add("SolidEdge.AssemblyDocument")
