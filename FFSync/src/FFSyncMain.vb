@@ -385,10 +385,11 @@ Module FFSyncMain
                 Finally
                 End Try
 
-                ' Reset for each entry, so GetProp reopens the property sets. Properties,
-                ' extension, versions and levels are always taken from the base file, members
-                ' included.
+                ' Reset for each entry, so GetProp reopens the property sets and reads the custom
+                ' properties again. Properties, extension, versions and levels are always taken
+                ' from the base file, members included.
                 oPropSets = Nothing
+                CustomProperties = Nothing
                 Dim newID As Guid = System.Guid.NewGuid
 
                 theDLM.SQLParam(Tables(TableNames.BelegStamm), _
@@ -531,8 +532,8 @@ Module FFSyncMain
         If found Then
             If setName.Equals(DLM.SEPropertySetNames(0)) Then
                 Dim spropName As String
-                ' The custom property set is read into CustomProperties only on the first custom
-                ' lookup for the file. It is not rebuilt per member. Properties without a name are
+                ' The custom property set is read into CustomProperties on the first custom lookup
+                ' for each entry, members included. Properties without a name are
                 ' skipped. So are properties whose value type matches none of cBenTypes. A
                 ' duplicate name throws and is skipped.
                 If CustomProperties Is Nothing Then

@@ -231,6 +231,7 @@ Public Class SEProperties
         End Get
     End Property
     Private _CustomProperties As Dictionary(Of String, SEFileProperty)
+    Private _CustomPropertiesOf As String
     Public Class SEFileProperty
         Public Name As String = ""
         Public Value As Object = Nothing
@@ -265,8 +266,10 @@ Public Class SEProperties
         End If
         If gefunden Then
             If SetName.Equals(SEPropertySetNames(0)) Then
-                ' The custom set is read once per opened file and cached.
-                If _CustomProperties Is Nothing Then
+                ' The custom set is read once per opened file and name (each family member
+                ' gets its own copy) and cached.
+                If _CustomProperties Is Nothing OrElse _CustomPropertiesOf <> FileName Then
+                    _CustomPropertiesOf = FileName
                     _CustomProperties = New Dictionary(Of String, SEFileProperty)
                     Dim oSE As Properties = Nothing
                     oSE = CType(AllProperties(SetName), Properties)
@@ -349,8 +352,8 @@ Public Class SEProperties
                 If _CustomProperties.ContainsKey(propName) Then
                     val = _CustomProperties(propName).Value
                     ' The entry is removed after it is read. Each custom property is therefore
-                    ' delivered only once per open, and reading it again yields DBNull, or "" or
-                    ' False for NVarChar or Bit fields.
+                    ' delivered only once per open and name, and reading it again yields DBNull,
+                    ' or "" or False for NVarChar or Bit fields.
                     _CustomProperties.Remove(propName)
                 End If
             Else

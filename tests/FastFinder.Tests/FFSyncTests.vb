@@ -110,7 +110,10 @@ Public Class FFSyncTests
         Assert.DoesNotContain("Dateien", r.Item2)
     End Sub
 
-    ''' <summary>A file written after its row was stored is stored anew.</summary>
+    ''' <summary>
+    ''' A file written after its row was stored is stored anew; an assembly made a family stores
+    ''' its members, each with the assembly's mapped custom property.
+    ''' </summary>
     <Fact>
     Public Sub ChangedFileIsUpdated()
         Run(Folder)
@@ -123,6 +126,9 @@ Public Class FFSyncTests
         Assert.Equal(0, r.Item1)
         Assert.Contains("1 geänderte Dateien", r.Item2)
         Assert.Equal("Welle 2", Value("Titel", "welle.par"))
+        FFprepTests.MakeFamily(Path.Combine(Folder, "Proj", "antrieb.asm"), "Farbe", "blau")
+        Assert.Equal(0, Run(Folder).Item1)
+        Assert.Equal({"blau", "blau", "blau"}, {"antrieb.asm", "antrieb.asm!m1", "antrieb.asm!m2"}.Select(Function(n) Value("Custom01", n)))
     End Sub
 
     ''' <summary>The row of a file that is gone is deleted.</summary>

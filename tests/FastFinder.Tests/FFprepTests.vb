@@ -344,13 +344,24 @@ Public Class FFprepTests
         If occurrence IsNot Nothing Then d.Occurrences.AddByFilename(occurrence)
         d.SaveAs(file)
         d.Close()
-        If custom IsNot Nothing Then
-            Dim ps As New SolidEdgeFileProperties.PropertySets
-            ps.Open(file, False)
-            CType(ps.Item("Custom"), SolidEdgeFileProperties.Properties).Add(custom, "rot")
-            ps.Save()
-            ps.Close()
-        End If
+        If custom IsNot Nothing Then AddCustom(file, custom, "rot")
+    End Sub
+
+    ''' <summary>Gives the stand-in file the custom property name = value.</summary>
+    Private Shared Sub AddCustom(file As String, name As String, value As String)
+        Dim ps As New SolidEdgeFileProperties.PropertySets
+        ps.Open(file, False)
+        CType(ps.Item("Custom"), SolidEdgeFileProperties.Properties).Add(name, value)
+        ps.Save()
+        ps.Close()
+    End Sub
+
+    ''' <summary>Makes the stand-in assembly asm a family of the members m1 and m2 with the custom property name = value.</summary>
+    Friend Shared Sub MakeFamily(asm As String, name As String, value As String)
+        Dim x As XDocument = XDocument.Load(asm)
+        x.Root.Add(<Member Name="m1"/>, <Member Name="m2"/>)
+        x.Save(asm)
+        AddCustom(asm, name, value)
     End Sub
 
     Private Function Rows(sql As String) As List(Of String)
