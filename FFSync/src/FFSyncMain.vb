@@ -94,7 +94,10 @@ Module FFSyncMain
         End Try
 
         ' Runs even when the sync above failed.
-        theDLM.SQLExecute("", DLMStates.RawSaving, "DLM_SE")
+        Try
+            theDLM.SQLExecute("", DLMStates.RawSaving, "DLM_SE")
+        Catch ex As Exception
+        End Try
 
         Try
             ' Exit code 0 means at least one entry was deleted, updated or added. 1 means nothing
