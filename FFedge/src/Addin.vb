@@ -175,7 +175,7 @@ Public Class Addin
                     ' Prüfen ob FFCommons.DLL existiert und die richtige Version hat
                     Dim path As String = System.IO.Path.GetDirectoryName(System.Diagnostics.Process.GetCurrentProcess.MainModule.FileName) & "\FastFinderCommons.dll"
                     ' This literal must match the one used for GuiVersion. On a mismatch the
-                    ' active document is closed without saving.
+                    ' active document, if any, is saved and closed.
                     If "8.7.4.269" <> FFCVersion() Then
                         ' Update FFCommons failed
                         Err("[Addin:OnConnection]" & trans.Late(724, "Die Datei FastFinderCommons.DLL existiert nicht oder hat eine falsche Version."))
@@ -183,10 +183,10 @@ Public Class Addin
                         MsgBox(trans.Late(724, "Die Datei FastFinderCommons.DLL existiert nicht oder hat eine falsche Version.") & neueZeile & trans.Late(725, "Beenden Sie Solid Edge. Es wird dann ein Update durchgefürt.") & neueZeile & _
                                trans.Late(726, "Starten Sie anschliessend Solid Edge erneut.") & neueZeile & trans.Late(727, "Falls das Problem weiterhin besteht, deaktivieren Sie das Fastfinder ADD-In") & neueZeile & trans.Late(728, "und setzen sich mit dem Support in Verbindung."), MsgBoxStyle.OkOnly Or MsgBoxStyle.Exclamation, trans.Late(729, "FFCommons Fehler"))
 
-                        ' An exception here ends the Try, and the event handlers below are then
-                        ' never attached.
-                        Dim Dok As SolidEdgeFramework.SolidEdgeDocument = seApp.ActiveDocument
-                        Dok.Close(False)
+                        If seApp.Documents.Count > 0 Then
+                            Dim Dok As SolidEdgeFramework.SolidEdgeDocument = seApp.ActiveDocument
+                            Dok.Close(True)
+                        End If
                     End If
 
                     ' Eventhandler instanzieren
