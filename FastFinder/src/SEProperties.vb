@@ -60,9 +60,9 @@ Public Class SEProperties
     End Sub
 
     ''' <summary>
-    ''' For a family-of-assemblies .asm, this returns one entry per member as "base!member". For
-    ''' example, "a.asm" with members m1 and m2 gives "a.asm!m1" and "a.asm!m2". Every other file
-    ''' gives its own name only.
+    ''' For a family-of-assemblies .asm, this returns its own name and one entry per member as
+    ''' "base!member". For example, "a.asm" with members m1 and m2 gives "a.asm", "a.asm!m1" and
+    ''' "a.asm!m2". Every other file gives its own name only.
     ''' </summary>
     Default Public ReadOnly Property getFilenames(BaseFileName As String) As List(Of String)
         Get
@@ -82,6 +82,7 @@ Public Class SEProperties
                 Dim PartsList As Array = Nothing
                 AllProperties.IsFileFamilyOfAssembly(BaseFileName, iOldVer)
                 If iOldVer Then
+                    result.Add(BaseFileName)
                     AllProperties.GetFamilyOfAssemblyMemberNames(BaseFileName, lParts, PartsList)
                     For Each sFilename In PartsList
                         result.Add(BaseFileName + "!" + sFilename)

@@ -61,9 +61,9 @@ Public Class SQL_Save
 
                 Dim Version As Integer
                 ' wenn File in Solid Edge geöffnet ist
-                revisionManagerApplication.GetCreatedSEFileVersion(FN, Version)
+                revisionManagerApplication.GetCreatedSEFileVersion(PathAndName, Version)
                 GlobalDLM.SQLParam(DLM.Tables(0), DLM.DFN(DLM.FieldIDs.VersiondesDokuments), Version)
-                revisionManagerApplication.GetSavedSEFileVersion(FN, Version)
+                revisionManagerApplication.GetSavedSEFileVersion(PathAndName, Version)
                 GlobalDLM.SQLParam(DLM.Tables(0), DLM.DFN(DLM.FieldIDs.LetzteVersiondesDokuments), Version)
 
                 Dim FOPStatus As RevisionManager.DocFOPStatus = RevisionManager.DocFOPStatus.igDocNotFOP

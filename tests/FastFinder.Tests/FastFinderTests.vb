@@ -126,6 +126,11 @@ Public Class FastFinderTests
         Next
         doc.SaveAs(f)
         doc.Close()
+        SaveDocument(f)
+    End Sub
+
+    ''' <summary>The stand-in file f saved into the database by SQL_Save, as a copy is saved.</summary>
+    Friend Shared Sub SaveDocument(f As String)
         Dim rm As New RevisionManager.Application, props As New FastFinder.SEProperties
         props.open(f)
         [Call](New FastFinder.SQL_Save(rm), "SaveSEFileInfosToDB", New MyFileClass(f, Root, False), rm.Open(f), props)
@@ -251,6 +256,12 @@ Public Class FastFinderTests
         props.open(Files(0), True)
         Assert.Equal("Antriebswelle", props.read(DLM.FieldIDs.Titel, Nothing))
         props.close()
+        ' a family of assemblies is saved with its members, each with the assembly's custom property
+        Dim family As String = Path.Combine(Root, "familie.asm")
+        AddDocument(family, Files(0))
+        FFprepTests.MakeFamily(family, "Custom01", "blau")
+        Assert.Empty(FFprepTests.Answering(Sub() SaveDocument(family)))
+        Assert.Equal({"blau", "blau", "blau"}, {"", "!m1", "!m2"}.Select(Function(m) Db("SELECT Custom01 FROM DLM_Dokumente WHERE Dateiname = @Dateiname", "Dateiname", "familie.asm" & m)))
         ' a file without CAD properties, saved as CopyBom saves a copied reference, keeps its name
         ' and takes its name as its designation
         Dim note As String = Path.Combine(Root, "notiz.txt")
