@@ -25,10 +25,10 @@ Partial Friend Class MetadatenForm
 
             _FFDocument(DLM.FieldIDs.ArtikelNr) = New FFDocument.SEPropType(ArtikelNr.Text, DB.Config.DokColumnByFieldID(DLM.FieldIDs.ArtikelNr))
 
-            ' Under Option Compare Text these comparisons ignore case, so a change in letter case
-            ' alone does not refresh the revision date or the reviser.
-            If RevText.Text <> _FFDocument.RevText Or
-                RevBez.Text <> _FFDocument.RevBez Then
+            ' String.Equals compares case, which Option Compare Text would ignore, so a change in
+            ' letter case alone is stored too.
+            If Not String.Equals(RevText.Text, _FFDocument.RevText) Or
+                Not String.Equals(RevBez.Text, _FFDocument.RevBez) Then
                 _FFDocument.RevBez = RevBez.Text
                 _FFDocument.RevText = RevText.Text
                 _FFDocument(DLM.FieldIDs.RevDat) = New FFDocument.SEPropType(Now, DB.Config.DokColumnByFieldID(DLM.FieldIDs.RevDat))

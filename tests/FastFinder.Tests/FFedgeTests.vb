@@ -102,8 +102,9 @@ Public Class FFedgeTests
     End Sub
 
     ''' <summary>
-    ''' Commands of the buttons: the metadata dialog writes what is typed into the document, the
-    ''' scale command writes the drawing's scales, and "in DB eintragen" writes the document's row.
+    ''' Commands of the buttons: the metadata dialog writes what is typed into the document (a
+    ''' revision changed in its letter case too), the scale command writes the drawing's scales,
+    ''' and "in DB eintragen" writes the document's row.
     ''' </summary>
     <Fact>
     Public Sub CommandsEditMetadataSetTheScaleAndWriteTheRow()
@@ -113,16 +114,18 @@ Public Class FFedgeTests
         Dim d As SolidEdgeDocument = Nothing
         Dim shown = FFprepTests.Answering(Sub()
                                   d = App.Documents.Open(file)
+                                  d.Properties.Item("ProjectInformation").PropertyByID(3).Value = "a"
                                   AddIn.DoCommand(0) ' Metadaten
                                   AddIn.DoCommand(5) ' Massstab
                                   AddIn.DoCommand(19) ' inDB
                                   Edge.OnDisconnection(SeDisconnectMode.seDisconnectAtShutdown)
                               End Sub, Sub(f)
                                            f.Controls.Find("DokuBez", True)(0).Text = "Welle"
+                                           f.Controls.Find("RevBez", True)(0).Text = "A"
                                            OK(f)
                                        End Sub)
         Assert.StartsWith("Metadaten bearbeiten: ", Assert.Single(shown))
-        Assert.Equal("Welle", d.Properties.Item("ProjectInformation").PropertyByID(2).Value)
+        Assert.Equal({"Welle", "A"}, {2, 3}.Select(Function(id) d.Properties.Item("ProjectInformation").PropertyByID(id).Value))
         Assert.Equal("1:2; 2:1", d.Properties.Item("Custom").Item("DLM_Massstab").Value)
         Assert.NotNull(DocRow(file))
     End Sub
