@@ -870,7 +870,8 @@ Partial Public Class FFPrepMain
                         dictValues.Add("Kursiv", .Item("Kursiv").ToString)
                         dictValues.Add("Unterstrichen", .Item("Unterstrichen").ToString)
                         ' Umwandeln des Integer-Thousands-Wertes für RGB in die drei Farbanteile
-                        Dim iColorThousands As Integer = CType(.Item("Farbe"), Integer)
+                        ' Mandatory-field rows (MandatoryFields.writeRow) leave Farbe empty: 0.
+                        Dim iColorThousands As Integer = If(IsDBNull(.Item("Farbe")), 0, CType(.Item("Farbe"), Integer))
                         ' Same byte swap as on import: a stored 0x563412 is written to the sheet
                         ' as 0x123456.
                         Dim iRChan As Integer = (iColorThousands And &HFF) << 16
@@ -1047,6 +1048,8 @@ Partial Public Class FFPrepMain
                                     intKat(intValue) += 1
                                     For j As Integer = intValue + 1 To 4
                                         intKat(j) = -1
+                                        ' below a new entry every name starts a new entry too
+                                        strPrv(j) = ""
                                     Next
                                     ' Every entry created from one row gets that row's aliases. A
                                     ' row that opens a new top level and a new sublevel at once
