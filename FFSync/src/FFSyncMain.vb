@@ -181,7 +181,12 @@ Module FFSyncMain
 
         If IncludeSubFolders = True Then
             For Each SubDirectory As String In System.IO.Directory.GetDirectories(Path)
-                result.AddRange(addFolderFilesToSelectionList(SubDirectory, IncludeSubFolders))
+                Try
+                    result.AddRange(addFolderFilesToSelectionList(SubDirectory, IncludeSubFolders))
+                Catch ex As Exception
+                    ' An unreadable subfolder is recorded and skipped; the other folders are synced.
+                    errorList.Add(New FileError(SubDirectory, ex.Message))
+                End Try
             Next
         End If
 
