@@ -950,8 +950,9 @@ Public Class Addin
                 Dim aktivesPart As FFDocument = New FFDocument(seApp.ActiveDocument)
 
                 ' Doubled backslashes are collapsed, so a folder ending in a backslash joined with
-                ' \din part.par yields a single separator.
-                namenForm.Template = Template.Replace("\\", "\")
+                ' \din part.par yields a single separator; the first character is kept, so a
+                ' network path keeps its leading \\.
+                namenForm.Template = Template.Substring(0, 1) & Template.Substring(1).Replace("\\", "\")
                 ' The form's DialogResult is read before ShowDialog, so Retry here can only come
                 ' from assigning Daten.
                 Do
